@@ -1,0 +1,87 @@
+Friend Enum SqlTokenKind As Integer
+	''' <summary>
+	''' Implicit numbering gives AND=0 and OR=1, and EQUAL is forced to 4, so 2 and 3 are unused.
+	''' Inserting a member mid-list renumbers every later one.
+	''' </summary>
+	UNSPECIFIED = -1
+
+	' Logical AND and OR
+	[AND]
+    [OR]
+
+	' Comparison operators
+	EQUAL = 4
+	NOT_EQUAL
+	LESS
+	HIGHER
+	LESS_OR_EQUAL
+	HIGHER_OR_EQUAL
+	NULL
+	NOT_NULL
+	[IN]
+	[LIKE]
+
+    EXPRESSION_VARCHAR
+    EXPRESSION_NUMERIC
+    EXPRESSION_BOOLEAN
+    EXPRESSION_FIELD
+    EXPRESSION_FUNCTION
+    EXPRESSION_TABLE
+    EXPRESSION_DELIMITED_LIST
+    EXPRESSION_ASTERISK
+    EXPRESSION_PARAMETER
+    EXPRESSION_NULL
+	DELIMITER_COMMA
+	DELIMITER_TABLE
+
+	' SQL Statements
+	[SELECT]
+	INSERT
+	UPDATE
+	[DELETE]
+	FROM
+	WHERE
+	[SET]
+	VALUES
+	GROUP_BY
+	ORDER_BY
+	ORDER_BY_EXPRESSION
+	ORDER_BY_EXPRESSION_ASC
+	ORDER_BY_EXPRESSION_DESC
+	LIMIT
+	SHOW_TABLES
+	SHOW_FIELDS
+	SHOW_VIEWS
+	SHOW_CONTENT_TYPES
+	[AS]
+	EXPRESSION_DEFAULT
+	[CALL]
+	USE
+	INNER_JOIN
+	LEFT_JOIN
+	[ON]
+	EXPRESSION_FIELD_DELIMITER
+	''' <summary>
+	''' These operators sit outside the EQUAL to LIKE block, so a numeric range test over that block
+	''' misses them.
+	''' </summary>
+	REGEXP
+	NOT_REGEXP
+	NOT_IN
+	NOT_LIKE
+	CONTAINS
+	NOT_CONTAINS
+	LIKE_ENDS_WITH
+	NOT_LIKE_ENDS_WITH
+	[NOT]
+	EXPLAIN
+	UNION
+	UNION_DISTINCT
+	LAST_INSERT_ID
+	EXPRESSION_CLIENT_FUNCTION
+    HAVING
+    SHOW_DATABASES
+    SHOW_ALL_DATABASES
+    EXPRESSION_DELIMITED_LIST_MULTI
+
+End Enum
