@@ -23,13 +23,13 @@ Partial Friend NotInheritable Class NetworkInfo
     End Sub
 
     Public Overrides Function ToString() As String
-        Dim format As String = ""
+        Dim format As String = "Application: {0}, Valid until: {1}"
         Dim displayName As String = GetDisplayName()
         Dim dateText As String
         ' Date.MinValue means the adapter has no date, so the date part of the text stays blank.
         If GetTimestamp() <> Date.MinValue Then
             Dim timestamp As Date = GetTimestamp()
-            dateText = timestamp.ToString("")
+            dateText = timestamp.ToString("yyyy-MM-dd")
         Else
             dateText = ""
         End If
