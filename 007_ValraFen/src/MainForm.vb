@@ -33,7 +33,7 @@ Public Class MainForm
                     ' When both switches are present, "-sl" wins and the trial prompt never
                     ' appears.
                     If Environment.CommandLine.Contains("-sl") Then
-                        My.Forms.LicenseForm.ShowDialog(Me)
+                        My.Forms.RegisterForm.ShowDialog(Me)
                     ElseIf Environment.CommandLine.Contains("-demo") Then
                         Dim response As MsgBoxResult = MsgBox("No license key found. Would you like to load the trial license?", MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo, "No License Found")
 
@@ -76,7 +76,7 @@ Public Class MainForm
         Next
 
         ' The placeholder is a String, so selecting it shows no details. Tag "DEFAULT" makes the
-        ' register button open LicenseForm.
+        ' register button open RegisterForm.
         If licenseKeys.Count = 0 Then
             StatusLabel.Text = "No License Found"
             StatusLabel.ForeColor = Drawing.Color.Red
@@ -221,7 +221,7 @@ Public Class MainForm
         ' Tag is set by SetupButtonState or RefreshLicenseList. With any other Tag, the click does
         ' nothing.
         If RegisterButton.Tag = "DEFAULT" Then
-            My.Forms.LicenseForm.ShowDialog(Me)
+            My.Forms.RegisterForm.ShowDialog(Me)
         ElseIf RegisterButton.Tag = "EXPIRES" Then
             Dim response As Integer = MsgBox("This operation will renew the current license and revoke the current license key." _
             & vbNewLine & vbNewLine & "Are you sure you want to renew the current activation key?", MsgBoxStyle.Exclamation + MsgBoxStyle.OkCancel, "Renew Activation Key")

@@ -104,7 +104,7 @@ Public Class RegisterForm
             End If
 
             If bTrial Then
-                MyForms.GetInstance.GetRegistration.Fill()
+                My.Forms.MainForm.RefreshLicenseList()
                 MsgBox("Congratulations! You have been successfully registered." + vbCrLf + "Thank you for evaluating Renlavex Literary Agent.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Registration complete!")
                 Me.Close()
             End If
