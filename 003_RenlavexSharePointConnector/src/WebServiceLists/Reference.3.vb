@@ -17,6 +17,10 @@ Namespace WebServiceLists
         Inherits System.ServiceModel.ClientBase(Of Renlavex.SharePointConnector.WebServiceLists.ListsSoap)
         Implements Renlavex.SharePointConnector.WebServiceLists.ListsSoap
         
+        Public Sub New(ByVal binding As System.ServiceModel.Channels.Binding, ByVal remoteAddress As System.ServiceModel.EndpointAddress)
+            MyBase.New(binding, remoteAddress)
+        End Sub
+        
         ''' <summary>
         ''' This member implements ListsSoap.GetList under a different VB name, so calls made
         ''' through the interface still land here. Renaming it does not change what is sent.

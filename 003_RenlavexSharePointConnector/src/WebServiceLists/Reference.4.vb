@@ -29,6 +29,10 @@ Namespace WebServiceLists
         <Runtime.Serialization.DataMemberAttribute(Order:=0, EmitDefaultValue:=false)>  _
         Public pageUrl As String
         
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
         ''' <summary>
         ''' The argument is not checked. Whatever is passed, Nothing included, is what gets
         ''' serialized.
@@ -56,6 +60,10 @@ Namespace WebServiceLists
         <ServiceModel.MessageBodyMemberAttribute(Name:="UndoCheckOutResponse", [Namespace]:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As UndoCheckOutResponseBody
         
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
         Public Sub New(ByVal Body As UndoCheckOutResponseBody)
             MyBase.New
             Me.Body = Body
@@ -74,6 +82,10 @@ Namespace WebServiceLists
         
         <ServiceModel.MessageBodyMemberAttribute(Name:="UpdateContentType", [Namespace]:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As UpdateContentTypeRequestBody
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
         
         Public Sub New(ByVal Body As UpdateContentTypeRequestBody)
             MyBase.New
@@ -124,6 +136,10 @@ Namespace WebServiceLists
         <Runtime.Serialization.DataMemberAttribute(Order:=6, EmitDefaultValue:=false)>  _
         Public addToView As String
         
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
         ''' <summary>
         ''' Parameters follow the same sequence as the members' Order values. Keep the two aligned
         ''' if either changes.
@@ -149,6 +165,10 @@ Namespace WebServiceLists
         <ServiceModel.MessageBodyMemberAttribute(Name:="UpdateContentTypeResponse", [Namespace]:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As UpdateContentTypeResponseBody
         
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
         Public Sub New(ByVal Body As UpdateContentTypeResponseBody)
             MyBase.New
             Me.Body = Body
@@ -167,6 +187,10 @@ Namespace WebServiceLists
         
         <ServiceModel.MessageBodyMemberAttribute(Name:="UpdateContentTypesXmlDocument", [Namespace]:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As UpdateContentTypesXmlDocumentRequestBody
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
         
         Public Sub New(ByVal Body As UpdateContentTypesXmlDocumentRequestBody)
             MyBase.New
@@ -189,6 +213,10 @@ Namespace WebServiceLists
         
         <Runtime.Serialization.DataMemberAttribute(Order:=1, EmitDefaultValue:=false)>  _
         Public newDocument As System.Xml.XmlElement
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
         
         Public Sub New(ByVal listName As String, ByVal newDocument As System.Xml.XmlElement)
             MyBase.New
@@ -228,6 +256,10 @@ Namespace WebServiceLists
         <ServiceModel.MessageBodyMemberAttribute(Name:="UpdateContentTypeXmlDocument", [Namespace]:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As UpdateContentTypeXmlDocumentRequestBody
         
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
         Public Sub New(ByVal Body As UpdateContentTypeXmlDocumentRequestBody)
             MyBase.New
             Me.Body = Body
@@ -253,6 +285,10 @@ Namespace WebServiceLists
         <Runtime.Serialization.DataMemberAttribute(Order:=2, EmitDefaultValue:=false)>  _
         Public newDocument As System.Xml.XmlElement
         
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
         Public Sub New(ByVal listName As String, ByVal contentTypeId As String, ByVal newDocument As System.Xml.XmlElement)
             MyBase.New
             Me.listName = listName
@@ -273,6 +309,10 @@ Namespace WebServiceLists
         ''' </summary>
         <ServiceModel.MessageBodyMemberAttribute(Name:="UpdateContentTypeXmlDocumentResponse", [Namespace]:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As UpdateContentTypeXmlDocumentResponseBody
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
         
         Public Sub New(ByVal Body As UpdateContentTypeXmlDocumentResponseBody)
             MyBase.New
@@ -296,6 +336,10 @@ Namespace WebServiceLists
         <Runtime.Serialization.DataMemberAttribute(Order:=1, EmitDefaultValue:=false)>  _
         Public updates As System.Xml.XmlElement
         
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
         Public Sub New(ByVal listName As String, ByVal updates As System.Xml.XmlElement)
             MyBase.New
             Me.listName = listName
@@ -316,6 +360,10 @@ Namespace WebServiceLists
         <ServiceModel.MessageBodyMemberAttribute(Name:="UpdateListItemsResponse", [Namespace]:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As UpdateListItemsResponseBody
         
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
         Public Sub New(ByVal Body As UpdateListItemsResponseBody)
             MyBase.New
             Me.Body = Body
@@ -334,6 +382,10 @@ Namespace WebServiceLists
         
         <ServiceModel.MessageBodyMemberAttribute(Name:="UpdateList", [Namespace]:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As UpdateListRequestBody
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
         
         Public Sub New(ByVal Body As UpdateListRequestBody)
             MyBase.New
@@ -373,6 +425,10 @@ Namespace WebServiceLists
         <Runtime.Serialization.DataMemberAttribute(Order:=5, EmitDefaultValue:=false)>  _
         Public listVersion As String
         
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
         ''' <summary>
         ''' Parameter order mirrors the Order values. No argument is checked.
         ''' </summary>
@@ -399,6 +455,10 @@ Namespace WebServiceLists
         ''' </summary>
         <ServiceModel.MessageBodyMemberAttribute(Name:="UpdateListResponse", [Namespace]:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As UpdateListResponseBody
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
         
         Public Sub New(ByVal Body As UpdateListResponseBody)
             MyBase.New

@@ -34,6 +34,10 @@ Namespace WebServiceVersions
         Inherits System.ServiceModel.ClientBase(Of Renlavex.SharePointConnector.WebServiceVersions.VersionsSoap)
         Implements Renlavex.SharePointConnector.WebServiceVersions.VersionsSoap
         
+        Public Sub New(ByVal binding As System.ServiceModel.Channels.Binding, ByVal remoteAddress As System.ServiceModel.EndpointAddress)
+            MyBase.New(binding, remoteAddress)
+        End Sub
+        
         ''' <summary>
         ''' This is the typed message form of the operation, hidden from editors by
         ''' EditorBrowsableState.Advanced. It only forwards the whole request to the channel; the
@@ -148,6 +152,10 @@ Namespace WebServiceViews
         <System.ServiceModel.MessageBodyMemberAttribute(Name:="AddView", Namespace:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As Renlavex.SharePointConnector.WebServiceViews.AddViewRequestBody
         
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
         ''' <summary>
         ''' Body is stored by reference, so changes made to the body object after construction and
         ''' before the call are what get serialized.
@@ -204,6 +212,10 @@ Namespace WebServiceViews
         <System.Runtime.Serialization.DataMemberAttribute(Order:=6)>  _
         Public makeViewDefault As Boolean
         
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
         ''' <summary>
         ''' The parameters follow the members' Order values 0 to 6. listName, viewName and type are
         ''' all String, so a swapped pair compiles and goes into the wrong element.
@@ -232,6 +244,10 @@ Namespace WebServiceViews
         ''' </summary>
         <System.ServiceModel.MessageBodyMemberAttribute(Name:="AddViewResponse", Namespace:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As Renlavex.SharePointConnector.WebServiceViews.AddViewResponseBody
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
         
         Public Sub New(ByVal Body As Renlavex.SharePointConnector.WebServiceViews.AddViewResponseBody)
             MyBase.New
@@ -267,6 +283,10 @@ Namespace WebServiceViews
         <System.ServiceModel.MessageBodyMemberAttribute(Name:="DeleteView", Namespace:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As Renlavex.SharePointConnector.WebServiceViews.DeleteViewRequestBody
         
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
         Public Sub New(ByVal Body As Renlavex.SharePointConnector.WebServiceViews.DeleteViewRequestBody)
             MyBase.New
             Me.Body = Body
@@ -281,6 +301,10 @@ Namespace WebServiceViews
         
         <System.ServiceModel.MessageBodyMemberAttribute(Name:="DeleteViewResponse", Namespace:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As Renlavex.SharePointConnector.WebServiceViews.DeleteViewResponseBody
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
         
         Public Sub New(ByVal Body As Renlavex.SharePointConnector.WebServiceViews.DeleteViewResponseBody)
             MyBase.New
@@ -300,6 +324,10 @@ Namespace WebServiceViews
         ''' </summary>
         <System.ServiceModel.MessageBodyMemberAttribute(Name:="GetViewCollectionResponse", Namespace:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As Renlavex.SharePointConnector.WebServiceViews.GetViewCollectionResponseBody
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
         
         Public Sub New(ByVal Body As Renlavex.SharePointConnector.WebServiceViews.GetViewCollectionResponseBody)
             MyBase.New
@@ -334,6 +362,10 @@ Namespace WebServiceViews
         <System.ServiceModel.MessageBodyMemberAttribute(Name:="GetViewHtml", Namespace:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As Renlavex.SharePointConnector.WebServiceViews.GetViewHtmlRequestBody
         
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
         Public Sub New(ByVal Body As Renlavex.SharePointConnector.WebServiceViews.GetViewHtmlRequestBody)
             MyBase.New
             Me.Body = Body
@@ -351,6 +383,10 @@ Namespace WebServiceViews
         
         <System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue:=false, Order:=1)>  _
         Public viewName As String
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
         
         ''' <summary>
         ''' listName and viewName are both String, so passing them in the wrong order compiles
@@ -371,6 +407,10 @@ Namespace WebServiceViews
         
         <System.ServiceModel.MessageBodyMemberAttribute(Name:="GetViewHtmlResponse", Namespace:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As Renlavex.SharePointConnector.WebServiceViews.GetViewHtmlResponseBody
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
         
         Public Sub New(ByVal Body As Renlavex.SharePointConnector.WebServiceViews.GetViewHtmlResponseBody)
             MyBase.New
@@ -406,6 +446,10 @@ Namespace WebServiceViews
         <System.ServiceModel.MessageBodyMemberAttribute(Name:="GetView", Namespace:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As Renlavex.SharePointConnector.WebServiceViews.GetViewRequestBody
         
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
         Public Sub New(ByVal Body As Renlavex.SharePointConnector.WebServiceViews.GetViewRequestBody)
             MyBase.New
             Me.Body = Body
@@ -440,6 +484,10 @@ Namespace WebServiceViews
         ''' </summary>
         <System.ServiceModel.MessageBodyMemberAttribute(Name:="UpdateViewHtml2", Namespace:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As Renlavex.SharePointConnector.WebServiceViews.UpdateViewHtml2RequestBody
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
         
         Public Sub New(ByVal Body As Renlavex.SharePointConnector.WebServiceViews.UpdateViewHtml2RequestBody)
             MyBase.New
@@ -510,6 +558,10 @@ Namespace WebServiceViews
         <System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue:=false, Order:=14)>  _
         Public openApplicationExtension As String
         
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
         ''' <summary>
         ''' This takes fifteen positional arguments, twelve of them XmlElement, and listName and
         ''' viewName are both String. A slot mix-up compiles, so named arguments are the way to keep
@@ -543,6 +595,10 @@ Namespace WebServiceViews
         
         <System.ServiceModel.MessageBodyMemberAttribute(Name:="UpdateViewHtml2Response", Namespace:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As Renlavex.SharePointConnector.WebServiceViews.UpdateViewHtml2ResponseBody
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
         
         Public Sub New(ByVal Body As Renlavex.SharePointConnector.WebServiceViews.UpdateViewHtml2ResponseBody)
             MyBase.New
@@ -616,6 +672,10 @@ Namespace WebServiceViews
         <System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue:=false, Order:=13)>  _
         Public rowLimit As System.Xml.XmlElement
         
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
         ''' <summary>
         ''' This takes fourteen positional arguments with the same types as the UpdateViewHtml2
         ''' constructor minus openApplicationExtension. A misplaced XmlElement still compiles.
@@ -651,6 +711,10 @@ Namespace WebServiceViews
         ''' </summary>
         <System.ServiceModel.MessageBodyMemberAttribute(Name:="UpdateViewHtmlResponse", Namespace:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As Renlavex.SharePointConnector.WebServiceViews.UpdateViewHtmlResponseBody
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
         
         Public Sub New(ByVal Body As Renlavex.SharePointConnector.WebServiceViews.UpdateViewHtmlResponseBody)
             MyBase.New

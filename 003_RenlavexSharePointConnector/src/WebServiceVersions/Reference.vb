@@ -28,6 +28,10 @@ Namespace WebServiceVersions
         <ServiceModel.MessageBodyMemberAttribute(Name:="DeleteAllVersions", [Namespace]:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As DeleteAllVersionsRequestBody
         
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
         Public Sub New(ByVal Body As DeleteAllVersionsRequestBody)
             MyBase.New
             Me.Body = Body
@@ -47,6 +51,10 @@ Namespace WebServiceVersions
         <Runtime.Serialization.DataMemberAttribute(Order:=0, EmitDefaultValue:=false)>  _
         Public fileName As String
         
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
         ''' <summary>
         ''' The argument is not checked. Nothing is stored as given and then omitted when
         ''' serialized.
@@ -65,6 +73,10 @@ Namespace WebServiceVersions
         
         <ServiceModel.MessageBodyMemberAttribute(Name:="DeleteAllVersionsResponse", [Namespace]:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As DeleteAllVersionsResponseBody
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
         
         Public Sub New(ByVal Body As DeleteAllVersionsResponseBody)
             MyBase.New
@@ -103,6 +115,10 @@ Namespace WebServiceVersions
         <ServiceModel.MessageBodyMemberAttribute(Name:="DeleteVersion", [Namespace]:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As DeleteVersionRequestBody
         
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
         Public Sub New(ByVal Body As DeleteVersionRequestBody)
             MyBase.New
             Me.Body = Body
@@ -120,6 +136,10 @@ Namespace WebServiceVersions
         ''' </summary>
         <ServiceModel.MessageBodyMemberAttribute(Name:="DeleteVersionResponse", [Namespace]:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As DeleteVersionResponseBody
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
         
         Public Sub New(ByVal Body As DeleteVersionResponseBody)
             MyBase.New
@@ -157,6 +177,10 @@ Namespace WebServiceVersions
         <ServiceModel.MessageBodyMemberAttribute(Name:="GetVersions", [Namespace]:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As GetVersionsRequestBody
         
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
         Public Sub New(ByVal Body As GetVersionsRequestBody)
             MyBase.New
             Me.Body = Body
@@ -174,6 +198,10 @@ Namespace WebServiceVersions
         
         <Runtime.Serialization.DataMemberAttribute(Order:=0, EmitDefaultValue:=false)>  _
         Public fileName As String
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
         
         Public Sub New(ByVal fileName As String)
             MyBase.New
@@ -194,6 +222,10 @@ Namespace WebServiceVersions
         <ServiceModel.MessageBodyMemberAttribute(Name:="GetVersionsResponse", [Namespace]:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As GetVersionsResponseBody
         
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
         Public Sub New(ByVal Body As GetVersionsResponseBody)
             MyBase.New
             Me.Body = Body
@@ -212,6 +244,10 @@ Namespace WebServiceVersions
         <ServiceModel.MessageBodyMemberAttribute(Name:="RestoreVersion", [Namespace]:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As RestoreVersionRequestBody
         
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
         Public Sub New(ByVal Body As RestoreVersionRequestBody)
             MyBase.New
             Me.Body = Body
@@ -229,6 +265,10 @@ Namespace WebServiceVersions
         ''' </summary>
         <ServiceModel.MessageBodyMemberAttribute(Name:="RestoreVersionResponse", [Namespace]:="http://schemas.microsoft.com/sharepoint/soap/", Order:=0)>  _
         Public Body As RestoreVersionResponseBody
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
         
         Public Sub New(ByVal Body As RestoreVersionResponseBody)
             MyBase.New

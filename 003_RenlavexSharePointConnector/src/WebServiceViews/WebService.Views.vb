@@ -158,6 +158,10 @@ Namespace WebServiceViews
         Inherits System.ServiceModel.ClientBase(Of ViewsSoap)
         Implements ViewsSoap
         
+        Public Sub New(ByVal binding As System.ServiceModel.Channels.Binding, ByVal remoteAddress As System.ServiceModel.EndpointAddress)
+            MyBase.New(binding, remoteAddress)
+        End Sub
+        
         ''' <summary>
         ''' The message is passed to the channel unchanged. A SOAP fault from the server surfaces
         ''' here as an exception, and nothing in this class catches it.

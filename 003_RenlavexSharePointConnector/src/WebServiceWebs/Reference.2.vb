@@ -271,6 +271,10 @@ Namespace WebServiceWebs
         Inherits System.ServiceModel.ClientBase(Of Renlavex.SharePointConnector.WebServiceWebs.WebsSoap)
         Implements Renlavex.SharePointConnector.WebServiceWebs.WebsSoap
         
+        Public Sub New(ByVal binding As System.ServiceModel.Channels.Binding, ByVal remoteAddress As System.ServiceModel.EndpointAddress)
+            MyBase.New(binding, remoteAddress)
+        End Sub
+        
         ''' <summary>
         ''' EditorBrowsable Advanced keeps these message-contract forms out of the default member
         ''' lists. Callers are expected to use the argument-based wrapper that follows each one.
