@@ -17,6 +17,20 @@ Public NotInheritable Class SharePointCAMLField
         End If
     End Sub
 
+    ''' <summary>
+    ''' A value of the given CAML type; lookupId marks a reference by id.
+    ''' </summary>
+    Public Sub New(value As String, type As String, lookupId As Boolean, XmlEscape As Boolean)
+        MyClass.New(value, type, lookupId, String.Empty, XmlEscape)
+    End Sub
+
+    Public Sub New(value As String, type As String, lookupId As Boolean, valueOptions As String, XmlEscape As Boolean)
+        Me.Type = type
+        Me.LookupId = lookupId
+        Me.ValueOptions = valueOptions
+        Me.Value = If(XmlEscape, System.Security.SecurityElement.Escape(value), value)
+    End Sub
+
     Private _value As String
 
     ''' <summary>
