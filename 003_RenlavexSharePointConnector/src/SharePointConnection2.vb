@@ -138,8 +138,8 @@ Friend NotInheritable Class SharePointConnection2
                 'Add FBA authentication provider
             Case "FBA"
                 Try
-                    Dim providerHandle As System.Runtime.Remoting.ObjectHandle = Activator.CreateInstance("Microsoft.SharePoint.Client.Runtime, Version=14.0.0.0, Culture=l" & _
-                                                                                  "dll", "Microsoft.SharePoint.Client.FormsAuthenticationLogonProvider")
+                    Dim providerHandle As System.Runtime.Remoting.ObjectHandle = Activator.CreateInstance("Microsoft.SharePoint.Client.Runtime, Version=14.0.0.0, Culture=neutral",
+                                                                                  "Microsoft.SharePoint.Client.FormsAuthenticationLogonProvider")
                     Dim fbaProvider As IClaimsBasedAuthenticationProvider = DirectCast(providerHandle.Unwrap(), IClaimsBasedAuthenticationProvider)
                     fbaProvider.Host = New Uri(siteUrl)
                     fbaProvider.Username = connection.NetworkUsername
@@ -158,8 +158,8 @@ Friend NotInheritable Class SharePointConnection2
                 'Add LiveId authentication provider
             Case "Claims"
                 Try
-                    Dim providerHandle As System.Runtime.Remoting.ObjectHandle = Activator.CreateInstance("Renlavex.SharePointConnector, Version=3.4.0.0, Culture=EnUs",
-                                                                                    "Renlavex.SharePointConnector.Authentication.LiveIDAuthenticationProvider")
+                    Dim providerHandle As System.Runtime.Remoting.ObjectHandle = Activator.CreateInstance("Renlavex.SharePointConnector.Office365Provider",
+                                                                                    "Renlavex.SharePointConnector.Office365Provider.Office365Authentication")
 
                     Dim liveIdProvider As IClaimsBasedAuthenticationProvider = DirectCast(providerHandle.Unwrap(), IClaimsBasedAuthenticationProvider)
                     liveIdProvider.Host = New Uri(siteUrl)

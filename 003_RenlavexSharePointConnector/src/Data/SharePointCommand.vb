@@ -310,7 +310,7 @@ Namespace Data
             proxy = CamlBuilder.From(sqlStatement, Me.oConnection.GetSession(), Me.oParameters, returnScalar, behavior)
 
             'Verify the licence
-            LicenseChecker.ValidateAssembly(Me.oConnection.GetSession().GetClientCredentials())
+            LicenseChecker.ValidateAssembly(Me.oConnection.GetSession().GetBaseUrl())
 
             ' Only these three failures are rewrapped as connection errors; any other exception
             ' from the service propagates unchanged.
@@ -318,13 +318,13 @@ Namespace Data
                 proxy.ExecuteCommand(True)
 
             Catch ex As ServiceModel.EndpointNotFoundException
-                Throw SharepointConnectorException.CouldNotConnect(String.Format(My.Resources.CouldNotConnect, Me.oConnection.GetSession().GetEndpoint().Address.Uri), ex)
+                Throw SharepointConnectorException.CouldNotConnect(String.Format(My.Resources.CouldNotConnect, Me.oConnection.GetSession().GetServiceEndpoint().Address.Uri), ex)
 
             Catch ex As ServiceModel.Security.MessageSecurityException
                 Throw SharepointConnectorException.CouldNotConnect(My.Resources.SecurityExceptionCouldNotNegotiate, ex)
 
             Catch ex As TimeoutException
-                Throw SharepointConnectorException.CouldNotConnect(String.Format(My.Resources.TimeoutExceptionConnectionFailed, Me.oConnection.GetSession().GetEndpoint().Address.Uri), ex)
+                Throw SharepointConnectorException.CouldNotConnect(String.Format(My.Resources.TimeoutExceptionConnectionFailed, Me.oConnection.GetSession().GetServiceEndpoint().Address.Uri), ex)
             End Try
 
             Dim reader As SharePointDataReader = New SharePointDataReader(Me, proxy, behavior)
@@ -343,7 +343,7 @@ Namespace Data
             ' last-insert id in place.
             If Me.iLastInsertedId > 0 Then
                 'Update the connection to the result of the last insert id
-                Me.oConnection.GetSession().SetLastInsertId(Me.iLastInsertedId)
+                Me.oConnection.GetSession().SetPageIndex(Me.iLastInsertedId)
             End If
 
             Return reader
