@@ -120,7 +120,7 @@ Partial Friend NotInheritable Class CamlBuilder
 
     Private Sub LoadAttachments(request As CommandRequest)
 
-        CurrentOperation = AttachmentAction.Select
+        CurrentOperation = AttachmentAction.VersionedItems
         SelectResult = New DataTable()
         SelectResult.Columns.Add(StringLookup.ve(-1842993939), GetType(String))
         SelectResult.Columns.Add(StringLookup.ve(-1842993955), GetType(String))

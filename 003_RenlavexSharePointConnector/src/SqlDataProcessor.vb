@@ -21,8 +21,9 @@ Friend NotInheritable Class SqlDataProcessor
     _dynamicMethodsCache = New CompiledPredicateCache(Of Integer, Func(Of DataRow, DataRow, Boolean))(0, 30)
   End Sub
 
-  Public Sub New(ByVal columns As List(Of ItemIdentity))
+  Public Sub New(ByVal columns As List(Of ItemIdentity), ByVal parameters As SharePointParameterCollection)
     Me.SetFieldBindings(columns)
+    Me.SetParameters(parameters)
     For i As Integer = 0 To columns.Count - 1
       ' The position is passed as the seed, so the combined value depends on each binding's index
       ' as well as the binding. An empty list leaves it 0.

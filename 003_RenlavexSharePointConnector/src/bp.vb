@@ -475,6 +475,7 @@ End Class
 Friend NotInheritable Class DataRowComparer
 
     Implements IEqualityComparer(Of DataRow)
+    Public Shared ReadOnly [Default] As New DataRowComparer()
     Dim DbNullEqualityComparer As New CaseInsensitiveValueComparer
 
     Public Overloads Function Equals(ByVal x As DataRow, ByVal y As DataRow) As Boolean Implements IEqualityComparer(Of DataRow).Equals
