@@ -37,8 +37,8 @@ Friend NotInheritable Class RowExpressionEvaluator
             Select Case pair.Value.Text
                 Case "COUNT"
                     Me.ValidateArguments(pair.Value, 1, 1)
-                    parameters(pair.Key) = values.Max(Function(p)
-                                                          Return Me.Digest(0, p, pair.Value)
+                    parameters(pair.Key) = values.Count(Function(p)
+                                                          Return Not Convert.IsDBNull(Me.Digest(0, p, pair.Value))
                                                       End Function)
                 Case "MIN"
                     Me.ValidateArguments(pair.Value, 1, 1)
@@ -59,7 +59,7 @@ Friend NotInheritable Class RowExpressionEvaluator
                              TypeCode.UInt64,
                              TypeCode.Single,
                              TypeCode.Double
-                            parameters(pair.Key) = values.Average(Function(p)
+                            parameters(pair.Key) = values.Max(Function(p)
                                                                       Return Convert.ToDouble(Me.Digest(0, p, pair.Value))
                                                                   End Function)
 
@@ -223,11 +223,11 @@ Friend NotInheritable Class RowExpressionEvaluator
 
             Case "LTRIM"
                 Me.ValidateArguments(expression, 1, 1)
-                Return DataFunctions.ReverseText(Convert.ToString(Me.Digest(0, v, expression)))
+                Return Convert.ToString(Me.Digest(0, v, expression)).TrimStart()
 
             Case "RTRIM"
                 Me.ValidateArguments(expression, 1, 1)
-                Return DataFunctions.ToProperCase(Convert.ToString(Me.Digest(0, v, expression)))
+                Return Convert.ToString(Me.Digest(0, v, expression)).TrimEnd()
 
             Case "LEFT"
                 Me.ValidateArguments(expression, 2, 2)
@@ -406,9 +406,7 @@ Friend NotInheritable Class RowExpressionEvaluator
                 Me.ValidateArguments(expression, 1, 50)
                 Dim args As Object() = Me.Digest(v, expression, Nothing)
 
-                Return args.Aggregate(Function(a, b)
-                                          Return Convert.ToString(a) & Convert.ToString(b)
-                                      End Function)
+                Return DataFunctions.FirstNonNull(args)
             Case "NVL"
                 Me.ValidateArguments(expression, 1, 50)
                 Dim valueType As Type = GetType(DBNull)

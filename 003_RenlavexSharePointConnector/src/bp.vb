@@ -438,6 +438,7 @@ Friend NotInheritable Class CaseInsensitiveValueComparer
 
     Public Overloads Function GetHashCode(ByVal obj As Object) As Integer Implements System.Collections.Generic.IEqualityComparer(Of Object).GetHashCode
         If obj Is Nothing Then Return 0
+        If TypeOf obj Is String Then Return StringComparer.InvariantCultureIgnoreCase.GetHashCode(obj)
         Return obj.GetHashCode
     End Function
 
