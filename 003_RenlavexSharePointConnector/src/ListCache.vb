@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Shared cache of list lookups, keyed by a hash of the server, site and list. An entry holds the
 ''' field table, the content type name the view name matched and the list id; it is stale once it
-''' has not been touched for the timeout, in seconds.
+''' has not been touched for the timeout, in minutes.
 ''' </summary>
 Friend NotInheritable Class ListCache
 
@@ -19,7 +19,7 @@ Friend NotInheritable Class ListCache
     Public Shared Function Resolve(ByVal key As Integer, ByRef entry As ListCache, ByVal timeout As Integer) As Boolean
         SyncLock Entries
             Dim found As ListCache = Nothing
-            If Entries.TryGetValue(key, found) AndAlso Now.Subtract(found._touched).TotalSeconds < timeout Then
+            If Entries.TryGetValue(key, found) AndAlso Now.Subtract(found._touched).TotalMinutes < timeout Then
                 entry = found
                 Return True
             End If
