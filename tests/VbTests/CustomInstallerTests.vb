@@ -1,0 +1,45 @@
+Imports System.IO
+Imports System.Xml
+Imports Microsoft.Win32
+Imports Renlavex.SharePointConnector
+Imports Xunit
+
+''' <summary>
+''' Runs the installer against a copy of this runtime's machine.config, found through the
+''' InstallRoot value that Mono's registry emulation keeps in its own store.
+''' </summary>
+Public Class CustomInstallerTests
+
+    Private Const FrameworkKey As String = "HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\.NETFramework"
+
+    Private Shared Function ProviderEntries(ByVal machineConfig As String) As Integer
+        Dim document As New XmlDocument()
+        document.Load(machineConfig)
+        Return document.SelectNodes("//DbProviderFactories/add[@invariant='Renlavex.SharePointConnector' and @type='Renlavex.SharePointConnector.Data.SharePointFactory']").Count
+    End Function
+
+    <Fact>
+    Public Sub InstallAddsTheProviderAndUninstallRemovesIt()
+        Dim root As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
+        Dim machineConfig As String = Path.Combine(root, "Framework64", "Config", "machine.config")
+        Directory.CreateDirectory(Path.GetDirectoryName(machineConfig))
+        File.Copy(System.Runtime.InteropServices.RuntimeEnvironment.SystemConfigurationFile, machineConfig)
+        Dim previousRoot As Object = Registry.GetValue(FrameworkKey, "InstallRoot", Nothing)
+        Registry.SetValue(FrameworkKey, "InstallRoot", root)
+        Try
+            Dim installer As New CustomInstaller()
+
+            installer.Install(New Hashtable())
+            Assert.Equal(1, ProviderEntries(machineConfig))
+
+            installer.Uninstall(Nothing)
+            Assert.Equal(0, ProviderEntries(machineConfig))
+        Finally
+            Using key As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\.NETFramework", True)
+                If previousRoot Is Nothing Then key.DeleteValue("InstallRoot") Else key.SetValue("InstallRoot", previousRoot)
+            End Using
+            Directory.Delete(root, True)
+        End Try
+    End Sub
+
+End Class
