@@ -1,5 +1,7 @@
 using System;
+using System.Data;
 using System.Net;
+using Renlavex.SharePointConnector.Data;
 using Renlavex.SharePointConnector.Office365Provider;
 using Xunit;
 
@@ -22,13 +24,19 @@ namespace CSharpTests
     }
 
     [Fact]
-    public void UnexpiredCachedCookiesAreReturnedWithoutSigningIn()
+    public void ClaimsConnectionOpensOnUnexpiredCachedCookiesWithoutSigningIn()
     {
       var p = Provider("cached@contoso.test");
       var cookies = new CookieContainer();
       Cache(p, cookies, DateTime.Now.AddHours(1));
 
       Assert.Same(cookies, p.Authenticate());
+      // The connector's Claims mode creates this provider by name and signs in through it.
+      using (var connection = new SharePointConnection("Server=" + p.Host.AbsoluteUri.TrimEnd('/') + ";AuthenticationType=Claims;UserName=" + p.Username + ";Password=" + p.Password))
+      {
+        connection.Open();
+        Assert.Equal(ConnectionState.Open, connection.State);
+      }
     }
 
     [Fact]
