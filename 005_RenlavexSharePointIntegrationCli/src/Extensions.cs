@@ -1,3 +1,6 @@
+using System;
+using System.Data;
+using System.Globalization;
 using System.Linq;
 using System.Text;
 using System.Xml;
@@ -59,6 +62,42 @@ namespace Renlavex.SharePointIntegration.Client
                 md5Result += b.ToString("x2");
 
             return md5Result;
+        }
+
+        /// <summary>
+        /// One header line of column names, then one line per row, lines ending in CR LF. A field
+        /// holding the separator, a quote or a line break is quoted, its quotes doubled.
+        /// </summary>
+        public static string CreateCsv(this ListData data, char separator)
+        {
+            var columns = data.Rows.Columns.Cast<DataColumn>().ToList();
+            var csv = new StringBuilder();
+            csv.Append(string.Join(separator.ToString(), columns.Select(c => CsvField(c.ColumnName, separator)))).Append("\r\n");
+            foreach (DataRow row in data.Rows.Rows)
+                csv.Append(string.Join(separator.ToString(), columns.Select(c => CsvField(FormatValue(row[c]), separator)))).Append("\r\n");
+            return csv.ToString();
+        }
+
+        private static string CsvField(string value, char separator)
+        {
+            if (value.IndexOfAny(new[] { separator, '"', '\r', '\n' }) < 0)
+                return value;
+            return "\"" + value.Replace("\"", "\"\"") + "\"";
+        }
+
+        /// <summary>
+        /// A cell as text: null is empty, dates as in the XML rows, binary data in Base64, the
+        /// entries of an array joined with ", ", numbers in the invariant culture.
+        /// </summary>
+        internal static string FormatValue(object value)
+        {
+            if (value is DateTime)
+                return ((DateTime)value).ToString("yyyy-MM-dd HH:mm:ss");
+            if (value is byte[])
+                return Convert.ToBase64String((byte[])value);
+            if (value is Array)
+                return string.Join(", ", ((Array)value).Cast<object>());
+            return Convert.ToString(value, CultureInfo.InvariantCulture);
         }
 
         internal static string XmlDecodeName(this XmlNode node)

@@ -273,7 +273,7 @@ namespace Renlavex.SharePointIntegration.Client
 		/// <summary>
 		/// Writes plain node values without CDATA.
 		/// </summary>
-		public static string CreateXml(ListData data)
+		public static string CreateXml(this ListData data)
 		{
 			return CreateXml(data, false);
 		}
