@@ -100,17 +100,18 @@ namespace Renlavex.SharePointIntegration.Plugins
         }
 
         /// <summary>
-        /// Both paths are made absolute, and the base gets a trailing backslash so that C:\out does
-        /// not match C:\outside. The path equal to the base itself also counts as inside.
+        /// Both paths are made absolute, and the base gets a trailing separator (the one GetFullPath
+        /// returns) so that C:\out does not match C:\outside. The path equal to the base itself also
+        /// counts as inside.
         /// </summary>
         private static bool IsInsideFolder(string baseFolder, string path)
         {
             string basePath = Path.GetFullPath(baseFolder);
-            if (!basePath.EndsWith("\\"))
-                basePath += "\\";
+            if (!basePath.EndsWith(Path.DirectorySeparatorChar.ToString()))
+                basePath += Path.DirectorySeparatorChar;
             string fullPath = Path.GetFullPath(path);
             return fullPath.StartsWith(basePath, StringComparison.OrdinalIgnoreCase)
-                || string.Equals(fullPath + "\\", basePath, StringComparison.OrdinalIgnoreCase);
+                || string.Equals(fullPath + Path.DirectorySeparatorChar, basePath, StringComparison.OrdinalIgnoreCase);
         }
     }
 }
