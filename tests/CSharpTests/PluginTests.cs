@@ -35,6 +35,20 @@ namespace CSharpTests
       + "<Row Index=\"1\"><ID>2</ID><Title/><Due_x0020_Date>2024-02-04 00:00:00</Due_x0020_Date>"
       + "<Paid>false</Paid><Price>2.25</Price><Tags><Values><Value>c</Value></Values></Tags></Row></Content></List>";
 
+    static string LibraryRow(int id, string url, string type, string name, string fileType, string size) =>
+      $"<Row><ServerUrl>{url}</ServerUrl><ContentType>{type}</ContentType><BaseName>{name}</BaseName><ID>{id}</ID><GUID>{Guid.NewGuid()}</GUID>"
+      + "<Created>2024-03-01 08:00:00</Created><Modified>2024-03-02 09:00:00</Modified>"
+      + (fileType == null ? "<File_x0020_Type/>" : $"<File_x0020_Type>{fileType}</File_x0020_Type>")
+      + "<Created_x0020_By>ann</Created_x0020_By><Modified_x0020_By>bob</Modified_x0020_By><CheckoutUser/>"
+      + (size == null ? "<FileSizeDisplay/>" : $"<FileSizeDisplay>{size}</FileSizeDisplay>") + "</Row>";
+
+    static readonly string LibraryXml = "<List><ID>0c8e0a57-8d0b-4bb8-8b0e-55a3a4f4f2b1</ID><Title>Docs</Title><BaseType>1</BaseType><Schema>"
+      + string.Concat(new[] { "ServerUrl", "ContentType", "BaseName", "ID:Int32", "GUID:Guid", "Created:DateTime", "Modified:DateTime", "File Type", "Created By", "Modified By", "CheckoutUser", "FileSizeDisplay" }
+          .Select(f => f.Split(':')).Select(f => $"<Field Name=\"{System.Xml.XmlConvert.EncodeLocalName(f[0])}\"><DataType>{(f.Length > 1 ? f[1] : "String")}</DataType></Field>"))
+      + "</Schema><Content>" + LibraryRow(1, "/site/Docs/Sub", "Folder", "Sub", null, null)
+      + LibraryRow(2, "/site/Docs/Sub/Deep", "Folder", "Deep", null, null) + LibraryRow(3, "/../escaped", "Folder", "escaped", null, null)
+      + LibraryRow(4, "/site/Docs/Sub/a.txt", "Document", "a", "txt", "10") + "</Content></List>";
+
     readonly string dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "plugins-" + Guid.NewGuid().ToString("N"))).FullName;
     readonly ListData data = RenlavexXml.ReadXml(ListXml);
     readonly List<Process> servers = new List<Process>();
@@ -53,9 +67,15 @@ namespace CSharpTests
     ServicePluginResult Run(IServicePlugin plugin, params string[] nameValues)
     {
       var parameters = nameValues.Select(p => p.Split(new[] { '=' }, 2)).Select(p => new Parameter { Name = p[0], Value = p[1] }).ToList();
-      var task = new Task { Command = new Command { ListName = "Orders" }, Plugin = new Plugin { Parameters = parameters } };
       var processData = plugin.GetType().GetMethod("ProcessData", BindingFlags.Instance | BindingFlags.NonPublic);
-      return (ServicePluginResult)processData.Invoke(plugin, new object[] { task, data, parameters });
+      object input = plugin is DocumentLibraryDataPlugin ? (object)DocumentLibraryData.CreateDocumentLibraryData(RenlavexXml.ReadXml(LibraryXml)) : data;
+      return (ServicePluginResult)processData.Invoke(plugin, new object[] { NewTask(parameters), input, parameters });
+    }
+
+    static Task NewTask(List<Parameter> parameters)
+    {
+      var command = new Command { ConnectionString = "Server=http://127.0.0.1:9/sites/dev;AuthenticationType=Anonymous", ListName = "Orders" };
+      return new Task { Command = command, Plugin = new Plugin { Parameters = parameters } };
     }
 
     string SingleFile(string pattern)
@@ -195,6 +215,29 @@ namespace CSharpTests
       Assert.Equal("5ebe2294ecd0e0f08eab7690d2a6ee69", form["shared_key"]);
     }
 
+    [Fact]
+    public void LibraryToDiskCreatesTheFoldersThenMeetsTheLicenceCheckAtTheFirstDownload()
+    {
+      string target = Directory.CreateDirectory(Path.Combine(dir, "out")).FullName;
+
+      var ex = Assert.Throws<TargetInvocationException>(() => Run(new LibraryToDisk(), "folder=" + target, "maxfilesize=10"));
+
+      Assert.Equal("Your license has expired.", Assert.IsType<Renlavex.SharePointConnector.LicenseException>(ex.InnerException).Message);
+      Assert.True(Directory.Exists(Path.Combine(target, "site", "Docs", "Sub", "Deep")));
+      Assert.False(Directory.Exists(Path.Combine(dir, "escaped")));
+      Assert.False(File.Exists(Path.Combine(target, "site", "Docs", "Sub", "a.txt")));
+    }
+
+    [Fact]
+    public void PluginsReadTheListThroughTheConnectorWhichRefusesWithoutALicence()
+    {
+      var task = NewTask(new List<Parameter> { new Parameter { Name = "folder", Value = dir } });
+
+      Assert.Throws<Renlavex.SharePointConnector.LicenseException>(() => ((IServicePlugin)new CsvToDisk()).Execute(task));
+      Assert.Throws<Renlavex.SharePointConnector.LicenseException>(() => ((IServicePlugin)new LibraryToDisk()).Execute(task));
+      Assert.Empty(Directory.GetFileSystemEntries(dir));
+    }
+
     [Theory]
     [InlineData(typeof(CsvToDisk), "encoding=UTF-8", "Parameter null or empty: folder")]
     [InlineData(typeof(CsvToDisk), "folder=/no/such/folder", "The folder does not exist")]
@@ -206,6 +249,9 @@ namespace CSharpTests
     [InlineData(typeof(MySqlDumpRestore), "mysqlbin=/no/such/folder|hostname=h|username=u|password=p", "The mysql.exe executable does not exist")]
     [InlineData(typeof(RenlavexXmlToFtp), "hostname=h|password=p", "Parameter null or empty: username")]
     [InlineData(typeof(RenlavexXmlPush), "sharedkey=k", "Parameter null or empty: url")]
+    [InlineData(typeof(LibraryToDisk), "maxfilesize=5", "Parameter null or empty: folder")]
+    [InlineData(typeof(LibraryToDisk), "folder=/no/such/folder", "The folder does not exist")]
+    [InlineData(typeof(LibraryToDisk), "folder=/tmp|maxfilesize=10 MB", "Parameter value is incorrect: maxfilesize")]
     public void PluginsRefuseMissingOrWrongParameters(Type plugin, string parameters, string message)
     {
       var result = Run((IServicePlugin)Activator.CreateInstance(plugin), parameters.Split(new[] { '|' }, StringSplitOptions.RemoveEmptyEntries));
