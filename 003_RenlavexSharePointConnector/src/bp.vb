@@ -438,6 +438,7 @@ Friend NotInheritable Class CaseInsensitiveValueComparer
 
     Public Overloads Function GetHashCode(ByVal obj As Object) As Integer Implements System.Collections.Generic.IEqualityComparer(Of Object).GetHashCode
         If obj Is Nothing Then Return 0
+        If TypeOf obj Is String Then Return StringComparer.InvariantCultureIgnoreCase.GetHashCode(obj)
         Return obj.GetHashCode
     End Function
 
@@ -475,6 +476,7 @@ End Class
 Friend NotInheritable Class DataRowComparer
 
     Implements IEqualityComparer(Of DataRow)
+    Public Shared ReadOnly [Default] As New DataRowComparer()
     Dim DbNullEqualityComparer As New CaseInsensitiveValueComparer
 
     Public Overloads Function Equals(ByVal x As DataRow, ByVal y As DataRow) As Boolean Implements IEqualityComparer(Of DataRow).Equals
