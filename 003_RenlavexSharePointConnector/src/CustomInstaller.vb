@@ -58,7 +58,7 @@ Public NotInheritable Class CustomInstaller
         ' invariant, so changing either value breaks the other path.
         providerFac.SetAttribute("invariant", "Renlavex.SharePointConnector")
         providerFac.SetAttribute("name", "SharePoint Database Connector (SharePoint)")
-        providerFac.SetAttribute("type", "Renlavex.SharePointConnector.Data.SharePointFactory")
+        providerFac.SetAttribute("type", "Renlavex.SharePointConnector.Data.SharePointFactory, " & Assembly.GetExecutingAssembly().FullName)
 
         Dim thisAsm As Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim asyQualified As String = String.Format("{0}",

@@ -9,17 +9,19 @@ namespace Renlavex.SharePointIntegration.Client
     public static class MySql
     {
         /// <summary>
-        /// A script for the mysql client's standard input: it creates and selects the database,
-        /// recreates the table named after the list (the rows table without a description) and
-        /// inserts every row as escaped literals.
+        /// A script for the mysql client's standard input: it creates and selects the database
+        /// (when one is given; else the client's own is used), recreates the table named after
+        /// the list (the rows table without a description) and inserts every row as escaped
+        /// literals.
         /// </summary>
         public static string CreateMySqlDump(string database, ListData data)
         {
             string table = Name(data.Description != null && !String.IsNullOrEmpty(data.Description.Title) ? data.Description.Title : data.Rows.TableName);
             var columns = data.Rows.Columns.Cast<DataColumn>().ToList();
             var sql = new StringBuilder();
-            sql.Append("CREATE DATABASE IF NOT EXISTS ").Append(Name(database)).Append(";\n");
-            sql.Append("USE ").Append(Name(database)).Append(";\n");
+            if (!String.IsNullOrEmpty(database))
+                sql.Append("CREATE DATABASE IF NOT EXISTS ").Append(Name(database)).Append(";\n")
+                    .Append("USE ").Append(Name(database)).Append(";\n");
             sql.Append("DROP TABLE IF EXISTS ").Append(table).Append(";\n");
             sql.Append("CREATE TABLE ").Append(table).Append(" (\n  ")
                 .Append(String.Join(",\n  ", columns.Select(c => Name(c.ColumnName) + " " + ColumnType(c.DataType))))

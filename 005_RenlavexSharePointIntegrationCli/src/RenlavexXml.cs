@@ -114,8 +114,8 @@ namespace Renlavex.SharePointIntegration.Client
 					if (data.Schema != null)
 					{
 						// Only fields visible in views are written, so a hidden field gets no
-						// schema entry and ReadXml will not create a column for it even if the row
-						// data holds one.
+						// schema entry: ReadXml creates no column for it and skips its cells in
+						// the rows.
 						foreach (DataRow row in data.Schema.AsEnumerable().Where(m => (bool)m["VisibleInView"]))
 						{
 							DataColumn col;
@@ -389,6 +389,8 @@ namespace Renlavex.SharePointIntegration.Client
 				DataRow dataRow = dataTable.NewRow();
 				foreach (XmlNode node in xmlNode.ChildNodes)
 				{
+					// A cell of a field with no schema entry has no column.
+					if (!dataTable.Columns.Contains(node.XmlDecodeName())) continue;
 					// An empty element means a null cell, written as such by CreateXml.
 					if (((System.Xml.XmlElement)node).IsEmpty)
 					{

@@ -78,7 +78,7 @@ Partial Class MainForm
         'LicenseTypeLabel
         '
         Me.LicenseTypeLabel.AutoSize = True
-        Me.LicenseTypeLabel.Location = New System.Drawing.Point(106, 42)
+        Me.LicenseTypeLabel.Location = New System.Drawing.Point(106, 106)
         Me.LicenseTypeLabel.Name = "Label1"
         Me.LicenseTypeLabel.Size = New System.Drawing.Size(12, 16)
         Me.LicenseTypeLabel.TabIndex = 11
@@ -97,7 +97,7 @@ Partial Class MainForm
         'ExpiresLabel
         '
         Me.ExpiresLabel.AutoSize = True
-        Me.ExpiresLabel.Location = New System.Drawing.Point(106, 106)
+        Me.ExpiresLabel.Location = New System.Drawing.Point(106, 90)
         Me.ExpiresLabel.Name = "IssuedTo"
         Me.ExpiresLabel.Size = New System.Drawing.Size(12, 16)
         Me.ExpiresLabel.TabIndex = 9
@@ -106,7 +106,7 @@ Partial Class MainForm
         'ComputerNameLabel
         '
         Me.ComputerNameLabel.AutoSize = True
-        Me.ComputerNameLabel.Location = New System.Drawing.Point(106, 74)
+        Me.ComputerNameLabel.Location = New System.Drawing.Point(106, 58)
         Me.ComputerNameLabel.Name = "Label5"
         Me.ComputerNameLabel.Size = New System.Drawing.Size(12, 16)
         Me.ComputerNameLabel.TabIndex = 8
@@ -115,7 +115,7 @@ Partial Class MainForm
         'CompanyLabel
         '
         Me.CompanyLabel.AutoSize = True
-        Me.CompanyLabel.Location = New System.Drawing.Point(106, 90)
+        Me.CompanyLabel.Location = New System.Drawing.Point(106, 26)
         Me.CompanyLabel.Name = "Expires"
         Me.CompanyLabel.Size = New System.Drawing.Size(12, 16)
         Me.CompanyLabel.TabIndex = 7
@@ -124,7 +124,7 @@ Partial Class MainForm
         'IssuedToLabel
         '
         Me.IssuedToLabel.AutoSize = True
-        Me.IssuedToLabel.Location = New System.Drawing.Point(106, 58)
+        Me.IssuedToLabel.Location = New System.Drawing.Point(106, 42)
         Me.IssuedToLabel.Name = "ComputerName"
         Me.IssuedToLabel.Size = New System.Drawing.Size(12, 16)
         Me.IssuedToLabel.TabIndex = 6
@@ -133,7 +133,7 @@ Partial Class MainForm
         'ApplicationNameLabel
         '
         Me.ApplicationNameLabel.AutoSize = True
-        Me.ApplicationNameLabel.Location = New System.Drawing.Point(106, 26)
+        Me.ApplicationNameLabel.Location = New System.Drawing.Point(106, 74)
         Me.ApplicationNameLabel.Name = "Company"
         Me.ApplicationNameLabel.Size = New System.Drawing.Size(12, 16)
         Me.ApplicationNameLabel.TabIndex = 5
@@ -147,7 +147,7 @@ Partial Class MainForm
         Me.DetailsLabel.Name = "Status"
         Me.DetailsLabel.Size = New System.Drawing.Size(61, 16)
         Me.DetailsLabel.TabIndex = 4
-        Me.DetailsLabel.Text = "Status: "
+        Me.DetailsLabel.Text = "Product: "
         '
         'ActivationLabel
         '
@@ -167,7 +167,7 @@ Partial Class MainForm
         Me.ModeLabel.Name = "ApplicationName"
         Me.ModeLabel.Size = New System.Drawing.Size(48, 16)
         Me.ModeLabel.TabIndex = 2
-        Me.ModeLabel.Text = "Date: "
+        Me.ModeLabel.Text = "Type: "
         '
         'ValidityLabel
         '

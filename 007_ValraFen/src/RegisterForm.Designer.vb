@@ -211,7 +211,7 @@ Partial Class RegisterForm
         Me.Label5.Name = "Label5"
         Me.Label5.Size = New System.Drawing.Size(56, 16)
         Me.Label5.TabIndex = 11
-        Me.Label5.Text = "Country"
+        Me.Label5.Text = "Website"
         '
         'UserCountry
         '
@@ -267,7 +267,7 @@ Partial Class RegisterForm
         Me.Label4.Name = "Label4"
         Me.Label4.Size = New System.Drawing.Size(56, 16)
         Me.Label4.TabIndex = 4
-        Me.Label4.Text = "Company"
+        Me.Label4.Text = "Country"
         '
         'Label3
         '
@@ -287,7 +287,7 @@ Partial Class RegisterForm
         Me.Label2.Name = "Label2"
         Me.Label2.Size = New System.Drawing.Size(62, 16)
         Me.Label2.TabIndex = 2
-        Me.Label2.Text = "Website"
+        Me.Label2.Text = "Company"
         '
         'Label1
         '

@@ -16,6 +16,7 @@
 // with the site path (the request path before /_vti_bin/) and a "/", and is a direct sub-web when
 // the rest of its path is a single segment. Url is served as the request's scheme://host:port plus
 // the web's path.
+// Each request is logged on standard output with its Cookie header (a sign-in cookie, if any).
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -78,7 +79,7 @@ static class Program
                     SecurityElement.Escape("The SharePoint stand-in does not serve " + request.HttpMethod + " " + path + " " + action) +
                     "</faultstring></soap:Fault>";
             }
-            Console.WriteLine(status + " " + request.HttpMethod + " " + path + " " + op);
+            Console.WriteLine(status + " " + request.HttpMethod + " " + path + " " + op + " Cookie: " + request.Headers["Cookie"]);
             byte[] bytes = Encoding.UTF8.GetBytes("<?xml version=\"1.0\" encoding=\"utf-8\"?><soap:Envelope xmlns:soap=\"http://schemas.xmlsoap.org/soap/envelope/\"><soap:Body>" + reply + "</soap:Body></soap:Envelope>");
             context.Response.StatusCode = status;
             context.Response.ContentType = "text/xml; charset=utf-8";

@@ -80,7 +80,8 @@ namespace CSharpTests
     {
       var rows = new DataTable("Rows");
       rows.Columns.Add("Title", typeof(string));
-      rows.Rows.Add("first");
+      rows.Columns.Add("Secret", typeof(string));
+      rows.Rows.Add("first", "hidden");
       var schema = new DataTable("Schema");
       schema.Columns.Add("Name", typeof(string));
       schema.Columns.Add("DecodedName", typeof(string));
@@ -96,7 +97,7 @@ namespace CSharpTests
       ds.Tables.Add(schema);
 
       var xml = RenlavexXml.CreateXml(new GivenListData(ds, null));
-      Assert.DoesNotContain("Secret", xml);
+      Assert.DoesNotContain("<Field Name=\"Secret\"", xml);
       var read = RenlavexXml.ReadXml(xml);
 
       Assert.Null(read.Description);

@@ -175,6 +175,10 @@ namespace CSharpTests
       result = Run(new MySqlDumpRestore(), "mysqlbin=" + bin, "hostname=127.0.0.2", "username=root", "password=x", "database=shop");
       Assert.False(result.Success);
       Assert.Contains("Can't connect", result.Message);
+      // With no database given, the client's own is used: here none, and its error is the message.
+      result = Run(new MySqlDumpRestore(), "mysqlbin=" + bin, "hostname=127.0.0.1", "username=root", "password=x");
+      Assert.False(result.Success);
+      Assert.Contains("No database selected", result.Message);
     }
 
     [Fact]

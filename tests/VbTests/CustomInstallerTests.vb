@@ -12,10 +12,10 @@ Public Class CustomInstallerTests
 
     Private Const FrameworkKey As String = "HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\.NETFramework"
 
-    Private Shared Function ProviderEntries(ByVal machineConfig As String) As Integer
+    Private Shared Function ProviderEntries(ByVal machineConfig As String) As XmlNodeList
         Dim document As New XmlDocument()
         document.Load(machineConfig)
-        Return document.SelectNodes("//DbProviderFactories/add[@invariant='Renlavex.SharePointConnector' and @type='Renlavex.SharePointConnector.Data.SharePointFactory']").Count
+        Return document.SelectNodes("//DbProviderFactories/add[@invariant='Renlavex.SharePointConnector' and @type='Renlavex.SharePointConnector.Data.SharePointFactory, " & GetType(CustomInstaller).Assembly.FullName & "']")
     End Function
 
     <Fact>
@@ -30,10 +30,15 @@ Public Class CustomInstallerTests
             Dim installer As New CustomInstaller()
 
             installer.Install(New Hashtable())
-            Assert.Equal(1, ProviderEntries(machineConfig))
+            Dim entry As XmlElement = ProviderEntries(machineConfig).Cast(Of XmlElement)().Single()
+            ' The entry loads the factory as a config's DbProviderFactories row does.
+            Dim row As System.Data.DataRow = System.Data.Common.DbProviderFactories.GetFactoryClasses().NewRow()
+            row("InvariantName") = entry.GetAttribute("invariant")
+            row("AssemblyQualifiedName") = entry.GetAttribute("type")
+            Assert.IsType(Of Data.SharePointConnection)(System.Data.Common.DbProviderFactories.GetFactory(row).CreateConnection())
 
             installer.Uninstall(Nothing)
-            Assert.Equal(0, ProviderEntries(machineConfig))
+            Assert.Equal(0, ProviderEntries(machineConfig).Count)
         Finally
             Using key As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\.NETFramework", True)
                 If previousRoot Is Nothing Then key.DeleteValue("InstallRoot") Else key.SetValue("InstallRoot", previousRoot)

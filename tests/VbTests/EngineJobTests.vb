@@ -12,6 +12,8 @@ Public NotInheritable Class SharePointStandIn
     Implements IDisposable
 
     Public ReadOnly Port As Integer
+    ''' <summary>The stand-in's request log, one line a request.</summary>
+    Public ReadOnly Requests As New Concurrent.ConcurrentQueue(Of String)
     Private ReadOnly _process As Process
     Private ReadOnly _dataFile As String = Path.GetTempFileName()
 
@@ -21,7 +23,9 @@ Public NotInheritable Class SharePointStandIn
         probe.Start()
         Port = DirectCast(probe.LocalEndpoint, IPEndPoint).Port
         probe.Stop()
-        _process = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" {1} ""{2}""", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SharePointStandIn.exe"), Port, _dataFile)) With {.UseShellExecute = False})
+        _process = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" {1} ""{2}""", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SharePointStandIn.exe"), Port, _dataFile)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        AddHandler _process.OutputDataReceived, Sub(sender, e) If e.Data IsNot Nothing Then Requests.Enqueue(e.Data)
+        _process.BeginOutputReadLine()
         Dim deadline As Date = Now.AddSeconds(30)
         Do
             Try
@@ -55,8 +59,8 @@ Public Class EngineJobTests
         _standIn = standIn
     End Sub
 
-    Private Function Run(ByVal sql As String, ByVal read As Action(Of SharePointDataReader)) As Integer
-        Using connection As New SharePointConnection(String.Format("Server=http://127.0.0.1:{0};Database=sites/dev;AuthenticationType=Anonymous", _standIn.Port))
+    Private Function Run(ByVal sql As String, ByVal read As Action(Of SharePointDataReader), Optional ByVal authentication As String = "AuthenticationType=Anonymous") As Integer
+        Using connection As New SharePointConnection(String.Format("Server=http://127.0.0.1:{0};Database=sites/dev;{1}", _standIn.Port, authentication))
             connection.Open()
             Dim command As New SharePointCommand(sql, connection)
             Dim proxy As CamlBuilder = CamlBuilder.From(sql, connection.GetSession(), Nothing, False, CommandBehavior.Default)
@@ -68,14 +72,14 @@ Public Class EngineJobTests
         End Using
     End Function
 
-    Private Function Rows(ByVal sql As String) As List(Of String)
+    Private Function Rows(ByVal sql As String, Optional ByVal authentication As String = "AuthenticationType=Anonymous") As List(Of String)
         Dim result As New List(Of String)
         Run(sql, Sub(reader)
                      result.Add(reader.GetName(0) & "|" & reader.GetName(1))
                      While reader.Read()
                          result.Add(reader.GetString(0) & "|" & reader.GetString(1))
                      End While
-                 End Sub)
+                 End Sub, authentication)
         Return result
     End Function
 
@@ -83,6 +87,16 @@ Public Class EngineJobTests
     Public Sub ShowDatabasesListsTheSubsitesOfTheSite()
         Dim site As String = "http://127.0.0.1:" & _standIn.Port
         Assert.Equal({"Name|Url", "Team|" & site & "/sites/dev/team", "Projects|" & site & "/sites/dev/projects"}, Rows("SHOW DATABASES"))
+    End Sub
+
+    <Fact>
+    Public Sub FbaConnectionSendsTheFormsSignInCookie()
+        Assert.Equal(3, Rows("SHOW DATABASES", "AuthenticationType=FBA;UserName=ann;Password=pw").Count)
+        Dim deadline As Date = Now.AddSeconds(5)
+        While Not _standIn.Requests.Any(Function(line) line.Contains("GetWebCollection Cookie: FedAuth=")) AndAlso Now < deadline
+            Threading.Thread.Sleep(50)
+        End While
+        Assert.Contains(_standIn.Requests, Function(line) line.Contains("GetWebCollection Cookie: FedAuth="))
     End Sub
 
     <Fact>
