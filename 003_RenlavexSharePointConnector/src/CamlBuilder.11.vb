@@ -181,7 +181,7 @@ Partial Friend NotInheritable Class CamlBuilder
             Public ListId As String
 
             Public Function Download() As Byte()
-                Return Context.Owner.DownloadContent(SiteUrlProvider.GetSiteUrl() & "/" & ListId & "/" & FileName, False)
+                Return Context.Owner.DownloadContent(SiteUrlProvider.GetSiteUrl(Context.Owner._context) & "/" & ListId & "/" & FileName, False)
             End Function
 
             ''' <summary>
@@ -193,7 +193,7 @@ Partial Friend NotInheritable Class CamlBuilder
                 Public VersionId As Integer
 
                 Public Function Download() As Byte()
-                    Return Context.Owner.DownloadContent(SiteUrlProvider.GetSiteUrl() & "/_vti_history/" & VersionId.ToString(CultureInfo.InvariantCulture) & "/" & State.ListId & "/" & State.FileName, False)
+                    Return Context.Owner.DownloadContent(SiteUrlProvider.GetSiteUrl(Context.Owner._context) & "/_vti_history/" & VersionId.ToString(CultureInfo.InvariantCulture) & "/" & State.ListId & "/" & State.FileName, False)
                 End Function
             End Class
         End Class

@@ -131,13 +131,13 @@ Partial Friend NotInheritable Class CommandRequest
         Select Case node.Kind
             Case SqlTokenKind.EXPRESSION_FIELD
                 Dim name As String = node.Text
-                Dim entity As EntityRef = entities.FirstOrDefault(Function(e) PlanSameName(name, e.InternalName) OrElse PlanSameName(name, e.DisplayName))
+                Dim entity As EntityRef = entities.FirstOrDefault(Function(e) ItemIdentity.SameText(name, e.InternalName) OrElse ItemIdentity.SameText(name, e.DisplayName))
                 If entity IsNot Nothing Then Return PlanColumn(entity, fields)
-                Return fields.FirstOrDefault(Function(f) PlanSameName(name, f.Owner))
+                Return fields.FirstOrDefault(Function(f) ItemIdentity.SameText(name, f.Owner))
             Case SqlTokenKind.EXPRESSION_FIELD_DELIMITER
                 Dim table As String = node.Left.Text
                 Dim name As String = node.Right.Text
-                Dim entity As EntityRef = entities.FirstOrDefault(Function(e) (PlanSameName(table, e.Qualifier()) OrElse PlanSameName(table, e.Table)) AndAlso (PlanSameName(name, e.InternalName) OrElse PlanSameName(name, e.DisplayName)))
+                Dim entity As EntityRef = entities.FirstOrDefault(Function(e) (ItemIdentity.SameText(table, e.Qualifier()) OrElse ItemIdentity.SameText(table, e.Table)) AndAlso (ItemIdentity.SameText(name, e.InternalName) OrElse ItemIdentity.SameText(name, e.DisplayName)))
                 If entity IsNot Nothing Then Return PlanColumn(entity, fields)
                 Return Nothing
             Case SqlTokenKind.EXPRESSION_FUNCTION, SqlTokenKind.EXPRESSION_CLIENT_FUNCTION
@@ -161,7 +161,7 @@ Partial Friend NotInheritable Class CommandRequest
     End Function
 
     Private Shared Function PlanColumn(ByVal entity As EntityRef, ByVal fields As List(Of ItemIdentity)) As ItemIdentity
-        Dim existing As ItemIdentity = fields.FirstOrDefault(Function(f) f.Kind = SqlTokenKind.EXPRESSION_FIELD AndAlso PlanSameName(f.Table, entity.Qualifier()) AndAlso PlanSameName(f.Name, entity.InternalName))
+        Dim existing As ItemIdentity = fields.FirstOrDefault(Function(f) f.Kind = SqlTokenKind.EXPRESSION_FIELD AndAlso ItemIdentity.SameText(f.Table, entity.Qualifier()) AndAlso ItemIdentity.SameText(f.Name, entity.InternalName))
         If existing IsNot Nothing Then Return existing
         Dim field As New ItemIdentity()
         field.Kind = SqlTokenKind.EXPRESSION_FIELD
@@ -177,10 +177,6 @@ Partial Friend NotInheritable Class CommandRequest
     Private Shared Function PlanHasAggregate(ByVal node As CommandRequest) As Boolean
         If node Is Nothing Then Return False
         Return node.Kind = SqlTokenKind.EXPRESSION_FUNCTION OrElse PlanHasAggregate(node.Left) OrElse PlanHasAggregate(node.Right)
-    End Function
-
-    Private Shared Function PlanSameName(ByVal a As String, ByVal b As String) As Boolean
-        Return a IsNot Nothing AndAlso b IsNot Nothing AndAlso String.Compare(a, b, True, CultureInfo.InvariantCulture) = 0
     End Function
 
 End Class

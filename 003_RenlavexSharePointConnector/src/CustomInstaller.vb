@@ -58,11 +58,11 @@ Public NotInheritable Class CustomInstaller
         ' invariant, so changing either value breaks the other path.
         providerFac.SetAttribute("invariant", "Renlavex.SharePointConnector")
         providerFac.SetAttribute("name", "SharePoint Database Connector (SharePoint)")
-        providerFac.SetAttribute("type", "Renlavex.SharePointConnector.Data.SharePointFactory, " & Assembly.GetExecutingAssembly().FullName)
 
         Dim thisAsm As Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim asyQualified As String = String.Format("{0}",
             thisAsm.FullName)
+        providerFac.SetAttribute("type", "Renlavex.SharePointConnector.Data.SharePointFactory, " & asyQualified)
 
         providerFac.SetAttribute("description", asyQualified)
         ' Only the first DbProviderFactories element is used; if there is none, the index

@@ -112,7 +112,7 @@ Friend NotInheritable Class ItemIdentity
         Return String.Join("|", CInt(Kind), Table, Name, Scope, Column, Owner).ToLowerInvariant().GetHashCode() Xor (seed * 397)
     End Function
 
-    Private Shared Function SameText(ByVal a As String, ByVal b As String) As Boolean
+    Friend Shared Function SameText(ByVal a As String, ByVal b As String) As Boolean
         Return a IsNot Nothing AndAlso b IsNot Nothing AndAlso String.Compare(a, b, True, CultureInfo.InvariantCulture) = 0
     End Function
 End Class

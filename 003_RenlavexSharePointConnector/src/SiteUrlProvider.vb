@@ -12,7 +12,11 @@ Friend NotInheritable Class SiteUrlProvider
     End Sub
 
     Public Shared Function GetSiteUrl() As String
-        Dim address As String = _connection.GetServiceEndpoint().Address.Uri.AbsoluteUri
+        Return GetSiteUrl(_connection)
+    End Function
+
+    Public Shared Function GetSiteUrl(ByVal connection As SharePointConnection2) As String
+        Dim address As String = connection.GetServiceEndpoint().Address.Uri.AbsoluteUri
         Return address.Substring(0, address.LastIndexOf("/_vti_bin/", StringComparison.OrdinalIgnoreCase))
     End Function
 End Class

@@ -59,17 +59,8 @@ namespace Renlavex.SharePointIntegration.Client
     {
       var table = new DataTable(tableName);
       using (var cmd = new SharePointCommand(sql, conn))
-      using (var reader = cmd.ExecuteReader())
-      {
-        for (int i = 0; i < reader.FieldCount; i++)
-          table.Columns.Add(reader.GetName(i), reader.GetFieldType(i));
-        var values = new object[reader.FieldCount];
-        while (reader.Read())
-        {
-          reader.GetValues(values);
-          table.Rows.Add(values);
-        }
-      }
+      using (var adapter = new SharePointDataAdapter(cmd))
+        adapter.Fill(table);
       return table;
     }
   }

@@ -41,20 +41,22 @@ Partial Friend NotInheritable Class NetworkInfo
     ''' LicenseKey can not read are left out.
     ''' </summary>
     Friend Shared Function GetLicenses() As List(Of NetworkInfo)
-        Dim files As New List(Of String)
-        If File.Exists(CurrentKeyFile) Then files.Add(CurrentKeyFile)
-        If Directory.Exists(LogFolder) Then files.AddRange(Directory.GetFiles(LogFolder, "*.key"))
-
-        Dim licenses As New List(Of NetworkInfo)
-        For Each keyFile As String In files
-            Dim key As LicenseKey = LicenseKey.LoadFromXml(File.ReadAllText(keyFile))
-            If key IsNot Nothing Then licenses.Add(New NetworkInfo(key, If(keyFile = CurrentKeyFile, "Current", "Log")))
-        Next
+        Dim licenses As New List(Of NetworkInfo) From {GetCurrentLicense()}
+        If Directory.Exists(LogFolder) Then licenses.AddRange(Directory.GetFiles(LogFolder, "*.key").Select(Function(keyFile) ReadKey(keyFile, "Log")))
+        licenses.RemoveAll(Function(k) k Is Nothing)
         Return licenses
     End Function
 
     Friend Shared Function GetCurrentLicense() As NetworkInfo
-        Return GetLicenses().FirstOrDefault(Function(k) k.Status = "Current")
+        Return If(File.Exists(CurrentKeyFile), ReadKey(CurrentKeyFile, "Current"), Nothing)
+    End Function
+
+    ''' <summary>
+    ''' The key in that file, or Nothing when LicenseKey can not read it.
+    ''' </summary>
+    Private Shared Function ReadKey(ByVal keyFile As String, ByVal status As String) As NetworkInfo
+        Dim key As LicenseKey = LicenseKey.LoadFromXml(File.ReadAllText(keyFile))
+        Return If(key Is Nothing, Nothing, New NetworkInfo(key, status))
     End Function
 
     Friend Shared Sub ImportLicenseKey(ByVal fileName As String)
@@ -64,22 +66,21 @@ Partial Friend NotInheritable Class NetworkInfo
     ''' <summary>
     ''' Makes the key document the current key; the key it replaces moves to the log.
     ''' </summary>
-    Friend Shared Function ImportLicenseKeyData(ByVal data As String) As NetworkInfo
+    Friend Shared Sub ImportLicenseKeyData(ByVal data As String)
         Dim key As LicenseKey = LicenseKey.LoadFromXml(data)
         If key Is Nothing Then Throw New InvalidDataException("The data is not a license key.")
 
         Directory.CreateDirectory(LogFolder)
         If File.Exists(CurrentKeyFile) Then File.Move(CurrentKeyFile, Path.Combine(LogFolder, Date.Now.Ticks & ".key"))
         File.WriteAllText(CurrentKeyFile, data)
-        Return New NetworkInfo(key, "Current")
-    End Function
+    End Sub
 
     ''' <summary>
     ''' Installs the key document that the licence service returned.
     ''' </summary>
-    Friend Shared Function GetLicense(ByVal data As String) As NetworkInfo
-        Return ImportLicenseKeyData(data)
-    End Function
+    Friend Shared Sub GetLicense(ByVal data As String)
+        ImportLicenseKeyData(data)
+    End Sub
 
 #End Region
 

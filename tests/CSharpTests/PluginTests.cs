@@ -85,7 +85,7 @@ namespace CSharpTests
       return file;
     }
 
-    static int FreePort()
+    internal static int FreePort()
     {
       var listener = new TcpListener(IPAddress.Loopback, 0);
       listener.Start();

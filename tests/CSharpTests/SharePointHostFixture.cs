@@ -2,7 +2,6 @@ using System;
 using System.Diagnostics;
 using System.IO;
 using System.Net;
-using System.Net.Sockets;
 using Xunit;
 
 namespace CSharpTests
@@ -16,10 +15,7 @@ namespace CSharpTests
     {
       var bin = new DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory.TrimEnd('/', '\\'));
       Site = Path.Combine(bin.Parent.Parent.Parent.Parent.Parent.FullName, "stubs", "SharePointHost", "bin", bin.Parent.Name, "site");
-      var free = new TcpListener(IPAddress.Loopback, 0);
-      free.Start();
-      var port = ((IPEndPoint)free.LocalEndpoint).Port;
-      free.Stop();
+      var port = PluginTests.FreePort();
       Url = "http://127.0.0.1:" + port + "/";
       host = Process.Start(new ProcessStartInfo("mono", "\"" + Path.Combine(Site, "bin", "SharePointHost.exe") + "\" " + port)
       {
