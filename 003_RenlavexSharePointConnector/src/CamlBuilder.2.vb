@@ -62,16 +62,16 @@ Partial Friend NotInheritable Class CamlBuilder
             Dim rawDataString As String = parseNodeWhere.qk().qi()
             ' A value with the marker at both ends is a contains-style match, and one character is
             ' dropped from each end. A five-character value keeps its middle three. Length > 2
-            ' keeps the inner text non-empty.
+            ' keeps the inner text non-empty. The text is XML-escaped, as comparison values are.
             If rawDataString.Length > 2 AndAlso rawDataString.StartsWith(StringLookup.ve(-1842997826)) AndAlso rawDataString.EndsWith(StringLookup.ve(-1842997826)) Then
                 commandString.Append(StringLookup.ve(-1842997834))
                 commandString.Append(StringLookup.ve(-1842997977) & fieldName & StringLookup.ve(-1842998162))
-                commandString.Append(StringLookup.ve(-1842997855) & rawDataString.Substring(1, rawDataString.Length - 2) & StringLookup.ve(-1842997803))
+                commandString.Append(StringLookup.ve(-1842997855) & System.Security.SecurityElement.Escape(rawDataString.Substring(1, rawDataString.Length - 2)) & StringLookup.ve(-1842997803))
                 commandString.Append(StringLookup.ve(-1842997877))
             ElseIf rawDataString.Length > 1 AndAlso rawDataString.EndsWith(StringLookup.ve(-1842997826)) Then
                 commandString.Append(StringLookup.ve(-1842992523))
                 commandString.Append(StringLookup.ve(-1842997977) & fieldName & StringLookup.ve(-1842998162))
-                commandString.Append(StringLookup.ve(-1842997855) & rawDataString.Substring(0, rawDataString.Length - 1) & StringLookup.ve(-1842997803))
+                commandString.Append(StringLookup.ve(-1842997855) & System.Security.SecurityElement.Escape(rawDataString.Substring(0, rawDataString.Length - 1)) & StringLookup.ve(-1842997803))
                 commandString.Append(StringLookup.ve(-1842992538))
             Else
                 Throw SharepointConnectorException.xn(fieldName, StringLookup.ve(-1842998143))

@@ -427,13 +427,15 @@ Partial Friend NotInheritable Class CamlBuilder
                 SqlDataProcessor.CopyRows(ExecuteQueryWithStatistics(union_cmd.GetSubCommand(), is_explain, execution_start), workingdatatable)
             ElseIf cmdType = SqlTokenKind.UNION_DISTINCT Then
                 SqlDataProcessor.CopyRows(ExecuteQueryWithStatistics(union_cmd.GetSubCommand(), is_explain, execution_start), workingdatatable)
-                If Not is_explain Then
+                ' CopyToDataTable throws on an empty sequence, so a table with no rows is kept
+                ' as it is.
+                If Not is_explain AndAlso workingdatatable.Rows.Count > 0 Then
                     ' Remove duplicates
                     ostrTebleName = workingdatatable.TableName
                     ' Distinct with DataRowComparer compares every column value. It runs on
                     ' everything gathered so far, so rows from earlier plain UNION branches are
                     ' deduplicated too. CopyToDataTable drops the table name, so it is saved and
-                    ' restored. CopyToDataTable also throws if the sequence is empty.
+                    ' restored.
                     workingdatatable = workingdatatable.AsEnumerable().Distinct(DataRowComparer.Default).CopyToDataTable()
                     workingdatatable.TableName = ostrTebleName
                 End If

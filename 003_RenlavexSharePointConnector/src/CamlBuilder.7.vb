@@ -482,9 +482,9 @@ Partial Friend NotInheritable Class CamlBuilder
             ' then [a, b, c].
             currentPath.Add(segments(index))
 
-            ' Regex.Escape is applied only to the cumulative path. listName and the single segment
-            ' go into the format unescaped.
-            folders = FetchTableDetailed(StringLookup.ve(-1842988296), String.Format(StringLookup.ve(-1842988306), listName, segments(index), Regex.Escape(currentPath.Aggregate(New Func(Of String, String, String)(AddressOf hy)))), _context, _parameters, CommandBehavior.Default)
+            ' The segment and the regex-escaped cumulative path are values in the lookup query, so
+            ' their quotes are doubled. listName goes into the format as it is.
+            folders = FetchTableDetailed(StringLookup.ve(-1842988296), String.Format(StringLookup.ve(-1842988306), listName, Helper.SqlEscape(segments(index)), Helper.SqlEscape(Regex.Escape(currentPath.Aggregate(New Func(Of String, String, String)(AddressOf hy))))), _context, _parameters, CommandBehavior.Default)
 
             Using folders
 

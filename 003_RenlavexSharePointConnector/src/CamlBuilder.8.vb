@@ -136,6 +136,8 @@ Partial Friend NotInheritable Class CamlBuilder
                 Catch exOptins As WebException
                     response = CType(exOptins.Response, HttpWebResponse)
                     If response Is Nothing OrElse response.StatusCode <> HttpStatusCode.NotFound Then
+                        ' The outer handler reads this response's status and closes it.
+                        response = Nothing
                         Throw exOptins
                     End If
                 Finally
@@ -422,13 +424,13 @@ Partial Friend NotInheritable Class CamlBuilder
 
             'check access to the field
             If Not fieldNode.Attributes(SharePointConstants.SCHEMA_ATTR_READONLY) Is Nothing Then
-                If fieldNode.Attributes(SharePointConstants.SCHEMA_ATTR_READONLY).Value.ToUpper() = True.ToString() Then
+                If fieldNode.Attributes(SharePointConstants.SCHEMA_ATTR_READONLY).Value.ToUpper() = True.ToString().ToUpper() Then
                     Throw SharepointConnectorException.CreateFieldAccessError(String.Format(SharePointConstants.ERR_READONLY, columnName))
                 End If
             End If
 
             If Not fieldNode.Attributes(SharePointConstants.SCHEMA_ATTR_HIDDEN) Is Nothing AndAlso _
-                fieldNode.Attributes(SharePointConstants.SCHEMA_ATTR_HIDDEN).Value.ToUpper() = True.ToString() Then
+                fieldNode.Attributes(SharePointConstants.SCHEMA_ATTR_HIDDEN).Value.ToUpper() = True.ToString().ToUpper() Then
                 Throw SharepointConnectorException.CreateFieldAccessError(String.Format(SharePointConstants.ERR_HIDDEN, columnName))
             End If
 
@@ -438,7 +440,7 @@ Partial Friend NotInheritable Class CamlBuilder
             End If
 
             'check that we need to update list 
-            If fieldNode.Attributes(SharePointConstants.SCHEMA_ATTR_SHOWINEDITFORM).Value.ToUpper() = CStr(IIf(isCreate, True.ToString(), False.ToString())) Then
+            If fieldNode.Attributes(SharePointConstants.SCHEMA_ATTR_SHOWINEDITFORM).Value.ToUpper() = CStr(IIf(isCreate, True.ToString(), False.ToString())).ToUpper() Then
                 Continue For
             End If
 

@@ -30,19 +30,19 @@ Public NotInheritable Class CustomInstaller
         Dim fwDir As String = regValue.ToString()
         RegisterProvider(fwDir, net)
 
-        ' Drops the last character and appends the separator. A root that already ends in "\"
-        ' gives the same path again, and the file is registered twice; the removal loop keeps
-        ' that from leaving two entries.
+        ' Drops the root's trailing separator and appends "64", so a root of "...\Framework\" also
+        ' registers the 64-bit "...\Framework64\" folder where it exists.
         fwDir = fwDir.Substring(0, fwDir.Length - 1)
-        fwDir = String.Format("{0}{1}", fwDir, Path.DirectorySeparatorChar)
+        fwDir = String.Format("{0}64{1}", fwDir, Path.DirectorySeparatorChar)
         If Directory.Exists(fwDir) Then
             RegisterProvider(fwDir, net)
         End If
     End Sub
 
     Private Shared Sub RegisterProvider(ByVal installRoot As String, ByVal net As String)
-        ' For example, root "C:\R\" and "Framework64" give
-        ' "C:\R\Framework64\Config\machine.config"; reading throws if that file is absent.
+        ' For example, root "C:\Windows\Microsoft.NET\Framework\" and "v4.0.30319" give
+        ' "C:\Windows\Microsoft.NET\Framework\v4.0.30319\Config\machine.config"; reading throws if
+        ' that file is absent.
         Dim path As String = String.Format("{0}{1}\Config\machine.config", installRoot, net)
         Dim SR As New StreamReader(path)
         Dim xmlString As String = SR.ReadToEnd()
@@ -95,14 +95,14 @@ Public NotInheritable Class CustomInstaller
         ' The base step runs first, so if it throws, machine.config is left untouched.
         MyBase.Install(stateSaver)
 
-        ' The running runtime's major version picks the folder: 2 uses "Framework" and 4 uses
-        ' "Framework64". Any other version registers nothing.
+        ' The running runtime's major version picks the runtime folder: 2 uses "v2.0.50727" and 4
+        ' uses "v4.0.30319". Any other version registers nothing.
         If Environment.Version.Major = 2 Then
-            RegisterProvider("Framework")
+            RegisterProvider("v2.0.50727")
         End If
 
         If Environment.Version.Major = 4 Then
-            RegisterProvider("Framework64")
+            RegisterProvider("v4.0.30319")
         End If
     End Sub
 
@@ -121,7 +121,7 @@ Public NotInheritable Class CustomInstaller
         UnRegisterProvider(fwDir, net)
 
         fwDir = fwDir.Substring(0, fwDir.Length - 1)
-        fwDir = String.Format("{0}{1}", fwDir, Path.DirectorySeparatorChar)
+        fwDir = String.Format("{0}64{1}", fwDir, Path.DirectorySeparatorChar)
         If Directory.Exists(fwDir) Then
             UnRegisterProvider(fwDir, net)
         End If
@@ -142,8 +142,9 @@ Public NotInheritable Class CustomInstaller
 
             If (Not node.Attributes Is Nothing) Then
 
-                ' Removes the first entry whose invariant equals the one set during install.
-                If (node.Attributes("invariant").Value = "Renlavex.SharePointConnector") Then
+                ' Removes the first entry whose invariant equals the one set during install. A
+                ' child without one, such as a clear element, is passed over.
+                If (node.Attributes("invariant") IsNot Nothing AndAlso node.Attributes("invariant").Value = "Renlavex.SharePointConnector") Then
                     providerNodes(0).RemoveChild(node)
                     Exit For
                 End If
@@ -163,11 +164,11 @@ Public NotInheritable Class CustomInstaller
         MyBase.Uninstall(savedState)
 
         If Environment.Version.Major = 2 Then
-            UnRegisterProvider("Framework")
+            UnRegisterProvider("v2.0.50727")
         End If
 
         If Environment.Version.Major = 4 Then
-            UnRegisterProvider("Framework64")
+            UnRegisterProvider("v4.0.30319")
         End If
     End Sub
 End Class

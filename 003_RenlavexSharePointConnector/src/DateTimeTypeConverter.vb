@@ -78,6 +78,8 @@ Friend NotInheritable Class DateTimeTypeConverter
                 formats(5) = "yyyy-MM-ddTHH:mm:ss.FFFZ"
                 Dim dt As DateTime
                 If Not DateTime.TryParseExact(stringValue, formats, CultureInfo.InvariantCulture, DateTimeStyles.None, dt) Then Throw SharepointConnectorException.Create("Unrecognized DateTime string format.")
+                ' The trailing Z of the four timestamp formats marks UTC.
+                If stringValue.EndsWith("Z") Then dt = DateTime.SpecifyKind(dt, DateTimeKind.Utc)
                 Return dt
             Else
                 ' An empty string gives DBNull.
@@ -107,13 +109,13 @@ Friend NotInheritable Class DateTimeTypeConverter
             End Select
         End If
 
-        ' Only "due_date" uses the five-argument overload. Both branches drop the time of day. In
-        ' a format string "/" is the current culture's date separator, and DirectCast throws for
-        ' DBNull.
+        ' Only "due_date" uses the five-argument overload. Both branches drop the time of day. The
+        ' invariant culture keeps "/" as the separator, the form ConvertFromSystemType reads, and
+        ' DirectCast throws for DBNull.
         If spTargetField = "due_date" Then
-            Return New SharePointCAMLField(Format(DirectCast(value, DateTime), "dd/MM/yyyy"), "datetime", False, "datetime", True)
+            Return New SharePointCAMLField(DirectCast(value, DateTime).ToString("dd/MM/yyyy", CultureInfo.InvariantCulture), "datetime", False, "datetime", True)
         Else
-            Return New SharePointCAMLField(Format(DirectCast(value, DateTime), "dd/MM/yyyy"), True)
+            Return New SharePointCAMLField(DirectCast(value, DateTime).ToString("dd/MM/yyyy", CultureInfo.InvariantCulture), True)
         End If
     End Function
 

@@ -61,7 +61,7 @@ Friend NotInheritable Class ObjectTypeConverter
         row(DataColumns.SharePointOutputColumnName) = Nothing
         row(DataColumns.SharePointDataType) = "System.Object"
         row(DataColumns.IsNullable) = False
-        row(DataColumns.CanInsert) = True
+        row(DataColumns.CanInsert) = False
         row(DataColumns.CanUpdate) = False
         row(DataColumns.IsReadOnly) = True
         row(DataColumns.IsValueList) = True

@@ -29,8 +29,13 @@ Friend NotInheritable Class SharePointConnection2
         _url = siteUrl
     End Sub
 
-    Private Shared Function CertificateValidCallback(sender As Object, certificate As X509Certificate, chain As X509Chain, sslPolicyErrors As SslPolicyErrors) As Boolean
-        Return True
+    ''' <summary>
+    ''' Only requests to this connection's site skip the trust check; every other request in the
+    ''' process keeps it.
+    ''' </summary>
+    Private Function CertificateValidCallback(sender As Object, certificate As X509Certificate, chain As X509Chain, sslPolicyErrors As SslPolicyErrors) As Boolean
+        Dim request As HttpWebRequest = TryCast(sender, HttpWebRequest)
+        Return sslPolicyErrors = SslPolicyErrors.None OrElse (request IsNot Nothing AndAlso String.Equals(request.RequestUri.Host, New Uri(_siteUrl).Host, StringComparison.OrdinalIgnoreCase))
     End Function
 
     Public Sub Initialize()
@@ -188,9 +193,11 @@ Friend NotInheritable Class SharePointConnection2
         _lists.Close()
         _views.Close()
         _versions.Close()
+        _webs.Close()
         _lists = Nothing
         _views = Nothing
         _versions = Nothing
+        _webs = Nothing
         InitService(siteUrl)
     End Sub
 
@@ -321,6 +328,11 @@ Friend NotInheritable Class SharePointConnection2
                 If _versions IsNot Nothing Then
                     _versions.Close()
                     _versions = Nothing
+                End If
+
+                If _webs IsNot Nothing Then
+                    _webs.Close()
+                    _webs = Nothing
                 End If
 
             End If

@@ -821,11 +821,12 @@ Friend NotInheritable Class SqlDataProcessor
 #Region " Value Methods "
 
   ''' <summary>
-  ''' True when either side is DBNull, not only when both are.
+  ''' True when the tested value is DBNull. The second operand of a null test is the DBNull
+  ''' constant that stands for the missing operand, so it is not looked at.
   ''' </summary>
   Private Shared Function ValueIsNull(ByVal a As Object, ByVal b As Object) As Boolean
 
-    If IsDBNull(a) OrElse IsDBNull(b) Then
+    If IsDBNull(a) Then
 
       Return True
 
@@ -839,7 +840,7 @@ Friend NotInheritable Class SqlDataProcessor
 
   Private Shared Function ValueIsNotNull(ByVal a As Object, ByVal b As Object) As Boolean
 
-    If IsDBNull(a) OrElse IsDBNull(b) Then
+    If IsDBNull(a) Then
 
       Return False
 
@@ -1349,8 +1350,8 @@ Friend NotInheritable Class SqlDataProcessor
       Dim valueToSeek As [String] = DirectCast(b, [String]).Trim(New Char() {"%"c})
 
       ' The marker tested at each end selects contains, ends-with or starts-with, all
-      ' case-insensitive under the invariant culture. A pattern marked at neither end returns
-      ' False, even when the texts are equal.
+      ' case-insensitive under the invariant culture. A pattern marked at neither end matches
+      ' equal text.
       If DirectCast(b, [String]).StartsWith(StringLookup.GetString(-1842997826)) AndAlso DirectCast(b, [String]).EndsWith(StringLookup.GetString(-1842997826)) Then
 
         Return a.ToString.IndexOf(valueToSeek, StringComparison.InvariantCultureIgnoreCase) > -1
@@ -1365,7 +1366,7 @@ Friend NotInheritable Class SqlDataProcessor
 
       Else
 
-        Return False
+        Return String.Equals(a.ToString, valueToSeek, StringComparison.InvariantCultureIgnoreCase)
 
       End If
 

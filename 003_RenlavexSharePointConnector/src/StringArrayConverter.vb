@@ -83,10 +83,10 @@ Friend NotInheritable Class StringArrayConverter
             ' Each entry is wrapped in separators, so {"a", "b"} becomes ";#a;#b;#".
             Dim sharepointString As String = ";#"
             For i As Integer = 0 To val.Length - 1
-                ' Each entry is regex-escaped so that its characters match literally, and the
-                ' match ignores case. A failed match throws with the row's Name and the target
-                ' field.
-                If Not System.Text.RegularExpressions.Regex.IsMatch(CStr(sourceRow(GeneralColumns.Id)), "(^|," & System.Text.RegularExpressions.Regex.Escape(val(i).Trim()) & ",)", Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Singleline) Then
+                ' Each entry must be a whole item of the row's comma-separated list. It is
+                ' regex-escaped so that its characters match literally, and the match ignores
+                ' case. A failed match throws with the row's Name and the target field.
+                If Not System.Text.RegularExpressions.Regex.IsMatch(CStr(sourceRow(GeneralColumns.Id)), "(^|,)" & System.Text.RegularExpressions.Regex.Escape(val(i).Trim()) & "(,|$)", Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Singleline) Then
                     Throw SharepointConnectorException.[New](CStr(sourceRow(GeneralColumns.Name)), "text", spTargetField)
                 End If
                 sharepointString += val(i).Trim()

@@ -127,8 +127,23 @@ Public Class ConnectionTests
                 Assert.Throws(Of LicenseException)(Function() command.ExecuteReader())
             End Using
             Assert.Throws(Of LicenseException)(Function() connection.GetSchema("MetaDataCollections"))
+            ' With no name, GetSchema gives the metadata collections.
+            Assert.Throws(Of LicenseException)(Function() connection.GetSchema())
         End Using
         Assert.False(_site.Pending())
+    End Sub
+
+    <Fact>
+    Public Sub AParameterTypeSetToItsStoredValueStaysSet()
+        Dim ansi As New SharePointParameter() With {.DbType = DbType.AnsiString}
+        ansi.Value = 5
+        Assert.Equal(DbType.AnsiString, ansi.DbType)
+
+        Dim id As New SharePointParameter("@id", 5)
+        id.ResetDbType()
+        id.SharePointDbType = SharePointDbType.Integer_Int32
+        id.Value = "x"
+        Assert.Equal(DbType.Int32, id.DbType)
     End Sub
 
     <Fact>

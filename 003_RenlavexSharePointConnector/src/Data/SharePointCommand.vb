@@ -171,8 +171,8 @@ Namespace Data
             End Get
             Set(ByVal value As DbConnection)
                 ' Any connection that is not a SharePointConnection fails this cast with
-                ' InvalidCastException.
-                Me.oConnection = CType(value, SharePointConnection)
+                ' InvalidCastException. Connection detaches the command from its old connection.
+                Me.Connection = CType(value, SharePointConnection)
             End Set
         End Property
 

@@ -500,7 +500,7 @@ Namespace Data
 #Region " Schema Discovery "
 
         Public Overrides Function GetSchema() As System.Data.DataTable
-            Return GetSchema(CType(Nothing, String))
+            Return GetSchema(ConnectionSchema_MetaDataCollections)
         End Function
 
         Public Overrides Function GetSchema(ByVal collectionName As String) As System.Data.DataTable

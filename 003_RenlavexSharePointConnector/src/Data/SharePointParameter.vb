@@ -34,7 +34,7 @@ Public NotInheritable Class SharePointParameter
             Return If( _isTypeSet,  _dbType, DbType.String)
         End Get
         Set(dbType As DbType)
-            If _dbType <> dbType Then
+            If Not _isTypeSet OrElse _dbType <> dbType Then
                 InferTypeFromDbType(dbType)
                 _isTypeSet = True
             End If
@@ -46,9 +46,9 @@ Public NotInheritable Class SharePointParameter
             Return _sharePointDbType
         End Get
         Set(sharePointDbType As SharePointDbType )
-            ' Both fields are updated only when the type actually changes, and that is also the
-            ' only case that marks the type as set.
-            If _sharePointDbType <> sharePointDbType Then
+            ' Both fields are updated when the type is not yet set or changes, and either case
+            ' marks the type as set.
+            If Not _isTypeSet OrElse _sharePointDbType <> sharePointDbType Then
                 InferTypeFromDbType(sharePointDbType)
                 _isTypeSet = True
             End If

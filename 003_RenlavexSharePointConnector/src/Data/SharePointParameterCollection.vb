@@ -153,6 +153,10 @@ Public NotInheritable Class SharePointParameterCollection
             Throw SharepointConnectorException.xs(My.Resources.arg_can_add_only_sharepoint_parameters)
         End If
 
+        If String.IsNullOrEmpty(param.ParameterName) Then
+            Throw SharepointConnectorException.xs(My.Resources.arg_parameter_must_have_a_name)
+        End If
+
         Select Case param.ParameterName(0)
             Case "@"c, "?"c
 
@@ -216,7 +220,14 @@ Public NotInheritable Class SharePointParameterCollection
     Protected Overrides Sub SetParameter(index As Integer, value As DbParameter)
         Dim oldParameter As SharePointParameter = DirectCast(_parameterList(index), SharePointParameter)
 
-        _parameterList(index) = value
+        ' The new parameter goes in through Insert's rules; if it breaks one, the old one is put back.
+        _parameterList.RemoveAt(index)
+        Try
+            Insert(index, value)
+        Catch
+            _parameterList.Insert(index, oldParameter)
+            Throw
+        End Try
     End Sub
 
     Protected Overrides Sub SetParameter(parameterName As String, value As DbParameter)
