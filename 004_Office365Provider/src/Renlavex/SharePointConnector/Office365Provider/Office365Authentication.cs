@@ -41,8 +41,8 @@ namespace Renlavex.SharePointConnector.Office365Provider
 
             SignInTicket cookie = GetAuthenticatedCookie();
 
-            // GetAuthenticatedCookie turns every failure into null, so every sign-in failure
-            // surfaces as this one exception.
+            // GetAuthenticatedCookie raises every failure as this same exception, with the cause
+            // as its inner exception.
             if (cookie == null || string.IsNullOrEmpty(cookie.FedAuthInfo))
             {
                 throw new Exception("Authentication document was not retrieved");
@@ -95,15 +95,15 @@ namespace Renlavex.SharePointConnector.Office365Provider
                 string endpoint = Host.GetLeftPart(UriPartial.Authority) + "/_forms/default.aspx?wa=wsignin1.0";
 
                 // The first argument becomes the token's AppliesTo. The second is the address the
-                // WS-Trust request is sent to.
-                string xmlString = GetSecurityToken(endpoint, "http://" + Host.Host + "/_forms/default.aspx?wa=wsignin1.0");
+                // WS-Trust request is sent to: Office 365's token service.
+                string xmlString = GetSecurityToken(endpoint, "https://login.microsoftonline.com/extSTS.srf");
 
                 XDocument xdoc = XDocument.Parse(xmlString);
                 var tokens = xdoc.Descendants().Where(p => p.Name == XName.Get("BinarySecurityToken", "http://schemas.xmlsoap.org/ws/2005/02/utility"));
                 var expires = xdoc.Descendants().Where(p => p.Name == XName.Get("Expires", "http://schemas.xmlsoap.org/ws/2005/02/utility"));
 
                 // First() throws when the response has no Expires element, and the catch below
-                // turns that into null.
+                // raises that as a sign-in failure.
                 cookie.Expires = Convert.ToDateTime(expires.First().Value);
 
                 HttpWebRequest endpointRequest = createWebRequest(endpoint);
@@ -129,7 +129,7 @@ namespace Renlavex.SharePointConnector.Office365Provider
                                 using (HttpWebResponse endpointResponse2 = (HttpWebResponse)endpointRequest2.GetResponse())
                                 {
                                     // A missing FedAuth or rtFa cookie throws here, and the catch
-                                    // below turns that into null.
+                                    // below raises that as a sign-in failure.
                                     cookie.FedAuthInfo = endpointResponse2.Cookies["FedAuth"].Value;
                                     cookie.RtFa = endpointResponse2.Cookies["rtFa"].Value;
                                     cookie.Host = endpointRequest2.RequestUri;
@@ -148,9 +148,9 @@ namespace Renlavex.SharePointConnector.Office365Provider
 
                 return cookie;
             }
-            catch (Exception)
+            catch (Exception ex)
             {
-                return null;
+                throw new Exception("Authentication document was not retrieved", ex);
             }
 
         }
@@ -202,7 +202,7 @@ namespace Renlavex.SharePointConnector.Office365Provider
 
                 proxy.ClientCredentials.UserName.UserName = Username;
                 proxy.ClientCredentials.UserName.Password = Password;
-                Message requestMessage = Message.CreateMessage(MessageVersion.Default, @"http://schemas.xmlsoap.org/ws/2005/02/trust/Issue", new RequestSecurityTokenBodyWriter(rstSerializer, rst));
+                Message requestMessage = Message.CreateMessage(MessageVersion.Default, @"http://schemas.xmlsoap.org/ws/2005/02/trust/RST/Issue", new RequestSecurityTokenBodyWriter(rstSerializer, rst));
                 var t = proxy.BeginIssue(requestMessage, null, null);
                 Message responseMessage = proxy.EndIssue(t);
 
