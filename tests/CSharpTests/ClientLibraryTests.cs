@@ -49,8 +49,17 @@ namespace CSharpTests
         ItemCount = 2, BaseType = ListType.GenericList
       };
 
-      var xml = RenlavexXml.CreateXml(new GivenListData(RowsOnly(rows), description), true);
+      // The first row has an attachment, written inside its row.
+      var content = RowsOnly(rows);
+      var attachments = content.Tables.Add("Attachments");
+      attachments.Columns.Add("ItemID", typeof(int));
+      attachments.Columns.Add("Name", typeof(string));
+      attachments.Rows.Add(7, "spec.pdf");
+      content.Relations.Add("Attachments", rows.Columns["ID"], attachments.Columns["ItemID"]);
+
+      var xml = RenlavexXml.CreateXml(new GivenListData(content, description), true);
       Assert.Contains("<File_x0020_Type>", xml);
+      Assert.Contains("<AttachmentRows>", xml);
       var read = RenlavexXml.ReadXml(xml);
 
       Assert.Equal(description.ID, read.Description.ID);
