@@ -39,7 +39,7 @@ namespace Renlavex.SharePointIntegration.Plugins
 
             // Fields are separated by semicolons rather than commas.
             string csv = data.CreateCsv(';');
-            File.WriteAllText(folderParameter + string.Format(DateTime.Now.ToString("yyyyMMddHHmmss")) + ".csv", csv, Encoding.GetEncoding(encodingParameter));
+            File.WriteAllText(NewFileName(folderParameter, ".csv"), csv, Encoding.GetEncoding(encodingParameter));
 
             return new ServicePluginResult() { Success = true };
         }

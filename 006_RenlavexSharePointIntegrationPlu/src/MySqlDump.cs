@@ -38,9 +38,7 @@ namespace Renlavex.SharePointIntegration.Plugins
 
 			string sql = MySql.CreateMySqlDump(database, data);
 
-			// The file is named by local time to the second, e.g. 20240131154502.sql, so two runs
-			// in the same second share one name.
-			File.WriteAllText(folder + DateTime.Now.ToString("yyyyMMddHHmmss") + ".sql",
+			File.WriteAllText(NewFileName(folder, ".sql"),
 				sql, Encoding.GetEncoding(encoding));
 
 

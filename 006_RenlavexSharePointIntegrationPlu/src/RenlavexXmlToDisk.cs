@@ -34,9 +34,7 @@ namespace Renlavex.SharePointIntegration.Plugins
                 };
 
             string xml = data.CreateXml();
-            // The name is the local time to the second, e.g. 20240105143000.xml, so two runs
-            // within the same second write to the same file and the later one overwrites it.
-            File.WriteAllText(folderParameter + string.Format(DateTime.Now.ToString("yyyyMMddHHmmss")) + ".xml", xml, System.Text.Encoding.UTF8);
+            File.WriteAllText(NewFileName(folderParameter, ".xml"), xml, System.Text.Encoding.UTF8);
 
             return new ServicePluginResult() { Success = true };
         }

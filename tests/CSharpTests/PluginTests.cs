@@ -139,6 +139,10 @@ namespace CSharpTests
       Assert.Equal("Orders", read.Description.Title);
       Assert.Equal(new object[] { 1, "Åsa's \"big; order\" C:\\x" }, read.Rows.Rows[0].ItemArray.Take(2));
       Assert.Equal(2, read.Rows.Rows.Count);
+
+      // A second export in the same second gets a file of its own.
+      Assert.True(Run(new RenlavexXmlToDisk(), "folder=" + dir).Success);
+      Assert.Equal(2, Directory.GetFiles(dir, "*.xml").Length);
     }
 
     const string Dump = "CREATE DATABASE IF NOT EXISTS `shop`;\nUSE `shop`;\nDROP TABLE IF EXISTS `Orders`;\n"
