@@ -23,17 +23,15 @@ namespace Renlavex.JSONAPI
         {
             // Only a body that starts with '[' and ends with ']' is treated as a batch; anything
             // else is parsed as a single command object.
-            var isArray = Regex.IsMatch(command.Trim(), @"^\[.*?\]$");
+            var isArray = Regex.IsMatch(command.Trim(), @"^\[.*?\]$", RegexOptions.Singleline);
             string response = string.Empty;
             var principal = (ClaimsIdentity)Thread.CurrentPrincipal.Identity;
             // Throws if the caller's claims carry no UPN, so the request fails before any command
             // runs.
             var upn = principal.Claims.First(c => c.ClaimType == "http://schemas.xmlsoap.org/ws/2005/05/identity/claims/upn").Value;
-            var user = S4UClient.UpnLogon(upn);
-
-
+            using (var user = S4UClient.UpnLogon(upn))
             // Every command in the request runs under the caller's Windows account and reverts
-            // when this block ends.
+            // when this block ends; the logon identity is released with it.
             using (user.Impersonate())
             {
                 if (isArray == true)
@@ -63,9 +61,7 @@ namespace Renlavex.JSONAPI
             {
                 var principal = (ClaimsIdentity)Thread.CurrentPrincipal.Identity;
                 var upn = principal.Claims.First(c => c.ClaimType == "http://schemas.xmlsoap.org/ws/2005/05/identity/claims/upn").Value;
-                var user = S4UClient.UpnLogon(upn);
-
-
+                using (var user = S4UClient.UpnLogon(upn))
                 using (user.Impersonate())
                 {
                     var t = WindowsIdentity.GetCurrent().Name;
