@@ -30,8 +30,11 @@ Module Program
                                                While listener.IsListening
                                                    Try
                                                        Refuse(listener.GetContext())
+                                                   Catch ex As ObjectDisposedException
+                                                       ' Closed. Mono's HttpListener still reports IsListening after Close.
+                                                       Exit While
                                                    Catch
-                                                       ' A failed request, or the listener closing, ends only that request.
+                                                       ' A failed request ends only that request.
                                                    End Try
                                                End While
                                            End Sub)

@@ -41,6 +41,8 @@ Public NotInheritable Class SharePointStandIn
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If Not _process.HasExited Then _process.Kill()
+        ' Waits for the redirected output to end too, so no read is left running when the test domain unloads.
+        _process.WaitForExit()
         _process.Dispose()
         File.Delete(_dataFile)
     End Sub
