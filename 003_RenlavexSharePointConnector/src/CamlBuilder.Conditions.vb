@@ -18,27 +18,27 @@ Partial Friend NotInheritable Class CamlBuilder
         ' nothing ever resets it. Since an AND or OR root is not EQUAL, the dictionary ends up
         ' holding an entry only when the whole condition is one equality and the caller passed
         ' dummyData as False. The caller reads dummyData back through ByRef.
-        If parseNodeWhere.ack() <> SqlTokenKind.EQUAL Then
+        If parseNodeWhere.Type <> SqlTokenKind.EQUAL Then
             If parseNodeDictionary IsNot Nothing Then parseNodeDictionary.Clear()
             dummyData = True
         End If
 
-        If parseNodeWhere.ack() = SqlTokenKind.AND Then
+        If parseNodeWhere.Type = SqlTokenKind.AND Then
             commandString.Append(StringLookup.ve(-1842997899))
-            AppendCondition(parseNodeWhere.qj(), commandString, parseNodeDictionary, parseNodeDestination, dummyData)
-            AppendCondition(parseNodeWhere.qk(), commandString, parseNodeDictionary, parseNodeDestination, dummyData)
+            AppendCondition(parseNodeWhere.Left, commandString, parseNodeDictionary, parseNodeDestination, dummyData)
+            AppendCondition(parseNodeWhere.Right, commandString, parseNodeDictionary, parseNodeDestination, dummyData)
             commandString.Append(StringLookup.ve(-1842997911))
-        ElseIf parseNodeWhere.ack() = SqlTokenKind.OR Then
+        ElseIf parseNodeWhere.Type = SqlTokenKind.OR Then
             commandString.Append(StringLookup.ve(-1842997924))
-            AppendCondition(parseNodeWhere.qj(), commandString, parseNodeDictionary, parseNodeDestination, dummyData)
-            AppendCondition(parseNodeWhere.qk(), commandString, parseNodeDictionary, parseNodeDestination, dummyData)
+            AppendCondition(parseNodeWhere.Left, commandString, parseNodeDictionary, parseNodeDestination, dummyData)
+            AppendCondition(parseNodeWhere.Right, commandString, parseNodeDictionary, parseNodeDestination, dummyData)
             commandString.Append(StringLookup.ve(-1842997935))
-        ElseIf parseNodeWhere.ack() = SqlTokenKind.IN Then
-            Dim fieldName As String = ResolveFieldName(parseNodeWhere.qj(), Nothing, StringLookup.ve(-1842998143), parseNodeDestination, Nothing)
+        ElseIf parseNodeWhere.Type = SqlTokenKind.IN Then
+            Dim fieldName As String = ResolveFieldName(parseNodeWhere.Left, Nothing, StringLookup.ve(-1842998143), parseNodeDestination, Nothing)
             Dim inData As New List(Of CommandRequest)
             ' inData is a flat List(Of CommandRequest), so this binds to the single-row overload,
             ' not the multi-row one.
-            CollectValueRows(parseNodeWhere.qk(), inData)
+            CollectValueRows(parseNodeWhere.Right, inData)
             ' Each value except the last opens an OR, and the second loop closes n-1 of them, so
             ' the ORs nest as binary pairs. For three values the output is OR, v1, OR, v2, v3,
             ' close, close. One value gets no OR wrapper. An empty list appends nothing.
@@ -57,9 +57,9 @@ Partial Friend NotInheritable Class CamlBuilder
             For i As Integer = 0 To inData.Count - 2
                 commandString.Append(StringLookup.ve(-1842997935))
             Next
-        ElseIf parseNodeWhere.ack() = SqlTokenKind.LIKE Then
-            Dim fieldName As String = ResolveFieldName(parseNodeWhere.qj(), Nothing, StringLookup.ve(-1842998143), parseNodeDestination, Nothing)
-            Dim rawDataString As String = parseNodeWhere.qk().qi()
+        ElseIf parseNodeWhere.Type = SqlTokenKind.LIKE Then
+            Dim fieldName As String = ResolveFieldName(parseNodeWhere.Left, Nothing, StringLookup.ve(-1842998143), parseNodeDestination, Nothing)
+            Dim rawDataString As String = parseNodeWhere.Right.Value
             ' A value with the marker at both ends is a contains-style match, and one character is
             ' dropped from each end. A five-character value keeps its middle three. Length > 2
             ' keeps the inner text non-empty. The text is XML-escaped, as comparison values are.
@@ -74,32 +74,32 @@ Partial Friend NotInheritable Class CamlBuilder
                 commandString.Append(StringLookup.ve(-1842997855) & System.Security.SecurityElement.Escape(rawDataString.Substring(0, rawDataString.Length - 1)) & StringLookup.ve(-1842997803))
                 commandString.Append(StringLookup.ve(-1842992538))
             Else
-                Throw SharepointConnectorException.xn(fieldName, StringLookup.ve(-1842998143))
+                Throw SharepointConnectorException.InvalidCondition(fieldName, StringLookup.ve(-1842998143))
             End If
-        ElseIf parseNodeWhere.ack() = SqlTokenKind.NULL Then
+        ElseIf parseNodeWhere.Type = SqlTokenKind.NULL Then
             ' NULL and NOT_NULL take no value, so no field definition is looked up for them.
             commandString.Append(StringLookup.ve(-1842992558))
-            commandString.Append(StringLookup.ve(-1842997977) & ResolveFieldName(parseNodeWhere.qj(), Nothing, StringLookup.ve(-1842998143), parseNodeDestination, Nothing) & StringLookup.ve(-1842998162))
+            commandString.Append(StringLookup.ve(-1842997977) & ResolveFieldName(parseNodeWhere.Left, Nothing, StringLookup.ve(-1842998143), parseNodeDestination, Nothing) & StringLookup.ve(-1842998162))
             commandString.Append(StringLookup.ve(-1842992573))
-        ElseIf parseNodeWhere.ack() = SqlTokenKind.NOT_NULL Then
+        ElseIf parseNodeWhere.Type = SqlTokenKind.NOT_NULL Then
             commandString.Append(StringLookup.ve(-1842992589))
-            commandString.Append(StringLookup.ve(-1842997977) & ResolveFieldName(parseNodeWhere.qj(), Nothing, StringLookup.ve(-1842998143), parseNodeDestination, Nothing) & StringLookup.ve(-1842998162))
+            commandString.Append(StringLookup.ve(-1842997977) & ResolveFieldName(parseNodeWhere.Left, Nothing, StringLookup.ve(-1842998143), parseNodeDestination, Nothing) & StringLookup.ve(-1842998162))
             commandString.Append(StringLookup.ve(-1842992611))
         Else
             ' Either side of the comparison may be the field, so "value op field" resolves as well
             ' as "field op value".
-            Dim fieldName As String = ResolveFieldName(parseNodeWhere.qj(), parseNodeWhere.qk(), StringLookup.ve(-1842998143), parseNodeDestination, Nothing)
+            Dim fieldName As String = ResolveFieldName(parseNodeWhere.Left, parseNodeWhere.Right, StringLookup.ve(-1842998143), parseNodeDestination, Nothing)
             ' The right node is tried as the value first, then the left, matching the field lookup
             ' above.
-            Dim fieldInfo As SharePointCAMLField = ToCamlField(FindEntryOrFail(parseNodeWhere.qk(), parseNodeWhere.qj(), fieldName, StringLookup.ve(-1842998143)))
+            Dim fieldInfo As SharePointCAMLField = ToCamlField(FindEntryOrFail(parseNodeWhere.Right, parseNodeWhere.Left, fieldName, StringLookup.ve(-1842998143)))
             Dim lookupId As String = String.Empty
             If fieldInfo.LookupId Then lookupId = StringLookup.ve(-1842997947)
-            Select Case parseNodeWhere.ack()
+            Select Case parseNodeWhere.Type
                 Case SqlTokenKind.EQUAL
                     ' This resolves the value a second time to store it in the dictionary.
                     ' Dictionary.Add throws if fieldName is already a key. On the paths shown, at
                     ' most one entry is added per call tree.
-                    If dummyData = False AndAlso parseNodeDictionary IsNot Nothing Then parseNodeDictionary.Add(fieldName, FindEntryOrFail(parseNodeWhere.qk(), parseNodeWhere.qj(), fieldName, StringLookup.ve(-1842998143)))
+                    If dummyData = False AndAlso parseNodeDictionary IsNot Nothing Then parseNodeDictionary.Add(fieldName, FindEntryOrFail(parseNodeWhere.Right, parseNodeWhere.Left, fieldName, StringLookup.ve(-1842998143)))
                     commandString.Append(StringLookup.ve(-1842997966))
                     commandString.Append(StringLookup.ve(-1842997977) & fieldName & StringLookup.ve(-1842998004) & lookupId & StringLookup.ve(-1842998012))
                     commandString.Append(StringLookup.ve(-1842997775) & fieldInfo.Type & StringLookup.ve(-1842998004) & fieldInfo.ValueOptions & StringLookup.ve(-1842997795) & fieldInfo.Value & StringLookup.ve(-1842997803))
@@ -131,7 +131,7 @@ Partial Friend NotInheritable Class CamlBuilder
                     commandString.Append(StringLookup.ve(-1842992478))
                 ' Any operator not listed reaches this point and throws with its token kind.
                 Case Else
-                    Throw SharepointConnectorException.xn(parseNodeWhere.ack(), StringLookup.ve(-1842998143))
+                    Throw SharepointConnectorException.InvalidCondition(parseNodeWhere.Type, StringLookup.ve(-1842998143))
             End Select
         End If
     End Sub
@@ -141,18 +141,18 @@ Partial Friend NotInheritable Class CamlBuilder
             ByRef fieldAlias As String, _
             ByVal explicitTranslation As String)
         If parseNode Is Nothing Then Return
-        Select Case parseNode.ack()
+        Select Case parseNode.Type
             ' Only the left child of AS is read here. The alias on the AS node itself is not
             ' stored.
             Case SqlTokenKind.AS
-                ResolveTableName(parseNode.qj(), fieldName, fieldAlias, explicitTranslation)
+                ResolveTableName(parseNode.Left, fieldName, fieldAlias, explicitTranslation)
             Case SqlTokenKind.EXPRESSION_TABLE
-                fieldName = EscapeQuotes(parseNode.qi())
+                fieldName = EscapeQuotes(parseNode.Value)
             Case SqlTokenKind.DELIMITER_TABLE
-                fieldName = EscapeQuotes(parseNode.qj().qi())
-                fieldAlias = EscapeQuotes(parseNode.qk().qi())
+                fieldName = EscapeQuotes(parseNode.Left.Value)
+                fieldAlias = EscapeQuotes(parseNode.Right.Value)
             Case Else
-                Throw SharepointConnectorException.xn(parseNode.ack(), explicitTranslation)
+                Throw SharepointConnectorException.InvalidCondition(parseNode.Type, explicitTranslation)
         End Select
 
         ' A case-insensitive match is replaced by the lookup string's own casing, so later ordinal
@@ -168,31 +168,31 @@ Partial Friend NotInheritable Class CamlBuilder
         ' The loop runs at most once because of Exit Do. It works as an If that skips a Nothing
         ' node.
         Do While parseNodeValue IsNot Nothing
-            Select Case parseNodeValue.ack()
+            Select Case parseNodeValue.Type
                 Case SqlTokenKind.DELIMITER_COMMA, SqlTokenKind.CALL
                     ' The left child is collected before the right, so values keep their written
                     ' order.
-                    CollectValues(parseNode.qj(), printStringToAppend, paramString)
-                    CollectValues(parseNode.qk(), printStringToAppend, paramString)
+                    CollectValues(parseNode.Left, printStringToAppend, paramString)
+                    CollectValues(parseNode.Right, printStringToAppend, paramString)
                 Case SqlTokenKind.EXPRESSION_FUNCTION
-                    buffor = parseNode.qi()
+                    buffor = parseNode.Value
                     ' Each function node overwrites this, so with nested functions the last one
                     ' visited wins.
                     printStringToAppend = buffor
-                    CollectValues(parseNode.qj(), printStringToAppend, paramString)
-                    CollectValues(parseNode.qk(), printStringToAppend, paramString)
+                    CollectValues(parseNode.Left, printStringToAppend, paramString)
+                    CollectValues(parseNode.Right, printStringToAppend, paramString)
                 Case SqlTokenKind.EXPRESSION_NUMERIC, SqlTokenKind.EXPRESSION_BOOLEAN
-                    paramString.Add(parseNode.qi())
+                    paramString.Add(parseNode.Value)
                 Case SqlTokenKind.EXPRESSION_VARCHAR
-                    paramString.Add(Helper.NormalizeSpaces(parseNode.qi()))
+                    paramString.Add(Helper.NormalizeSpaces(parseNode.Value))
                 Case SqlTokenKind.EXPRESSION_NULL
                     paramString.Add(DBNull.Value)
                 Case SqlTokenKind.EXPRESSION_PARAMETER
                     ' This throws when no parameter collection was set or the name is not in it.
-                    If _parameters Is Nothing OrElse _parameters.Contains(parseNode.qi()) = False Then Throw SharepointConnectorException.xs(String.Format(StringLookup.ve(-1842992506), parseNode.qi(), StringLookup.ve(-1842992313)))
-                    paramString.Add(_parameters(parseNode.qi()).Value)
+                    If _parameters Is Nothing OrElse _parameters.Contains(parseNode.Value) = False Then Throw SharepointConnectorException.InvalidParameter(String.Format(StringLookup.ve(-1842992506), parseNode.Value, StringLookup.ve(-1842992313)))
+                    paramString.Add(_parameters(parseNode.Value).Value)
                 Case Else
-                    Throw SharepointConnectorException.xn(parseNode.ack(), StringLookup.ve(-1842992313))
+                    Throw SharepointConnectorException.InvalidCondition(parseNode.Type, StringLookup.ve(-1842992313))
             End Select
 
             Exit Do
@@ -204,13 +204,13 @@ Partial Friend NotInheritable Class CamlBuilder
         parseNodeValue = parseNode
         ' This also runs at most once. A Nothing node adds no entry.
         Do While parseNodeValue IsNot Nothing
-            If parseNodeValue.ack = SqlTokenKind.EXPRESSION_DELIMITED_LIST Then
+            If parseNodeValue.Type = SqlTokenKind.EXPRESSION_DELIMITED_LIST Then
                 ' Only the left child of a delimited list holds its items.
-                CollectValueRows(parseNode.qj(), fieldList)
+                CollectValueRows(parseNode.Left, fieldList)
             Else
-                If parseNode.ack() = SqlTokenKind.DELIMITER_COMMA Then
-                    CollectValueRows(parseNode.qj(), fieldList)
-                    CollectValueRows(parseNode.qk(), fieldList)
+                If parseNode.Type = SqlTokenKind.DELIMITER_COMMA Then
+                    CollectValueRows(parseNode.Left, fieldList)
+                    CollectValueRows(parseNode.Right, fieldList)
                 Else
                     ' Any node that is not a comma or a list counts as one value, whatever its
                     ' kind.
@@ -228,15 +228,15 @@ Partial Friend NotInheritable Class CamlBuilder
     ''' </summary>
     Private Sub CollectValueRows(ByVal parseNode As CommandRequest, ByVal values As List(Of List(Of CommandRequest)))
         If parseNode Is Nothing Then Return
-        If parseNode.ack = SqlTokenKind.EXPRESSION_DELIMITED_LIST_MULTI Then
-            CollectValueRows(parseNode.qj(), values)
-        ElseIf parseNode.ack = SqlTokenKind.EXPRESSION_DELIMITED_LIST Then
+        If parseNode.Type = SqlTokenKind.EXPRESSION_DELIMITED_LIST_MULTI Then
+            CollectValueRows(parseNode.Left, values)
+        ElseIf parseNode.Type = SqlTokenKind.EXPRESSION_DELIMITED_LIST Then
             Dim fieldList As List(Of CommandRequest) = New List(Of CommandRequest)
             CollectValueRows(parseNode, fieldList)
             values.Add(fieldList)
-        ElseIf parseNode.ack() = SqlTokenKind.DELIMITER_COMMA Then
-            CollectValueRows(parseNode.qj(), values)
-            CollectValueRows(parseNode.qk(), values)
+        ElseIf parseNode.Type = SqlTokenKind.DELIMITER_COMMA Then
+            CollectValueRows(parseNode.Left, values)
+            CollectValueRows(parseNode.Right, values)
         End If
     End Sub
 
@@ -251,7 +251,7 @@ Partial Friend NotInheritable Class CamlBuilder
         Dim i As Integer
         ' The value count must equal the position count. Three positions with two values throws,
         ' and the message carries the types, the expected count and the actual count.
-        If parameterList.Count <> parameterPositions.Count Then Throw SharepointConnectorException.xq(String.Format(StringLookup.ve(-1842992341), parameterValueTypes, parameterPositions.Count, parameterList.Count))
+        If parameterList.Count <> parameterPositions.Count Then Throw SharepointConnectorException.InvalidArgument(String.Format(StringLookup.ve(-1842992341), parameterValueTypes, parameterPositions.Count, parameterList.Count))
 
         target = New List(Of Object)
         For i = 0 To parameterPositions.Count - 1
@@ -266,42 +266,42 @@ Partial Friend NotInheritable Class CamlBuilder
         ' The left node is tried first. If it is not a field kind, such as a literal, the right
         ' node is tried.
         If contextNodeLeft IsNot Nothing Then
-            Select Case contextNodeLeft.ack
+            Select Case contextNodeLeft.Type
                 Case SqlTokenKind.EXPRESSION_FIELD
-                    Return ResolveFieldName(EscapeQuotes(contextNodeLeft.qi), parameterAction, parenthesisDictionary, variableName)
+                    Return ResolveFieldName(EscapeQuotes(contextNodeLeft.Value), parameterAction, parenthesisDictionary, variableName)
                 Case SqlTokenKind.EXPRESSION_FIELD_DELIMITER
                     ' For a qualified field, only the text of the right child is used, and the
                     ' qualifier is dropped.
-                    Return ResolveFieldName(EscapeQuotes(contextNodeLeft.qk.qi), parameterAction, parenthesisDictionary, variableName)
+                    Return ResolveFieldName(EscapeQuotes(contextNodeLeft.Right.Value), parameterAction, parenthesisDictionary, variableName)
                 Case SqlTokenKind.AS
                     ' An AS on the left returns straight away, so the right node is never tried.
                     ' If the inner node is not a field, the recursion throws.
-                    Return ResolveFieldName(contextNodeLeft.qj(), Nothing, parameterAction, parenthesisDictionary, variableName)
+                    Return ResolveFieldName(contextNodeLeft.Left, Nothing, parameterAction, parenthesisDictionary, variableName)
             End Select
         End If
 
         If contextNodeRight IsNot Nothing Then
-            Select Case contextNodeRight.ack
+            Select Case contextNodeRight.Type
                 Case SqlTokenKind.EXPRESSION_FIELD
-                    Return ResolveFieldName(EscapeQuotes(contextNodeRight.qi), parameterAction, parenthesisDictionary, variableName)
+                    Return ResolveFieldName(EscapeQuotes(contextNodeRight.Value), parameterAction, parenthesisDictionary, variableName)
                 Case SqlTokenKind.EXPRESSION_FIELD_DELIMITER
-                    Return ResolveFieldName(EscapeQuotes(contextNodeRight.qk.qi), parameterAction, parenthesisDictionary, variableName)
+                    Return ResolveFieldName(EscapeQuotes(contextNodeRight.Right.Value), parameterAction, parenthesisDictionary, variableName)
                 Case SqlTokenKind.AS
-                    Return ResolveFieldName(contextNodeRight.qj(), Nothing, parameterAction, parenthesisDictionary, variableName)
+                    Return ResolveFieldName(contextNodeRight.Left, Nothing, parameterAction, parenthesisDictionary, variableName)
             End Select
         End If
 
         ' This is reached only when neither side is a field node.
-        Throw SharepointConnectorException.xq(String.Format(StringLookup.ve(-1842992162), parameterAction))
+        Throw SharepointConnectorException.InvalidArgument(String.Format(StringLookup.ve(-1842992162), parameterAction))
     End Function
 
 
     Private Function GetAliasName(ByVal contextNodeLeft As CommandRequest, ByVal destinationName As String) As String
         ' This returns the escaped text after AS, or Nothing for any other node or for Nothing.
         If contextNodeLeft IsNot Nothing Then
-            Select Case contextNodeLeft.ack
+            Select Case contextNodeLeft.Type
                 Case SqlTokenKind.AS
-                    Return EscapeQuotes(contextNodeLeft.qk.qi)
+                    Return EscapeQuotes(contextNodeLeft.Right.Value)
                 Case Else
                     Return Nothing
             End Select
@@ -315,28 +315,28 @@ Partial Friend NotInheritable Class CamlBuilder
     ''' other side. For a value kind with no matching definition row, it throws after the Select.
     ''' </summary>
     Private Function FindRowEntry(ByVal fieldExpression As CommandRequest, ByVal fieldAlias As String, ByVal destinationName As String) As FieldEntry
-        Select Case fieldExpression.ack
+        Select Case fieldExpression.Type
             Case SqlTokenKind.EXPRESSION_BOOLEAN, SqlTokenKind.EXPRESSION_NUMERIC, SqlTokenKind.EXPRESSION_VARCHAR
                 ' Rows are scanned in table order, and the first row whose key column equals
                 ' fieldAlias wins.
                 For Each row As DataRow In _versionTable.Rows
                     If CStr(row.Item(StringLookup.ve(-1842992217))) = fieldAlias Then
-                        If fieldExpression.ack = SqlTokenKind.EXPRESSION_VARCHAR Then
+                        If fieldExpression.Type = SqlTokenKind.EXPRESSION_VARCHAR Then
                             ' The last argument is True only for string literals. Numbers,
                             ' booleans, parameters, nulls and functions pass False.
-                            Return CreatePendingValue(row, fieldExpression.qi, destinationName, True)
+                            Return CreatePendingValue(row, fieldExpression.Value, destinationName, True)
                         Else
-                            Return CreatePendingValue(row, fieldExpression.qi, destinationName, False)
+                            Return CreatePendingValue(row, fieldExpression.Value, destinationName, False)
                         End If
                     End If
                 Next
             Case SqlTokenKind.EXPRESSION_PARAMETER
                 ' A parameter must exist in the collection before any row is searched.
-                If _parameters Is Nothing OrElse _parameters.Contains(fieldExpression.qi) = False Then Throw SharepointConnectorException.xs(String.Format(StringLookup.ve(-1842992506), fieldExpression.qi, destinationName))
+                If _parameters Is Nothing OrElse _parameters.Contains(fieldExpression.Value) = False Then Throw SharepointConnectorException.InvalidParameter(String.Format(StringLookup.ve(-1842992506), fieldExpression.Value, destinationName))
                 For Each row As DataRow In _versionTable.Rows
                     If CStr(row.Item(StringLookup.ve(-1842992217))) = fieldAlias Then
                         ' The parameter object is passed here, not its Value as in CollectValues.
-                        Return CreatePendingValue(row, _parameters(fieldExpression.qi), destinationName, False)
+                        Return CreatePendingValue(row, _parameters(fieldExpression.Value), destinationName, False)
                     End If
                 Next
             Case SqlTokenKind.EXPRESSION_NULL
@@ -348,7 +348,7 @@ Partial Friend NotInheritable Class CamlBuilder
             Case SqlTokenKind.EXPRESSION_FUNCTION, SqlTokenKind.EXPRESSION_CLIENT_FUNCTION
                 ' Function nodes are accepted only when acn is zero. Otherwise this throws with
                 ' the node kind.
-                If fieldExpression.acn > 0 Then Throw SharepointConnectorException.xn(fieldExpression.ack, destinationName)
+                If fieldExpression.ChildCount() > 0 Then Throw SharepointConnectorException.InvalidCondition(fieldExpression.Type, destinationName)
                 For Each row As DataRow In _versionTable.Rows
                     If CStr(row.Item(StringLookup.ve(-1842992217))) = fieldAlias Then
                         Return CreatePendingValue(row, fieldExpression, destinationName, False)
@@ -359,7 +359,7 @@ Partial Friend NotInheritable Class CamlBuilder
         End Select
 
         ' Reached when a value kind matched but no definition row has this alias.
-        Throw SharepointConnectorException.xo(fieldAlias, destinationName)
+        Throw SharepointConnectorException.FieldNotFound(fieldAlias, destinationName)
     End Function
 
     Private Function FindEntryOrFail(ByVal contextNodeLeft As CommandRequest, ByVal contextNodeRight As CommandRequest, ByVal parameterField As String, ByVal parameterDestination As String) As FieldEntry
@@ -371,7 +371,7 @@ Partial Friend NotInheritable Class CamlBuilder
         If res IsNot Nothing Then Return res
         res = FindRowEntry(contextNodeRight, parameterField, parameterDestination)
         ' This throws when neither side is a value, for example a field compared with a field.
-        If res Is Nothing Then Throw SharepointConnectorException.xq(String.Format(StringLookup.ve(-1842992232), parameterDestination))
+        If res Is Nothing Then Throw SharepointConnectorException.InvalidArgument(String.Format(StringLookup.ve(-1842992232), parameterDestination))
         Return res
     End Function
 

@@ -64,28 +64,16 @@ Partial Friend NotInheritable Class CamlBuilder
     End Function
 
     ' Folder paths are joined with slashes.
-    Private Shared Function hy(ByVal path As String, ByVal segment As String) As String
-        Return path & "/" & segment
-    End Function
-
-    Private Shared Function ia(ByVal path As String, ByVal segment As String) As String
+    Private Shared Function JoinPath(ByVal path As String, ByVal segment As String) As String
         Return path & "/" & segment
     End Function
 
     ' Item ids read from the first column of a fetched table.
-    Private Shared Function hz(ByVal row As DataRow) As Integer
-        Return CInt(row(0))
-    End Function
-
     Private Shared Function RowToId(ByVal row As DataRow) As Integer
         Return CInt(row(0))
     End Function
 
-    Private Shared Function RowToItemId(ByVal row As DataRow) As Integer
-        Return CInt(row(0))
-    End Function
-
-    Private Shared Function ib(ByVal pair As KeyValuePair(Of String, AttachmentEntry)) As AttachmentEntry
+    Private Shared Function SelectEntry(ByVal pair As KeyValuePair(Of String, AttachmentEntry)) As AttachmentEntry
         Return pair.Value
     End Function
 
@@ -203,11 +191,11 @@ Partial Friend NotInheritable Class CamlBuilder
     ''' An attachment of an item, by address; its content is downloaded when read.
     ''' </summary>
     Private NotInheritable Class AttachmentFile
-        Public ja As CamlBuilder
-        Public iz As String
+        Public Owner As CamlBuilder
+        Public Url As String
 
-        Public Function jb() As Byte()
-            Return ja.DownloadContent(iz, False)
+        Public Function Download() As Byte()
+            Return Owner.DownloadContent(Url, False)
         End Function
     End Class
 
@@ -215,10 +203,10 @@ Partial Friend NotInheritable Class CamlBuilder
     ''' A field name, matched against the keys of the selected columns.
     ''' </summary>
     Private NotInheritable Class LookupKey
-        Public ix As String
+        Public FieldName As String
 
-        Public Function iy(ByVal pair As KeyValuePair(Of String, AttachmentEntry)) As Boolean
-            Return String.Compare(pair.Key, ix, True, CultureInfo.InvariantCulture) = 0
+        Public Function Matches(ByVal pair As KeyValuePair(Of String, AttachmentEntry)) As Boolean
+            Return String.Compare(pair.Key, FieldName, True, CultureInfo.InvariantCulture) = 0
         End Function
     End Class
 

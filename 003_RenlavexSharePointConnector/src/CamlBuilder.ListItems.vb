@@ -56,7 +56,7 @@ Partial Friend NotInheritable Class CamlBuilder
 
         Dim optionsDocument As New XmlDocument()
         queryOptions = optionsDocument.CreateElement(StringLookup.ve(-1842991425))
-        queryOptions.InnerXml = StringLookup.ve(-1842993255) & folderOption & StringLookup.ve(-1842994161) & _context.GetSettings().zo().ToString() & StringLookup.ve(-1842991206)
+        queryOptions.InnerXml = StringLookup.ve(-1842993255) & folderOption & StringLookup.ve(-1842994161) & _context.GetSettings().ViewScope.ToString() & StringLookup.ve(-1842991206)
 
         query = Nothing
         ' With neither a value nor a where text, query stays Nothing and GetListItems receives no
@@ -88,9 +88,9 @@ Partial Friend NotInheritable Class CamlBuilder
             query.InnerXml = StringLookup.ve(-1842992047) & whereText & StringLookup.ve(-1842992057)
         End If
 
-        ' IIf evaluates both branches, so ff() is called even when it is not above zero. A value
+        ' IIf evaluates both branches, so LimitNumber is read even when it is not above zero. A value
         ' of zero or less passes Nothing as the row limit.
-        resultNode = _context.GetListsClient().GetListItems(listName, Nothing, query, viewFields, CStr(IIf(_context.GetSettings().ff() > 0, _context.GetSettings().ff(), Nothing)), queryOptions, Nothing)
+        resultNode = _context.GetListsClient().GetListItems(listName, Nothing, query, viewFields, CStr(IIf(_context.GetSettings().LimitNumber > 0, _context.GetSettings().LimitNumber, Nothing)), queryOptions, Nothing)
 
         If resultNode IsNot Nothing Then
             Dim ids As List(Of Integer)
@@ -144,7 +144,7 @@ Partial Friend NotInheritable Class CamlBuilder
         ' Attachments can be selected only with exactly one condition, and it must be on the ID
         ' column. Any other WHERE shape is rejected.
         If conditions.Count <> 1 OrElse conditions.First().Key <> StringLookup.ve(-1842993966) Then
-            Throw SharepointConnectorException.xq(StringLookup.ve(-1842993990))
+            Throw SharepointConnectorException.InvalidArgument(StringLookup.ve(-1842993990))
         End If
 
         ' A non-numeric ID value makes Integer.Parse throw a FormatException.
@@ -167,7 +167,7 @@ Partial Friend NotInheritable Class CamlBuilder
         attachmentsResult = _context.GetListsClient().GetAttachmentCollection(listName, CStr(itemId))
 
         If attachmentsResult Is Nothing Then
-            Throw SharepointConnectorException.xn(StringLookup.ve(-1842991552))
+            Throw SharepointConnectorException.ServiceError(StringLookup.ve(-1842991552))
         End If
 
         ' Every child must be an element, because a non-element child fails the cast. Only
@@ -218,7 +218,7 @@ Partial Friend NotInheritable Class CamlBuilder
         ' Update is never supported for attachments. Only Insert and Delete reach the service
         ' call.
         If CurrentOperation = AttachmentAction.Update Then
-            Throw SharepointConnectorException.xq(StringLookup.ve(-1842993830))
+            Throw SharepointConnectorException.InvalidArgument(StringLookup.ve(-1842993830))
         End If
 
         If CurrentOperation = AttachmentAction.Delete Then
@@ -226,7 +226,7 @@ Partial Friend NotInheritable Class CamlBuilder
             ' A delete needs exactly two conditions. If they are not the ID and name keys, itemId
             ' or deleteName stays Nothing.
             If conditions.Count <> 2 Then
-                Throw SharepointConnectorException.xq(StringLookup.ve(-1842993877))
+                Throw SharepointConnectorException.InvalidArgument(StringLookup.ve(-1842993877))
             End If
 
             For Each condition As KeyValuePair(Of String, FieldEntry) In conditions
@@ -251,7 +251,7 @@ Partial Friend NotInheritable Class CamlBuilder
                 If DirectCast(fieldRow(StringLookup.ve(-1842992217)), String) = StringLookup.ve(-1842993983) Then
 
                     If Not values.ContainsKey(CStr(fieldRow(StringLookup.ve(-1842992217)))) Then
-                        Throw SharepointConnectorException.xo(String.Format(StringLookup.ve(-1842994537), CStr(fieldRow(StringLookup.ve(-1842992217)))))
+                        Throw SharepointConnectorException.InvalidValue(String.Format(StringLookup.ve(-1842994537), CStr(fieldRow(StringLookup.ve(-1842992217)))))
                     End If
 
                 Else
@@ -259,13 +259,13 @@ Partial Friend NotInheritable Class CamlBuilder
                     ' A column with this flag set must be present with a non-empty value.
                     If CBool(fieldRow(StringLookup.ve(-1842994511))) Then
                         If Not values.ContainsKey(CStr(fieldRow(StringLookup.ve(-1842992217)))) OrElse String.IsNullOrEmpty(ToCamlField(values(CStr(fieldRow(StringLookup.ve(-1842992217))))).Value) Then
-                            Throw SharepointConnectorException.xo(String.Format(StringLookup.ve(-1842994537), CStr(fieldRow(StringLookup.ve(-1842992217)))))
+                            Throw SharepointConnectorException.InvalidValue(String.Format(StringLookup.ve(-1842994537), CStr(fieldRow(StringLookup.ve(-1842992217)))))
                         End If
                     End If
 
                     ' A column with this flag set must not be supplied at all.
                     If CBool(fieldRow(StringLookup.ve(-1842994522))) AndAlso values.ContainsKey(CStr(fieldRow(StringLookup.ve(-1842992217)))) Then
-                        Throw SharepointConnectorException.xo(String.Format(StringLookup.ve(-1842994344), CStr(fieldRow(StringLookup.ve(-1842992217)))))
+                        Throw SharepointConnectorException.InvalidValue(String.Format(StringLookup.ve(-1842994344), CStr(fieldRow(StringLookup.ve(-1842992217)))))
                     End If
 
                 End If
@@ -278,7 +278,7 @@ Partial Friend NotInheritable Class CamlBuilder
                         Case StringLookup.ve(-1842993955)
                             attachmentName = ToCamlField(values(CStr(fieldRow(StringLookup.ve(-1842992217))))).Value
                         Case StringLookup.ve(-1842993983)
-                            attachmentContent = DirectCast(values(CStr(fieldRow(StringLookup.ve(-1842992217)))).jm(), Byte())
+                            attachmentContent = DirectCast(values(CStr(fieldRow(StringLookup.ve(-1842992217)))).Value(), Byte())
                     End Select
 
                 End If
@@ -320,7 +320,7 @@ Partial Friend NotInheritable Class CamlBuilder
         contentTypesResult = _context.GetListsClient().GetListContentTypes(listName, Nothing)
 
         If contentTypesResult Is Nothing Then
-            Throw SharepointConnectorException.xn(StringLookup.ve(-1842991552))
+            Throw SharepointConnectorException.ServiceError(StringLookup.ve(-1842991552))
         End If
 
         For Each contentType As XmlElement In contentTypesResult.ChildNodes
@@ -351,7 +351,7 @@ Partial Friend NotInheritable Class CamlBuilder
         Dim viewsResult As XmlNode = _context.GetViewsClient().GetViewCollection(listName)
 
         If viewsResult Is Nothing Then
-            Throw SharepointConnectorException.xn(StringLookup.ve(-1842991552))
+            Throw SharepointConnectorException.ServiceError(StringLookup.ve(-1842991552))
         End If
 
         For Each view As XmlElement In viewsResult.ChildNodes
@@ -406,7 +406,7 @@ Partial Friend NotInheritable Class CamlBuilder
             _context.GetListsClient().GetAttachmentCollection(listName, Convert.ToString(itemId))
 
         If attachmentsResult Is Nothing Then
-            Throw SharepointConnectorException.xn(StringLookup.ve(-1842991552))
+            Throw SharepointConnectorException.ServiceError(StringLookup.ve(-1842991552))
         End If
 
         For Each fileWithContent As XmlElement In attachmentsResult.ChildNodes
@@ -414,22 +414,22 @@ Partial Friend NotInheritable Class CamlBuilder
             If fileWithContent.Name = StringLookup.ve(-1842993813) Then
 
                 Dim file As AttachmentFile = New AttachmentFile()
-                file.ja = Me
-                file.iz = fileWithContent.InnerText
+                file.Owner = Me
+                file.Url = fileWithContent.InnerText
 
                 ' The filter compares against the file name part of the URL, case-insensitively
                 ' and with the invariant culture. A Nothing name keeps every attachment.
                 If attachmentName IsNot Nothing _
-                    AndAlso String.Compare(attachmentName, Path.GetFileName(file.iz), True, CultureInfo.InvariantCulture) <> 0 _
+                    AndAlso String.Compare(attachmentName, Path.GetFileName(file.Url), True, CultureInfo.InvariantCulture) <> 0 _
                     Then Continue For
 
                 If includeContent Then
 
-                    _versionTable.Rows.Add(file.iz, Path.GetFileName(file.iz), itemId, New Func(Of Byte())(AddressOf file.jb))
+                    _versionTable.Rows.Add(file.Url, Path.GetFileName(file.Url), itemId, New Func(Of Byte())(AddressOf file.Download))
 
                 Else
 
-                    _versionTable.Rows.Add(file.iz, Path.GetFileName(file.iz), itemId)
+                    _versionTable.Rows.Add(file.Url, Path.GetFileName(file.Url), itemId)
 
                 End If
 
@@ -446,7 +446,7 @@ Partial Friend NotInheritable Class CamlBuilder
 
         ' Only check-in types 0, 1 and 2 are accepted.
         If checkInType < 0 Or checkInType > 2 Then
-            Throw SharepointConnectorException.xq(StringLookup.ve(-1842993780))
+            Throw SharepointConnectorException.InvalidArgument(StringLookup.ve(-1842993780))
         End If
 
         Return _context.GetListsClient().CheckInFile(pageUrl, comment, checkInType.ToString())
@@ -484,23 +484,23 @@ Partial Friend NotInheritable Class CamlBuilder
 
             ' The segment and the regex-escaped cumulative path are values in the lookup query, so
             ' their quotes are doubled. listName goes into the format as it is.
-            folders = FetchTableDetailed(StringLookup.ve(-1842988296), String.Format(StringLookup.ve(-1842988306), listName, Helper.SqlEscape(segments(index)), Helper.SqlEscape(Regex.Escape(currentPath.Aggregate(New Func(Of String, String, String)(AddressOf hy))))), _context, _parameters, CommandBehavior.Default)
+            folders = FetchTableDetailed(StringLookup.ve(-1842988296), String.Format(StringLookup.ve(-1842988306), listName, Helper.SqlEscape(segments(index)), Helper.SqlEscape(Regex.Escape(currentPath.Aggregate(New Func(Of String, String, String)(AddressOf JoinPath))))), _context, _parameters, CommandBehavior.Default)
 
             Using folders
 
-                ids = folders.AsEnumerable().Select(New Func(Of DataRow, Integer)(AddressOf hz)).ToList()
+                ids = folders.AsEnumerable().Select(New Func(Of DataRow, Integer)(AddressOf RowToId)).ToList()
 
                 ' A missing level is created and the loop moves on to the next segment. Using
                 ' still disposes the table.
                 If ids.Count = 0 Then
-                    Me.UpdateListItem(listName, currentPath.Aggregate(New Func(Of String, String, String)(AddressOf ia)), contentTypeId)
+                    Me.UpdateListItem(listName, currentPath.Aggregate(New Func(Of String, String, String)(AddressOf JoinPath)), contentTypeId)
                     Continue For
                 End If
 
                 ' An existing final level throws, so the call fails when the whole path already
                 ' exists.
                 If index = segments.Length - 1 Then
-                    Throw SharepointConnectorException.xn(StringLookup.ve(-1842988395))
+                    Throw SharepointConnectorException.ServiceError(StringLookup.ve(-1842988395))
                 End If
 
             End Using
@@ -537,7 +537,7 @@ Partial Friend NotInheritable Class CamlBuilder
         Dim response As XmlNode = _context.GetListsClient().UpdateListItems(listName, batch)
 
         If response Is Nothing Then
-            Throw SharepointConnectorException.xn(StringLookup.ve(-1842991552))
+            Throw SharepointConnectorException.ServiceError(StringLookup.ve(-1842991552))
         End If
 
         Dim namespaces As New XmlNamespaceManager(response.OwnerDocument.NameTable)
@@ -557,11 +557,11 @@ Partial Friend NotInheritable Class CamlBuilder
                 Case StringLookup.ve(-1842995053)
                     ' Accepted without raising an error.
                 Case StringLookup.ve(-1842988092)
-                    Throw SharepointConnectorException.xn(String.Format(StringLookup.ve(-1842995070), errorCode.InnerText, StringLookup.ve(-1842988105)))
+                    Throw SharepointConnectorException.ServiceError(String.Format(StringLookup.ve(-1842995070), errorCode.InnerText, StringLookup.ve(-1842988105)))
                 Case StringLookup.ve(-1842988938)
-                    Throw SharepointConnectorException.xn(String.Format(StringLookup.ve(-1842995070), errorCode.InnerText, StringLookup.ve(-1842988959)))
+                    Throw SharepointConnectorException.ServiceError(String.Format(StringLookup.ve(-1842995070), errorCode.InnerText, StringLookup.ve(-1842988959)))
                 Case Else
-                    Throw SharepointConnectorException.xn(String.Format(StringLookup.ve(-1842995070), errorCode.InnerText, errorText.InnerText))
+                    Throw SharepointConnectorException.ServiceError(String.Format(StringLookup.ve(-1842995070), errorCode.InnerText, errorText.InnerText))
             End Select
 
         End If

@@ -18,16 +18,16 @@ Partial Friend NotInheritable Class CamlBuilder
         Dim cached As ListCache
         ' The key includes the caller-supplied contentTypeName, hashed before this method may
         ' overwrite it. A later call must pass the same input value to hit this entry.
-        Dim cacheKey As Integer = HashValue(connection.GetSettings().ez()) Xor HashValue(connection.GetSettings().fa()) Xor HashValue(listName) Xor HashValue(viewName) Xor HashValue(includeFields) Xor HashValue(contentTypeName) Xor 623572389
+        Dim cacheKey As Integer = HashValue(connection.GetSettings().ServerName()) Xor HashValue(connection.GetSettings().SiteName()) Xor HashValue(listName) Xor HashValue(viewName) Xor HashValue(includeFields) Xor HashValue(contentTypeName) Xor 623572389
         cached = Nothing
         ' On a hit that holds a table, only contentTypeName and listVersion are refreshed from the
         ' cache. listTitle and resolvedViewName are left as the caller passed them.
-        If ListCache.fy(cacheKey, cached, connection.GetSettings().fg()) Then
-            If cached.aae() IsNot Nothing Then
-                cached.aag()
-                contentTypeName = cached.aad()
-                listVersion = cached.fz()
-                Return cached.aae()
+        If ListCache.Resolve(cacheKey, cached, connection.GetSettings().CacheTimeout) Then
+            If cached.Table() IsNot Nothing Then
+                cached.Touch()
+                contentTypeName = cached.ContentTypeName()
+                listVersion = cached.ListId()
+                Return cached.Table()
             End If
         End If
         Dim contentTypeId As String = Nothing
@@ -139,7 +139,7 @@ Partial Friend NotInheritable Class CamlBuilder
         table.ExtendedProperties.Add(StringLookup.ve(-1842993723), listId.ToString(StringLookup.ve(-1842990908)))
         ' The table is stored under the key computed from the input values. The content-type name
         ' and version resolved during this call are stored with it.
-        ListCache.fy(cacheKey, table, contentTypeName, listVersion, listId)
+        ListCache.Resolve(cacheKey, table, contentTypeName, listVersion, listId)
         Return table
     End Function
 
@@ -355,14 +355,14 @@ Partial Friend NotInheritable Class CamlBuilder
     ''' </summary>
     Private Function ResolveFieldName(ByVal fieldName As String, ByVal listName As String, ByVal entries As Dictionary(Of String, AttachmentEntry), ByRef fieldType As String) As String
         Dim key As New LookupKey()
-        key.ix = fieldName
-        Dim searchName As String = key.ix.Replace(StringLookup.ve(-1842987684), String.Empty)
+        key.FieldName = fieldName
+        Dim searchName As String = key.FieldName.Replace(StringLookup.ve(-1842987684), String.Empty)
         If entries IsNot Nothing Then
             ' When an entry matches and its value is non-empty, the entry's name replaces the
             ' caller's name for the search.
-            Dim entry As AttachmentEntry = entries.Where(New Func(Of KeyValuePair(Of String, AttachmentEntry), Boolean)(AddressOf key.iy)).Select(New Func(Of KeyValuePair(Of String, AttachmentEntry), AttachmentEntry)(AddressOf ib)).FirstOrDefault()
-            If entry IsNot Nothing AndAlso Not String.IsNullOrEmpty(entry.jg()) Then
-                searchName = entry.jf().Replace(StringLookup.ve(-1842987684), String.Empty)
+            Dim entry As AttachmentEntry = entries.Where(New Func(Of KeyValuePair(Of String, AttachmentEntry), Boolean)(AddressOf key.Matches)).Select(New Func(Of KeyValuePair(Of String, AttachmentEntry), AttachmentEntry)(AddressOf SelectEntry)).FirstOrDefault()
+            If entry IsNot Nothing AndAlso Not String.IsNullOrEmpty(entry.AliasName()) Then
+                searchName = entry.InternalName().Replace(StringLookup.ve(-1842987684), String.Empty)
             End If
         End If
         For Each row As DataRow In _versionTable.Rows
@@ -371,7 +371,7 @@ Partial Friend NotInheritable Class CamlBuilder
                 Return CStr(row(StringLookup.ve(-1842992217)))
             End If
         Next
-        Throw Renlavex.SharePointConnector.Data.SharepointConnectorException.xo(key.ix, listName)
+        Throw Renlavex.SharePointConnector.Data.SharepointConnectorException.FieldNotFound(key.FieldName, listName)
     End Function
 
     ''' <summary>

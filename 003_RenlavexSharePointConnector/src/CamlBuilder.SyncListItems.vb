@@ -106,7 +106,7 @@ Partial Friend NotInheritable Class CamlBuilder
                         End Using
                     Else
                         Using table As DataTable = FetchTableDetailed(StringLookup.GetString(-1842994666), String.Format(StringLookup.GetString(-1842994470), property1, keyCondition.ToString()), _context, _parameters, CommandBehavior.Default)
-                            idsList = table.AsEnumerable().Select(New Func(Of DataRow, Integer)(AddressOf RowToItemId)).ToList()
+                            idsList = table.AsEnumerable().Select(New Func(Of DataRow, Integer)(AddressOf RowToId)).ToList()
                         End Using
                     End If
                 End If

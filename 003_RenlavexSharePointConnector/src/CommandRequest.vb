@@ -72,10 +72,6 @@ Partial Friend NotInheritable Class CommandRequest
         Return Type
     End Function
 
-    Public Function ack() As SqlTokenKind
-        Return Type
-    End Function
-
     Public Function TokenKind() As SqlTokenKind
         Return Type
     End Function
@@ -92,10 +88,6 @@ Partial Friend NotInheritable Class CommandRequest
         Return Left
     End Function
 
-    Public Function qj() As CommandRequest
-        Return Left
-    End Function
-
     Public Function GetSubCommand() As CommandRequest
         Return Left
     End Function
@@ -104,19 +96,11 @@ Partial Friend NotInheritable Class CommandRequest
         Return Right
     End Function
 
-    Public Function qk() As CommandRequest
-        Return Right
-    End Function
-
     Public Function GetNextCommand() As CommandRequest
         Return Right
     End Function
 
     Public Function Text() As String
-        Return Value
-    End Function
-
-    Public Function qi() As String
         Return Value
     End Function
 
@@ -133,10 +117,6 @@ Partial Friend NotInheritable Class CommandRequest
     ''' </summary>
     Public Function ChildCount() As Integer
         Return If(Left Is Nothing, 0, 1 + Left.ChildCount()) + If(Right Is Nothing, 0, 1 + Right.ChildCount())
-    End Function
-
-    Public Function acn() As Integer
-        Return ChildCount()
     End Function
 
 #End Region

@@ -47,7 +47,7 @@ Friend NotInheritable Class DoubleTypeConverter
                     End If
 
                     'Throw an exception that the string is not convertable to a double
-                    Throw SharepointConnectorException.xr(StringLookup.ve(-1842983805))
+                    Throw SharepointConnectorException.ConversionFailed(StringLookup.ve(-1842983805))
                 Else
                     ' An empty string is treated as no value, not as zero.
                     Return System.DBNull.Value
@@ -72,7 +72,7 @@ Friend NotInheritable Class DoubleTypeConverter
                         Return Convert.ChangeType(source, TypeCode.Double)
                     Case Else
                         'Throw an exception that source cant be converted to a double.
-                        Throw SharepointConnectorException.xr(String.Format(StringLookup.ve(-1842983608), source.GetType().Name))
+                        Throw SharepointConnectorException.ConversionFailed(String.Format(StringLookup.ve(-1842983608), source.GetType().Name))
                 End Select
             End If
         End If
@@ -121,12 +121,12 @@ Friend NotInheritable Class DoubleTypeConverter
             If Not IsDBNull(row(StringLookup.ve(-1842990837))) Then
                 ' Bounds are inclusive, so a value equal to min or max passes.
                 If numval < min Then
-                    Throw SharepointConnectorException.xo(String.Format(StringLookup.ve(-1842983665), CStr(row(StringLookup.ve(-1842992217))), columnName, min))
+                    Throw SharepointConnectorException.InvalidValue(String.Format(StringLookup.ve(-1842983665), CStr(row(StringLookup.ve(-1842992217))), columnName, min))
                 End If
             End If
             If Not IsDBNull(row(StringLookup.ve(-1842990595))) Then
                 If numval > max Then
-                    Throw SharepointConnectorException.xo(String.Format(StringLookup.ve(-1842983473), CStr(row(StringLookup.ve(-1842992217))), columnName, max))
+                    Throw SharepointConnectorException.InvalidValue(String.Format(StringLookup.ve(-1842983473), CStr(row(StringLookup.ve(-1842992217))), columnName, max))
                 End If
             End If
             'precision validation
@@ -135,7 +135,7 @@ Friend NotInheritable Class DoubleTypeConverter
                 ' rejected because its rounded text differs. Math.Round accepts only 0 to 15
                 ' places.
                 If Math.Round(numval, CInt(row(StringLookup.ve(-1842991014)))).ToString() <> numval.ToString() Then
-                    Throw SharepointConnectorException.xo(String.Format(StringLookup.ve(-1842983537), CStr(row(StringLookup.ve(-1842992217))), columnName, CInt(row(StringLookup.ve(-1842991014)))))
+                    Throw SharepointConnectorException.InvalidValue(String.Format(StringLookup.ve(-1842983537), CStr(row(StringLookup.ve(-1842992217))), columnName, CInt(row(StringLookup.ve(-1842991014)))))
                 End If
             End If
         End If

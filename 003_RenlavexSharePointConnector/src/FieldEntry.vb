@@ -25,13 +25,6 @@ Friend NotInheritable Class FieldEntry
         Return _value
     End Function
 
-    ''' <summary>
-    ''' The value, under the name the attachment writer uses.
-    ''' </summary>
-    Public Function jm() As Object
-        Return _value
-    End Function
-
     Public Function RowIndex() As Integer
         Return _rowIndex
     End Function
@@ -65,11 +58,7 @@ Friend NotInheritable Class AttachmentEntry
         Return _column
     End Function
 
-    Public Function jf() As String
-        Return _column
-    End Function
-
-    Public Function jg() As String
+    Public Function AliasName() As String
         Return _alias
     End Function
 

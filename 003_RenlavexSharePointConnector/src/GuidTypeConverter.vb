@@ -40,7 +40,7 @@ Friend NotInheritable Class GuidTypeConverter
       If IsDBNull(value) Then
         Return value
       Else
-        Throw SharepointConnectorException.xr(String.Format("Cannot convert value of type {0} to a SharePointGuidField", value.GetType().Name))
+        Throw SharepointConnectorException.ConversionFailed(String.Format("Cannot convert value of type {0} to a SharePointGuidField", value.GetType().Name))
       End If
     End If
   End Function

@@ -54,7 +54,7 @@ Friend NotInheritable Class IntArrayTypeConverter
             If Int32.TryParse(item.Trim, conv) Then
               result.Add(conv)
             Else
-              Throw SharepointConnectorException.xr("The specified value cannot be converted to a MultiChoiceList")
+              Throw SharepointConnectorException.ConversionFailed("The specified value cannot be converted to a MultiChoiceList")
             End If
           Next
 
@@ -69,10 +69,10 @@ Friend NotInheritable Class IntArrayTypeConverter
           ' caught here.
           Return CType(value, System.Collections.IEnumerable).Cast(Of Int32)().ToArray
         Catch icex As InvalidCastException
-          Throw SharepointConnectorException.xr("One or more items in the enumerable could not be converted to an Integer")
+          Throw SharepointConnectorException.ConversionFailed("One or more items in the enumerable could not be converted to an Integer")
         End Try
       Else
-        Throw SharepointConnectorException.xr(String.Format("Cannot convert value of type {0} to a SharePointMultiChoiceListField", value.GetType().Name))
+        Throw SharepointConnectorException.ConversionFailed(String.Format("Cannot convert value of type {0} to a SharePointMultiChoiceListField", value.GetType().Name))
       End If
     End If
   End Function
@@ -92,7 +92,7 @@ Friend NotInheritable Class IntArrayTypeConverter
         If Int32.TryParse(vals(idx), conv) Then
           result.Add(conv)
         Else
-          Throw SharepointConnectorException.xr("Invalid SharePoint MultiChoiceListField value")
+          Throw SharepointConnectorException.ConversionFailed("Invalid SharePoint MultiChoiceListField value")
         End If
       Next
 

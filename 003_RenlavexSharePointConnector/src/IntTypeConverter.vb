@@ -26,7 +26,7 @@ Friend Class IntTypeConverter
         Dim i As Int32
 
         If Not Int32.TryParse(s, i) Then
-          Throw SharepointConnectorException.xr("Cannot convert value to SharePointIntegerField")
+          Throw SharepointConnectorException.ConversionFailed("Cannot convert value to SharePointIntegerField")
         End If
 
         Return i
@@ -43,7 +43,7 @@ Friend Class IntTypeConverter
         Case TypeCode.SByte, TypeCode.Byte, TypeCode.Int16, TypeCode.UInt16
           Return Convert.ChangeType(value, TypeCode.Int32)
         Case Else
-          Throw SharepointConnectorException.xr(String.Format("Cannot convert value of type {0} to a SharePointIntegerField", value.GetType.Name))
+          Throw SharepointConnectorException.ConversionFailed(String.Format("Cannot convert value of type {0} to a SharePointIntegerField", value.GetType.Name))
       End Select
     End If
   End Function
@@ -56,7 +56,7 @@ Friend Class IntTypeConverter
         Return i
       End If
 
-      Throw SharepointConnectorException.xr("Invalid SharePoint IntegerField value")
+      Throw SharepointConnectorException.ConversionFailed("Invalid SharePoint IntegerField value")
     Else
       Return DBNull.Value
     End If
@@ -73,11 +73,11 @@ Friend Class IntTypeConverter
       End If
 
       If Not IsDBNull(datarow("MinValue")) AndAlso i < CType(datarow("MinValue"), Int32) Then
-        Throw SharepointConnectorException.xo(String.Format("Value entered in field ""{0}"" is less than the minimun allowed value ({2}) for SharePoint field ""{1}""", CStr(datarow("Name")), sharepointFieldName, CType(datarow("MinValue"), Int32)))
+        Throw SharepointConnectorException.InvalidValue(String.Format("Value entered in field ""{0}"" is less than the minimun allowed value ({2}) for SharePoint field ""{1}""", CStr(datarow("Name")), sharepointFieldName, CType(datarow("MinValue"), Int32)))
       End If
 
       If Not IsDBNull(datarow("MaxValue")) AndAlso i > CType(datarow("MaxValue"), Int32) Then
-        Throw SharepointConnectorException.xo(String.Format("Value entered in field ""{0}"" is greater than the maximum allowed value ({2}) for SharePoint field ""{1}""", CStr(datarow("Name")), sharepointFieldName, CType(datarow("MaxValue"), Int32)))
+        Throw SharepointConnectorException.InvalidValue(String.Format("Value entered in field ""{0}"" is greater than the maximum allowed value ({2}) for SharePoint field ""{1}""", CStr(datarow("Name")), sharepointFieldName, CType(datarow("MaxValue"), Int32)))
       End If
     End If
 

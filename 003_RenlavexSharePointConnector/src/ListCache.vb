@@ -42,14 +42,6 @@ Friend NotInheritable Class ListCache
         End SyncLock
     End Sub
 
-    Public Shared Function fy(ByVal key As Integer, ByRef entry As ListCache, ByVal timeout As Integer) As Boolean
-        Return Resolve(key, entry, timeout)
-    End Function
-
-    Public Shared Sub fy(ByVal key As Integer, ByVal table As DataTable, ByVal contentTypeName As String, ByVal listId As String, ByVal listGuid As Guid)
-        Resolve(key, table, contentTypeName, listId, listGuid)
-    End Sub
-
     ''' <summary>
     ''' Drops every entry of the list, so its fields are read again.
     ''' </summary>
@@ -65,23 +57,15 @@ Friend NotInheritable Class ListCache
         _touched = Now
     End Sub
 
-    Public Sub aag()
-        Touch()
-    End Sub
-
-    Public Function aae() As DataTable
+    Public Function Table() As DataTable
         Return _table
     End Function
 
-    Public Function aad() As String
+    Public Function ContentTypeName() As String
         Return _contentTypeName
     End Function
 
     Public Function ListId() As String
-        Return _listId
-    End Function
-
-    Public Function fz() As String
         Return _listId
     End Function
 End Class

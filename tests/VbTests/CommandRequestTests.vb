@@ -71,7 +71,7 @@ Public Class CommandRequestTests
         Assert.Equal(3, list.Right.Left.ChildCount)
         Assert.Equal(SqlTokenKind.EXPRESSION_CLIENT_FUNCTION, list.Right.Right.Left.Type)
         Assert.Equal("NOW()", list.Right.Right.Right.FunctionName())
-        Assert.Equal(0, list.Right.Right.Right.acn)
+        Assert.Equal(0, list.Right.Right.Right.ChildCount())
     End Sub
 
     <Fact>

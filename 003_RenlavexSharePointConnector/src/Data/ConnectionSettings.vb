@@ -75,26 +75,6 @@ Friend NotInheritable Class ConnectionSettings
         Return SubSite
     End Function
 
-    Public Function ez() As String
-        Return ServerName()
-    End Function
-
-    Public Function fa() As String
-        Return SiteName()
-    End Function
-
-    Public Function fg() As Integer
-        Return CacheTimeout
-    End Function
-
-    Public Function ff() As Integer
-        Return LimitNumber
-    End Function
-
-    Public Function zo() As RecursiveModeEnum
-        Return ViewScope
-    End Function
-
 #End Region
 
 #Region " Written by the connection-string parser "

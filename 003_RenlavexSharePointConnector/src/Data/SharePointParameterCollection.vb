@@ -20,7 +20,7 @@ Public NotInheritable Class SharePointParameterCollection
     ''' </summary>
     Public Overrides Function Add(value As Object) As Integer
         If Not TypeOf value Is SharePointParameter Then
-            Throw SharepointConnectorException.xs(My.Resources.arg_can_add_only_sharepoint_parameters)
+            Throw SharepointConnectorException.InvalidParameter(My.Resources.arg_can_add_only_sharepoint_parameters)
         End If
         Return Add(DirectCast(value, SharePointParameter))
     End Function
@@ -28,19 +28,19 @@ Public NotInheritable Class SharePointParameterCollection
     Public Overloads Function Add(parameter As SharePointParameter) As Integer
         ' An empty name is rejected here because the prefix check below reads its first character.
         If String.IsNullOrEmpty(parameter.ParameterName) Then
-            Throw SharepointConnectorException.xs(My.Resources.arg_parameter_must_have_a_name)
+            Throw SharepointConnectorException.InvalidParameter(My.Resources.arg_parameter_must_have_a_name)
         End If
 
         Select Case parameter.ParameterName(0)
             Case "@"c, "?"c
 
             Case Else
-                Throw SharepointConnectorException.xs(My.Resources.arg_parameter_has_invalid_name)
+                Throw SharepointConnectorException.InvalidParameter(My.Resources.arg_parameter_has_invalid_name)
         End Select
 
         ' A duplicate name is refused rather than replacing the existing entry.
         If IndexOf(parameter.ParameterName) >= 0 Then
-            Throw SharepointConnectorException.xs(My.Resources.arg_parameter_has_duplicate_name)
+            Throw SharepointConnectorException.InvalidParameter(My.Resources.arg_parameter_has_duplicate_name)
         End If
 
         _parameterList.Add(parameter)
@@ -150,22 +150,22 @@ Public NotInheritable Class SharePointParameterCollection
     Public Overrides Sub Insert(index As Integer, value As Object)
         Dim param As DbParameter = TryCast(value, SharePointParameter)
         If param Is Nothing Then
-            Throw SharepointConnectorException.xs(My.Resources.arg_can_add_only_sharepoint_parameters)
+            Throw SharepointConnectorException.InvalidParameter(My.Resources.arg_can_add_only_sharepoint_parameters)
         End If
 
         If String.IsNullOrEmpty(param.ParameterName) Then
-            Throw SharepointConnectorException.xs(My.Resources.arg_parameter_must_have_a_name)
+            Throw SharepointConnectorException.InvalidParameter(My.Resources.arg_parameter_must_have_a_name)
         End If
 
         Select Case param.ParameterName(0)
             Case "@"c, "?"c
 
             Case Else
-                Throw SharepointConnectorException.xs(My.Resources.arg_parameter_has_invalid_name)
+                Throw SharepointConnectorException.InvalidParameter(My.Resources.arg_parameter_has_invalid_name)
         End Select
 
         If IndexOf(param.ParameterName) >= 0 Then
-            Throw SharepointConnectorException.xs(My.Resources.arg_parameter_has_duplicate_name)
+            Throw SharepointConnectorException.InvalidParameter(My.Resources.arg_parameter_has_duplicate_name)
         End If
 
         _parameterList.Insert(index, param)

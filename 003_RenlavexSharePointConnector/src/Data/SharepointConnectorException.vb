@@ -32,20 +32,20 @@ Public NotInheritable Class SharepointConnectorException
         Return Make(String.Format("Unexpected {0} in the statement; expected {1}.", token, expected))
     End Function
 
-    Friend Shared Function xn(ByVal token As SqlTokenKind, ByVal detail As String) As System.Exception
+    Friend Shared Function InvalidCondition(ByVal token As SqlTokenKind, ByVal detail As String) As System.Exception
         Return Make(String.Format("The {0} condition is not valid: {1}", token, detail))
     End Function
 
-    Public Shared Function xn(ByVal fieldName As String, ByVal detail As String) As System.Exception
+    Public Shared Function InvalidCondition(ByVal fieldName As String, ByVal detail As String) As System.Exception
         Return Make(String.Format("The condition on {0} is not valid: {1}", fieldName, detail))
     End Function
 
-    Public Shared Function xo(ByVal fieldName As String, ByVal listName As String) As System.Exception
+    Public Shared Function FieldNotFound(ByVal fieldName As String, ByVal listName As String) As System.Exception
         Return Make(String.Format("The field {0} was not found in {1}.", fieldName, listName))
     End Function
 
     Public Shared Function CreateInvalidFieldNameError(ByVal fieldName As String, ByVal listName As String) As System.Exception
-        Return xo(fieldName, listName)
+        Return FieldNotFound(fieldName, listName)
     End Function
 
     Public Shared Function CannotFindSharePointField(ByVal fieldName As String, ByVal detail As String) As System.Exception
@@ -142,23 +142,15 @@ Public NotInheritable Class SharepointConnectorException
         Return Make(message)
     End Function
 
-    Public Shared Function xn(ByVal message As String) As System.Exception
+    Public Shared Function InvalidValue(ByVal message As String) As System.Exception
         Return Make(message)
     End Function
 
-    Public Shared Function xo(ByVal message As String) As System.Exception
+    Public Shared Function InvalidArgument(ByVal message As String) As System.Exception
         Return Make(message)
     End Function
 
-    Public Shared Function xq(ByVal message As String) As System.Exception
-        Return Make(message)
-    End Function
-
-    Public Shared Function xr(ByVal message As String) As System.Exception
-        Return Make(message)
-    End Function
-
-    Public Shared Function xs(ByVal message As String) As System.Exception
+    Public Shared Function InvalidParameter(ByVal message As String) As System.Exception
         Return Make(message)
     End Function
 
