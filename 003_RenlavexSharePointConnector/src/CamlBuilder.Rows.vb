@@ -297,7 +297,7 @@ Partial Friend NotInheritable Class CamlBuilder
   End If
  End Function
 
- Public Function PageSizeValue() As Integer
+ Public Function LastInsertedId() As Integer
   Return _lastRowIndex
  End Function
 

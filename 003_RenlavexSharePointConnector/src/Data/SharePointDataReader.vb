@@ -21,7 +21,7 @@ Public NotInheritable Class SharePointDataReader
         _behavior = behavior
         ' The builder reports -1 when it counted nothing.
         _recordsAffected = Math.Max(0, source.VisibleRowCount())
-        _lastInsertedId = source.PageSizeValue()
+        _lastInsertedId = source.LastInsertedId()
     End Sub
 
     Private ReadOnly Property Source() As CamlBuilder
