@@ -567,15 +567,15 @@ Partial Friend NotInheritable Class CamlBuilder
         End If
 
         _changeCount = 1
-        ' _lastRowIndex stays 0 when the response has no result row or no ID attribute.
-        _lastRowIndex = 0
+        ' _lastInsertedId stays 0 when the response has no result row or no ID attribute.
+        _lastInsertedId = 0
 
         resultRow = response.SelectSingleNode(StringLookup.ve(-1842994851), namespaces)
 
         If resultRow IsNot Nothing Then
             idAttribute = resultRow.Attributes(StringLookup.ve(-1842994869))
             If idAttribute IsNot Nothing Then
-                _lastRowIndex = CInt(idAttribute.Value)
+                _lastInsertedId = CInt(idAttribute.Value)
             End If
         End If
 

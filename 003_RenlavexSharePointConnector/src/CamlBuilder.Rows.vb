@@ -298,7 +298,7 @@ Partial Friend NotInheritable Class CamlBuilder
  End Function
 
  Public Function LastInsertedId() As Integer
-  Return _lastRowIndex
+  Return _lastInsertedId
  End Function
 
 #End Region

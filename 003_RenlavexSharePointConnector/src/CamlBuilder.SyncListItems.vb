@@ -113,7 +113,7 @@ Partial Friend NotInheritable Class CamlBuilder
             End If
         End If
 
-        ' Update or delete with no matching ids leaves _changeCount and _lastRowIndex unchanged.
+        ' Update or delete with no matching ids leaves _changeCount and _lastInsertedId unchanged.
         If CurrentOperation <> AttachmentAction.Create Then
             If idsList Is Nothing OrElse idsList.Count = 0 Then
                 Return
@@ -258,15 +258,15 @@ Partial Friend NotInheritable Class CamlBuilder
 
         If CurrentOperation = AttachmentAction.Create Then
             ' On create, the count is the number of rows sent, even when the tolerated error
-            ' occurred. _lastRowIndex is the id on the last result node, or 0 when there is none.
+            ' occurred. _lastInsertedId is the id on the last result node, or 0 when there is none.
             _changeCount = userProfilesCol.Count
-            _lastRowIndex = 0
+            _lastInsertedId = 0
             Dim resultNodes As XmlNodeList = result.SelectNodes(StringLookup.GetString(-1842994851), nsManager)
             If resultNodes IsNot Nothing AndAlso resultNodes.Count > 0 Then
                 Dim lastNode As XmlNode = resultNodes.Item(resultNodes.Count - 1)
                 Dim idAttribute As XmlAttribute = lastNode.Attributes(StringLookup.GetString(-1842994869))
                 If idAttribute IsNot Nothing Then
-                    _lastRowIndex = CInt(idAttribute.Value)
+                    _lastInsertedId = CInt(idAttribute.Value)
                 End If
             End If
         ElseIf Not continueOnError Then

@@ -21,7 +21,7 @@ Partial Friend NotInheritable Class CamlBuilder
     Private _rowCount As Integer = -1
     Private _columnCount As Integer = -1
     Private _changeCount As Integer = 0
-    Private _lastRowIndex As Integer = 0
+    Private _lastInsertedId As Integer = 0
     Private Behavior As CommandBehavior = CommandBehavior.Default
     Private _isPrepared As Boolean = False
 #End Region
