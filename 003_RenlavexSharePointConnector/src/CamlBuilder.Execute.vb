@@ -91,10 +91,10 @@ Partial Friend NotInheritable Class CamlBuilder
                     ' Stored procedure calls require the standard product check before running.
                     LicenseChecker.CheckProduct(ConnectionMode.Standard)
                     Me.CurrentOperation = AttachmentAction.ExecutingSP
-                    ExecuteCommand(cmd)
+                    ExecuteStoredProcedure(cmd)
                 Case SqlTokenKind.USE
                     Me.CurrentOperation = AttachmentAction.UseDatabase
-                    ProcessRequest(cmd)
+                    UseDatabase(cmd)
                 Case SqlTokenKind.LAST_INSERT_ID
                     Me.CurrentOperation = AttachmentAction.Function
                     Me.BuildIdTable(Me._context.GetPageIndex())

@@ -10,7 +10,7 @@ Partial Friend NotInheritable Class CamlBuilder
 
 #Region "SELECT"
 
-    Private Sub ProcessRequest(request As CommandRequest)
+    Private Sub UseDatabase(request As CommandRequest)
 
         Dim viewName As String
         Dim listName As String = Nothing
@@ -384,7 +384,7 @@ Partial Friend NotInheritable Class CamlBuilder
 
     End Sub
 
-    Private Sub DeleteAttachment2(listName As String, itemId As Integer, attachmentName As String)
+    Private Sub DeleteAttachment(listName As String, itemId As Integer, attachmentName As String)
 
         _context.GetListsClient().DeleteAttachment(listName, Convert.ToString(itemId), attachmentName)
 
@@ -442,7 +442,7 @@ Partial Friend NotInheritable Class CamlBuilder
 
     End Sub
 
-    Private Function CheckInFile2(pageUrl As String, comment As String, checkInType As Integer) As Boolean
+    Private Function CheckInFile(pageUrl As String, comment As String, checkInType As Integer) As Boolean
 
         ' Only check-in types 0, 1 and 2 are accepted.
         If checkInType < 0 Or checkInType > 2 Then

@@ -3,7 +3,7 @@ Imports Renlavex.SharePointConnector.Data
 
 Partial Friend NotInheritable Class CamlBuilder : Implements IDisposable
 
-    Private Sub ExecuteCommand(ByVal commandRequest As CommandRequest)
+    Private Sub ExecuteStoredProcedure(ByVal commandRequest As CommandRequest)
         Dim checkOutDate As DateTime
         Dim context As New RequestContext()
         context.Owner = Me
@@ -57,7 +57,7 @@ Partial Friend NotInheritable Class CamlBuilder : Implements IDisposable
                 ' The attachment address is built from the site URL, list id, item id and file
                 ' name. The file name is not URI-escaped here, unlike in the upload and copy
                 ' commands.
-                DeleteAttachment2(url, itemId, SiteUrlProvider.GetSiteUrl() & StringLookup.GetString(-1842997707) & listId & StringLookup.GetString(-1842994932) & CStr(itemId) & StringLookup.GetString(-1842997707) & fileName)
+                DeleteAttachment(url, itemId, SiteUrlProvider.GetSiteUrl() & StringLookup.GetString(-1842997707) & listId & StringLookup.GetString(-1842994932) & CStr(itemId) & StringLookup.GetString(-1842997707) & fileName)
                 _changeCount = 1
             Case StringLookup.GetString(-1842994696)
                 Dim url As String
@@ -359,7 +359,7 @@ Partial Friend NotInheritable Class CamlBuilder : Implements IDisposable
                 LoadListId(url, listId)
                 listId = listId.Trim("/"c)
                 ' The check-in type is passed through as an Integer, without a range check here.
-                checkedIn = CheckInFile2(SiteUrlProvider.GetSiteUrl() & StringLookup.GetString(-1842997707) & listId & StringLookup.GetString(-1842997707) & fileName, comment, checkInType)
+                checkedIn = CheckInFile(SiteUrlProvider.GetSiteUrl() & StringLookup.GetString(-1842997707) & listId & StringLookup.GetString(-1842997707) & fileName, comment, checkInType)
                 _versionTable = New DataTable(StringLookup.GetString(-1842991591))
                 _versionTable.Columns.Add(StringLookup.GetString(-1842993524), GetType(Boolean))
                 _versionTable.Rows.Add(checkedIn)
