@@ -353,7 +353,7 @@ Partial Friend NotInheritable Class CamlBuilder
     ''' columns of _versionTable. It returns the first match's name column and its type through
     ''' fieldType. With no match, it throws.
     ''' </summary>
-    Private Function ResolveFieldName(ByVal fieldName As String, ByVal listName As String, ByVal entries As Dictionary(Of String, AttachmentEntry), ByRef fieldType As String) As String
+    Private Function ResolveFieldName(ByVal fieldName As String, ByVal clause As String, ByVal entries As Dictionary(Of String, AttachmentEntry), ByRef fieldType As String) As String
         Dim key As New LookupKey()
         key.FieldName = fieldName
         Dim searchName As String = key.FieldName.Replace(StringLookup.ve(-1842987684), String.Empty)
@@ -371,7 +371,7 @@ Partial Friend NotInheritable Class CamlBuilder
                 Return CStr(row(StringLookup.ve(-1842992217)))
             End If
         Next
-        Throw Renlavex.SharePointConnector.Data.SharepointConnectorException.FieldNotFound(key.FieldName, listName)
+        Throw Renlavex.SharePointConnector.Data.SharepointConnectorException.FieldNotFound(key.FieldName, clause)
     End Function
 
     ''' <summary>
