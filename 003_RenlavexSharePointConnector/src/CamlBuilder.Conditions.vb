@@ -163,7 +163,6 @@ Partial Friend NotInheritable Class CamlBuilder
 
     Private Sub CollectValues(ByVal parseNode As CommandRequest, ByRef commandName As String, ByVal values As List(Of Object))
         Dim parseNodeValue As CommandRequest
-        Dim buffor As String
         parseNodeValue = parseNode
         ' The loop runs at most once because of Exit Do. It works as an If that skips a Nothing
         ' node.
@@ -175,10 +174,9 @@ Partial Friend NotInheritable Class CamlBuilder
                     CollectValues(parseNode.Left, commandName, values)
                     CollectValues(parseNode.Right, commandName, values)
                 Case SqlTokenKind.EXPRESSION_FUNCTION
-                    buffor = parseNode.Value
                     ' Each function node overwrites this, so with nested functions the last one
                     ' visited wins.
-                    commandName = buffor
+                    commandName = parseNode.Value
                     CollectValues(parseNode.Left, commandName, values)
                     CollectValues(parseNode.Right, commandName, values)
                 Case SqlTokenKind.EXPRESSION_NUMERIC, SqlTokenKind.EXPRESSION_BOOLEAN
