@@ -9,8 +9,8 @@ Partial Friend NotInheritable Class CamlBuilder
     ''' from the matched content type, or else from the view. Extra list fields are added when
     ''' requested.
     ''' </summary>
-    Private Shared Function LoadListTable(ByVal connection As SharePointConnection2, ByVal listName As String, ByVal viewName As String, ByVal includeFields As Boolean, ByRef listTitle As String, ByRef contentTypeName As String, ByRef resolvedViewName As String, ByRef listVersion As String) As DataTable
-        Dim listId As Guid
+    Private Shared Function LoadListTable(ByVal connection As SharePointConnection2, ByVal listName As String, ByVal viewName As String, ByVal includeFields As Boolean, ByRef listTitle As String, ByRef contentTypeName As String, ByRef resolvedViewName As String, ByRef listId As String) As DataTable
+        Dim listGuid As Guid
         ' Only the text before the first "/" is kept as the list name.
         If listName.Contains(StringLookup.ve(-1842997707)) Then
             listName = listName.Split("/"c)(0)
@@ -20,13 +20,13 @@ Partial Friend NotInheritable Class CamlBuilder
         ' overwrite it. A later call must pass the same input value to hit this entry.
         Dim cacheKey As Integer = HashValue(connection.GetSettings().ServerName()) Xor HashValue(connection.GetSettings().SiteName()) Xor HashValue(listName) Xor HashValue(viewName) Xor HashValue(includeFields) Xor HashValue(contentTypeName) Xor 623572389
         cached = Nothing
-        ' On a hit that holds a table, only contentTypeName and listVersion are refreshed from the
+        ' On a hit that holds a table, only contentTypeName and listId are refreshed from the
         ' cache. listTitle and resolvedViewName are left as the caller passed them.
         If ListCache.Resolve(cacheKey, cached, connection.GetSettings().CacheTimeout) Then
             If cached.Table() IsNot Nothing Then
                 cached.Touch()
                 contentTypeName = cached.ContentTypeName()
-                listVersion = cached.ListId()
+                listId = cached.ListId()
                 Return cached.Table()
             End If
         End If
@@ -85,11 +85,11 @@ Partial Friend NotInheritable Class CamlBuilder
             namespaces.AddNamespace(StringLookup.ve(-1842999268), StringLookup.ve(-1842999276))
             listElement = listNode.SelectSingleNode(StringLookup.ve(-1842991029), namespaces)
             Try
-                listId = New Guid(listElement.Attributes(StringLookup.ve(-1842993723)).Value)
+                listGuid = New Guid(listElement.Attributes(StringLookup.ve(-1842993723)).Value)
             Catch ex As Exception
             End Try
             If listElement IsNot Nothing AndAlso listElement.Attributes(StringLookup.ve(-1842994947)) IsNot Nothing Then
-                listVersion = listElement.Attributes(StringLookup.ve(-1842994947)).Value
+                listId = listElement.Attributes(StringLookup.ve(-1842994947)).Value
             End If
             If listElement IsNot Nothing AndAlso listElement.Attributes(StringLookup.ve(-1842995626)) IsNot Nothing Then
                 listTitle = listElement.Attributes(StringLookup.ve(-1842995626)).Value
@@ -136,10 +136,10 @@ Partial Friend NotInheritable Class CamlBuilder
             End If
         End If
         ' Stored on the table itself, so cached copies carry the list id too.
-        table.ExtendedProperties.Add(StringLookup.ve(-1842993723), listId.ToString(StringLookup.ve(-1842990908)))
+        table.ExtendedProperties.Add(StringLookup.ve(-1842993723), listGuid.ToString(StringLookup.ve(-1842990908)))
         ' The table is stored under the key computed from the input values. The content-type name
-        ' and version resolved during this call are stored with it.
-        ListCache.Resolve(cacheKey, table, contentTypeName, listVersion, listId)
+        ' and list id resolved during this call are stored with it.
+        ListCache.Resolve(cacheKey, table, contentTypeName, listId, listGuid)
         Return table
     End Function
 
