@@ -18,46 +18,46 @@ Partial Friend NotInheritable Class CamlBuilder
         Dim continueOnError As Boolean
         Dim errorTextNode As XmlNode
         Dim listPath As String
-        Dim property1 As String
-        Dim property2 As String
+        Dim tableName As String
+        Dim viewName As String
         Dim isMoveUser As Boolean
         Dim result As XmlNode
         Dim nsManager As XmlNamespaceManager
         Dim keyColumnName As String = Nothing
         Dim folderKeyColumn As String = Nothing
         Dim idsList As List(Of Integer)
-        Dim userProfilesCol As List(Of Dictionary(Of String, FieldEntry)) = New List(Of Dictionary(Of String, FieldEntry))()
+        Dim valueRows As List(Of Dictionary(Of String, FieldEntry)) = New List(Of Dictionary(Of String, FieldEntry))()
         Dim folderPath As String
-        Dim currentUserProfile As Dictionary(Of String, FieldEntry) = New Dictionary(Of String, FieldEntry)()
+        Dim conditions As Dictionary(Of String, FieldEntry) = New Dictionary(Of String, FieldEntry)()
         Dim keyCondition As CommandRequest = Nothing
 
         folderId = Nothing
         idsList = Nothing
         isMoveUser = False
-        property1 = Nothing
-        property2 = Nothing
+        tableName = Nothing
+        viewName = Nothing
 
-        WalkClauses(request, property1, property2)
+        WalkClauses(request, tableName, viewName)
 
         ' Attachment requests go to their own path and never reach the list batch below.
-        If property2 IsNot Nothing AndAlso property2.ToLower().Trim() = StringLookup.GetString(-1842992925) Then
+        If viewName IsNot Nothing AndAlso viewName.ToLower().Trim() = StringLookup.GetString(-1842992925) Then
             ApplyAttachmentAction(request)
             Return
         End If
 
-        listPath = property1
-        folderPath = property2
+        listPath = tableName
+        folderPath = viewName
 
-        Dim idsFolderPath As String()
+        Dim pathParts As String()
         ' The first path segment is the list; the remaining segments are joined into the folder
         ' part of the key column name. Trim removes any slash left at either end.
         If listPath.Contains(StringLookup.GetString(-1842997707)) Then
             ' then there is a folder involved in the path here
-            idsFolderPath = listPath.Split(New Char() {"/"c})
-            listPath = idsFolderPath(0)
+            pathParts = listPath.Split(New Char() {"/"c})
+            listPath = pathParts(0)
 
             ' recomposing the list of paths
-            folderKeyColumn = String.Join(StringLookup.GetString(-1842997707), idsFolderPath, 1, idsFolderPath.Length - 1)
+            folderKeyColumn = String.Join(StringLookup.GetString(-1842997707), pathParts, 1, pathParts.Length - 1)
             folderKeyColumn = folderKeyColumn.Trim(New Char() {"/"c})
         End If
 
@@ -69,7 +69,7 @@ Partial Friend NotInheritable Class CamlBuilder
             Throw SharepointConnectorException.NotFound(String.Format(StringLookup.GetString(-1842991732), folderPath))
         End If
 
-        CollectDataChanges(request, Nothing, Nothing, userProfilesCol, keyCondition)
+        CollectDataChanges(request, Nothing, Nothing, valueRows, keyCondition)
 
         If Not String.IsNullOrEmpty(folderKeyColumn) Then
             keyColumnName = _listId + StringLookup.GetString(-1842997707) + folderKeyColumn
@@ -81,17 +81,17 @@ Partial Friend NotInheritable Class CamlBuilder
             If keyCondition Is Nothing Then
                 idsList = QueryItemIds(listPath, folderId, Nothing, keyColumnName)
             Else
-                If String.IsNullOrEmpty(folderId) AndAlso Not TryAddEquality(keyCondition, currentUserProfile) Then
+                If String.IsNullOrEmpty(folderId) AndAlso Not TryAddEquality(keyCondition, conditions) Then
                     ' Only the first row with the flag set is examined. When its name matches the
                     ' single equality key, that value becomes the only id and no query is run.
                     For Each metadataRow As DataRow In _versionTable.Rows
                         If CBool(metadataRow(StringLookup.GetString(-1842994649))) Then
-                            If currentUserProfile.First().Key <> CStr(metadataRow(StringLookup.GetString(-1842992217))) Then
+                            If conditions.First().Key <> CStr(metadataRow(StringLookup.GetString(-1842992217))) Then
                                 Exit For
                             End If
 
                             idsList = New List(Of Integer)
-                            idsList.Add(CInt(currentUserProfile.First().Value.DataValue()))
+                            idsList.Add(CInt(conditions.First().Value.DataValue()))
                             Exit For
                         End If
                     Next
@@ -100,12 +100,12 @@ Partial Friend NotInheritable Class CamlBuilder
                 ' When no id has been found yet, the server is queried. The two branches read the
                 ' id through different row mappers depending on whether a folder was given.
                 If idsList Is Nothing Then
-                    If property2 IsNot Nothing Then
-                        Using table As DataTable = FetchTableDetailed(StringLookup.GetString(-1842994666), String.Format(StringLookup.GetString(-1842994687), property1, property2, keyCondition.ToString()), _context, _parameters, CommandBehavior.Default)
+                    If viewName IsNot Nothing Then
+                        Using table As DataTable = FetchTableDetailed(StringLookup.GetString(-1842994666), String.Format(StringLookup.GetString(-1842994687), tableName, viewName, keyCondition.ToString()), _context, _parameters, CommandBehavior.Default)
                             idsList = table.AsEnumerable().Select(New Func(Of DataRow, Integer)(AddressOf RowToId)).ToList()
                         End Using
                     Else
-                        Using table As DataTable = FetchTableDetailed(StringLookup.GetString(-1842994666), String.Format(StringLookup.GetString(-1842994470), property1, keyCondition.ToString()), _context, _parameters, CommandBehavior.Default)
+                        Using table As DataTable = FetchTableDetailed(StringLookup.GetString(-1842994666), String.Format(StringLookup.GetString(-1842994470), tableName, keyCondition.ToString()), _context, _parameters, CommandBehavior.Default)
                             idsList = table.AsEnumerable().Select(New Func(Of DataRow, Integer)(AddressOf RowToId)).ToList()
                         End Using
                     End If
@@ -125,15 +125,15 @@ Partial Friend NotInheritable Class CamlBuilder
         If CurrentOperation <> AttachmentAction.Delete Then
             Dim methodCounter As Integer = 1
 
-            For Each userProfile As Dictionary(Of String, FieldEntry) In userProfilesCol
+            For Each values As Dictionary(Of String, FieldEntry) In valueRows
                 Dim updateBlock As String = String.Empty
 
                 ' Fields are written in the column table's order, not the row's order. Supplied
                 ' names that are not in the table are dropped without notice.
                 For Each metadataRow As DataRow In _versionTable.Rows
-                    Dim pctValue As String = Nothing
-                    If userProfile.ContainsKey(CStr(metadataRow(StringLookup.GetString(-1842992217)))) Then
-                        pctValue = ToCamlField(userProfile(CStr(metadataRow(StringLookup.GetString(-1842992217))))).Value
+                    Dim camlValue As String = Nothing
+                    If values.ContainsKey(CStr(metadataRow(StringLookup.GetString(-1842992217)))) Then
+                        camlValue = ToCamlField(values(CStr(metadataRow(StringLookup.GetString(-1842992217))))).Value
                     End If
 
                     ' These checks run only when the setting is on. On create, a column with the
@@ -142,15 +142,15 @@ Partial Friend NotInheritable Class CamlBuilder
                     If _context.GetSettings().ValidateMandatoryCriteria() Then
                         If CurrentOperation = AttachmentAction.Create AndAlso CBool(metadataRow(StringLookup.GetString(-1842994511))) _
                            AndAlso Not CBool(metadataRow(StringLookup.GetString(-1842994522))) Then
-                            If Not userProfile.ContainsKey(CStr(metadataRow(StringLookup.GetString(-1842992217)))) OrElse (String.IsNullOrEmpty(pctValue)) Then
+                            If Not values.ContainsKey(CStr(metadataRow(StringLookup.GetString(-1842992217)))) OrElse (String.IsNullOrEmpty(camlValue)) Then
                                 Throw SharepointConnectorException.InvalidInput(String.Format(StringLookup.GetString(-1842994537), CStr(metadataRow(StringLookup.GetString(-1842992217)))))
                             End If
                         End If
 
                         If CurrentOperation = AttachmentAction.Update AndAlso CBool(metadataRow(StringLookup.GetString(-1842994511))) _
                            AndAlso Not CBool(metadataRow(StringLookup.GetString(-1842994522))) _
-                           AndAlso userProfile.ContainsKey(CStr(metadataRow(StringLookup.GetString(-1842992217)))) _
-                           AndAlso (String.IsNullOrEmpty(pctValue)) Then
+                           AndAlso values.ContainsKey(CStr(metadataRow(StringLookup.GetString(-1842992217)))) _
+                           AndAlso (String.IsNullOrEmpty(camlValue)) Then
                             Throw SharepointConnectorException.InvalidInput(String.Format(StringLookup.GetString(-1842994537), CStr(metadataRow(StringLookup.GetString(-1842992217)))))
                         End If
 
@@ -159,13 +159,13 @@ Partial Friend NotInheritable Class CamlBuilder
                         If CurrentOperation <> AttachmentAction.Delete AndAlso _
                            CBool(metadataRow(StringLookup.GetString(-1842994522))) AndAlso _
                            Not CBool(metadataRow(StringLookup.GetString(-1842994511))) AndAlso _
-                           userProfile.ContainsKey(CStr(metadataRow(StringLookup.GetString(-1842992217)))) Then
+                           values.ContainsKey(CStr(metadataRow(StringLookup.GetString(-1842992217)))) Then
                             Throw SharepointConnectorException.InvalidInput(String.Format(StringLookup.GetString(-1842994344), CStr(metadataRow(StringLookup.GetString(-1842992217)))))
                         End If
                     End If
 
-                    If userProfile.ContainsKey(CStr(metadataRow(StringLookup.GetString(-1842992217)))) Then
-                        updateBlock = updateBlock & StringLookup.GetString(-1842994385) & CStr(metadataRow(StringLookup.GetString(-1842992217))) & StringLookup.GetString(-1842994405) & pctValue & StringLookup.GetString(-1842994414)
+                    If values.ContainsKey(CStr(metadataRow(StringLookup.GetString(-1842992217)))) Then
+                        updateBlock = updateBlock & StringLookup.GetString(-1842994385) & CStr(metadataRow(StringLookup.GetString(-1842992217))) & StringLookup.GetString(-1842994405) & camlValue & StringLookup.GetString(-1842994414)
                         ' Supplying this column switches updates to the other method text. Once
                         ' set, it stays set for every later row in this batch.
                         If CStr(metadataRow(StringLookup.GetString(-1842992217))) = StringLookup.GetString(-1842994429) Then
@@ -176,7 +176,7 @@ Partial Friend NotInheritable Class CamlBuilder
 
                 ' New items in a folder get the folder value unless the row already supplies that
                 ' column.
-                If CurrentOperation = AttachmentAction.Create AndAlso folderId IsNot Nothing AndAlso Not userProfile.ContainsKey(StringLookup.GetString(-1842994197)) Then
+                If CurrentOperation = AttachmentAction.Create AndAlso folderId IsNot Nothing AndAlso Not values.ContainsKey(StringLookup.GetString(-1842994197)) Then
                     updateBlock = updateBlock & StringLookup.GetString(-1842994219) & folderId & StringLookup.GetString(-1842994414)
                 End If
 
@@ -259,7 +259,7 @@ Partial Friend NotInheritable Class CamlBuilder
         If CurrentOperation = AttachmentAction.Create Then
             ' On create, the count is the number of rows sent, even when the tolerated error
             ' occurred. _lastInsertedId is the id on the last result node, or 0 when there is none.
-            _changeCount = userProfilesCol.Count
+            _changeCount = valueRows.Count
             _lastInsertedId = 0
             Dim resultNodes As XmlNodeList = result.SelectNodes(StringLookup.GetString(-1842994851), nsManager)
             If resultNodes IsNot Nothing AndAlso resultNodes.Count > 0 Then
