@@ -181,13 +181,13 @@ Partial Friend NotInheritable Class CamlBuilder
 
     Private Sub LoadListData(cmd As CommandRequest)
         Dim listTitleOutput As String = Nothing
-        Dim WebsiteName As String = Nothing
-        Dim ListName As String = Nothing
-        Me.WalkClauses(cmd, WebsiteName, ListName)
-        Dim listFullName As String = Nothing
+        Dim listName As String = Nothing
+        Dim viewName As String = Nothing
+        Me.WalkClauses(cmd, listName, viewName)
+        Dim contentTypeName As String = Nothing
         Dim viewId As String = Nothing
         ' This returns the field table; only _listId is kept from its outputs.
-        _versionTable = LoadListTable(Me._context, WebsiteName, ListName, False, listTitleOutput, listFullName, viewId, _listId)
+        _versionTable = LoadListTable(Me._context, listName, viewName, False, listTitleOutput, contentTypeName, viewId, _listId)
         Me._columnCount = Me._versionTable.Columns.Count
         Me._rowCount = Me._versionTable.Rows.Count
     End Sub
@@ -197,7 +197,7 @@ Partial Friend NotInheritable Class CamlBuilder
 #Region "Parse Select command"
 
     Private Sub LoadListItems(cmd As CommandRequest)
-        Dim Select_WhereClause As String
+        Dim contentTypeName As String
         Dim rowLimit As Integer
         Dim s_ListName As String = Nothing
         Dim orderBy As String
@@ -207,7 +207,7 @@ Partial Friend NotInheritable Class CamlBuilder
         Dim listItemsNode As XmlNode
         Dim folderPath As String
         Dim folderName As String
-        Dim EnumColumnsAliases As Dictionary(Of String, AttachmentEntry)
+        Dim selectColumns As Dictionary(Of String, AttachmentEntry)
         Dim start_dt As Date
         Dim s_ViewName As String = Nothing
         Dim ViewFields As XmlElement
@@ -216,9 +216,9 @@ Partial Friend NotInheritable Class CamlBuilder
 
         folderPath = Nothing
         folderName = Nothing
-        Select_WhereClause = Nothing
-        EnumColumnsAliases = New Dictionary(Of String, AttachmentEntry)
-        Dim EnumColumnsExpressions As StringBuilder = New StringBuilder
+        contentTypeName = Nothing
+        selectColumns = New Dictionary(Of String, AttachmentEntry)
+        Dim whereConditions As StringBuilder = New StringBuilder
         orderBy = Nothing
         rowLimit = -1
         Me.WalkClauses(cmd, s_ListName, s_ViewName)
@@ -245,12 +245,12 @@ Partial Friend NotInheritable Class CamlBuilder
         ' In schema-only mode with ReturnInfinity and no view named, the schema view from
         ' resources defines the columns.
         If _context.GetSettings().ReturnInfinity AndAlso s_ViewName Is Nothing AndAlso (Behavior And CommandBehavior.SchemaOnly) <> 0 Then
-            _versionTable = LoadListTable(_context, s_ListName, My.Resources.EXECUTOR_SCHEMA_VIEW_NAME, True, ListTitle, Select_WhereClause, viewId, _listId)
+            _versionTable = LoadListTable(_context, s_ListName, My.Resources.EXECUTOR_SCHEMA_VIEW_NAME, True, ListTitle, contentTypeName, viewId, _listId)
         Else
-            _versionTable = LoadListTable(_context, s_ListName, s_ViewName, True, ListTitle, Select_WhereClause, viewId, _listId)
+            _versionTable = LoadListTable(_context, s_ListName, s_ViewName, True, ListTitle, contentTypeName, viewId, _listId)
         End If
 
-        Me.CollectSelectClauses(cmd, Nothing, Nothing, EnumColumnsAliases, EnumColumnsExpressions, orderBy, rowLimit)
+        Me.CollectSelectClauses(cmd, Nothing, Nothing, selectColumns, whereConditions, orderBy, rowLimit)
 
         If Not String.IsNullOrEmpty(folderName) Then
             folderPath = _listId & My.Resources.GENERAL_PATH_SEPARATOR & folderName
@@ -260,7 +260,7 @@ Partial Friend NotInheritable Class CamlBuilder
 
         ' Without an explicit column list, only the visible fields of the list or view are
         ' selected.
-        If EnumColumnsAliases.Count = 0 Then
+        If selectColumns.Count = 0 Then
             For Each visibleRow As DataRow In _versionTable.Rows
                 If CBool(visibleRow(My.Resources.EXECUTOR_SHOWFIELDS_FIELD_VISIBLE)) Then
                     Columns.Add(New AttachmentEntry(CStr(visibleRow(My.Resources.EXECUTOR_SHOWDATABASES_FIELD01)), Nothing, CStr(visibleRow(My.Resources.EXECUTOR_SHOWFIELDS_FIELD_TYPE))))
@@ -274,8 +274,8 @@ Partial Friend NotInheritable Class CamlBuilder
                 Next
             End If
         Else
-            For Each columnAlias As String In EnumColumnsAliases.Keys
-                Columns.Add(EnumColumnsAliases(columnAlias))
+            For Each columnAlias As String In selectColumns.Keys
+                Columns.Add(selectColumns(columnAlias))
             Next
         End If
 
@@ -314,32 +314,32 @@ Partial Friend NotInheritable Class CamlBuilder
 
         ' Query
         WhereClause = Nothing
-        If (Select_WhereClause IsNot Nothing OrElse EnumColumnsExpressions.Length > 0 OrElse orderBy IsNot Nothing) Then
+        If (contentTypeName IsNot Nothing OrElse whereConditions.Length > 0 OrElse orderBy IsNot Nothing) Then
             Dim ListQuery As XmlDocument = New XmlDocument
             WhereClause = ListQuery.CreateElement(My.Resources.XML_WHERE_NODE)
         End If
 
-        If Select_WhereClause IsNot Nothing Then
+        If contentTypeName IsNot Nothing Then
             WhereClauseStr = String.Empty
 
-            ' The And wrapper is added only when both the view filter and column expressions
+            ' The And wrapper is added only when both the content-type filter and WHERE conditions
             ' exist. A single condition needs no And.
-            If EnumColumnsExpressions.Length > 0 Then
+            If whereConditions.Length > 0 Then
                 WhereClauseStr &= My.Resources.XML_AND_NODE_PREFIX
             End If
             WhereClauseStr &= My.Resources.XML_WHERE_FILTER_PREFIX
             WhereClauseStr &= My.Resources.XML_WHERE_FILTER_FIELDREF
-            WhereClauseStr = WhereClauseStr & My.Resources.XML_VALUE_NODE_PREFIX & Select_WhereClause & My.Resources.XML_VALUE_NODE_SUFIX
+            WhereClauseStr = WhereClauseStr & My.Resources.XML_VALUE_NODE_PREFIX & contentTypeName & My.Resources.XML_VALUE_NODE_SUFIX
             WhereClauseStr &= My.Resources.XML_WHERE_FILTER_SUFIX
 
-            If EnumColumnsExpressions.Length > 0 Then
-                WhereClauseStr &= EnumColumnsExpressions.ToString()
+            If whereConditions.Length > 0 Then
+                WhereClauseStr &= whereConditions.ToString()
                 WhereClauseStr &= My.Resources.XML_AND_NODE_SUFIX
             End If
 
             WhereClause.InnerXml = My.Resources.XML_BEGIN_NODE_PREFIX & WhereClauseStr & My.Resources.XML_BEGIN_NODE_SUFIX
-        ElseIf (EnumColumnsExpressions.Length > 0) Then
-            WhereClause.InnerXml = My.Resources.XML_BEGIN_NODE_PREFIX & EnumColumnsExpressions.ToString() & My.Resources.XML_BEGIN_NODE_SUFIX
+        ElseIf (whereConditions.Length > 0) Then
+            WhereClause.InnerXml = My.Resources.XML_BEGIN_NODE_PREFIX & whereConditions.ToString() & My.Resources.XML_BEGIN_NODE_SUFIX
         End If
 
         ' WhereClause exists here because orderBy alone is enough to create it.
@@ -347,8 +347,8 @@ Partial Friend NotInheritable Class CamlBuilder
             WhereClause.InnerXml = WhereClause.InnerXml & My.Resources.XML_ORDERBY_NODE_PREFIX & orderBy & My.Resources.XML_ORDERBY_NODE_SUFIX
         End If
 
-        ' The default query is used only when no filter, column expression or ordering produced a
-        ' query element.
+        ' The default query is used only when no content-type filter, WHERE condition or ordering
+        ' produced a query element.
         If _context.GetSettings().UseDefaultQuery AndAlso WhereClause Is Nothing Then
             Dim ListQuery_Default As XmlDocument = New XmlDocument
             WhereClause = ListQuery_Default.CreateElement(My.Resources.XML_WHERE_NODE)
