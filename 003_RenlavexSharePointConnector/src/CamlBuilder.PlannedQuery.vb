@@ -269,18 +269,18 @@ Partial Friend NotInheritable Class CamlBuilder
         Return result
     End Function
 
-    Private Shared Function FetchTable(ByVal tableName As String, ByVal listName As String, ByVal sharePointConnection As SharePointConnection2, ByVal parameters As SharePointParameterCollection, ByVal readerBehavior As CommandBehavior) As DataTable
+    Private Shared Function FetchTable(ByVal tableName As String, ByVal statement As String, ByVal sharePointConnection As SharePointConnection2, ByVal parameters As SharePointParameterCollection, ByVal readerBehavior As CommandBehavior) As DataTable
         ' The reader is disposed once the table is filled, also when filling throws.
-        Using dataReader As New CamlBuilder(listName, sharePointConnection, parameters, False, readerBehavior)
+        Using dataReader As New CamlBuilder(statement, sharePointConnection, parameters, False, readerBehavior)
             Return FillTable(tableName, dataReader, False)
         End Using
     End Function
 
-    Private Shared Function FillTable(ByVal tableName As String, ByVal dataReader As CamlBuilder, ByVal usePaging As Boolean) As DataTable
+    Private Shared Function FillTable(ByVal tableName As String, ByVal dataReader As CamlBuilder, ByVal metadata As Boolean) As DataTable
         Try
             ' Only endpoint, security and timeout failures are wrapped with a readable message.
             ' Other exceptions propagate unchanged.
-            dataReader.ExecuteCommand(usePaging)
+            dataReader.ExecuteCommand(metadata)
         Catch ex As EndpointNotFoundException
             Throw SharepointConnectorException.FromException(String.Format(My.Resources.ErrMsgCannotConnect, dataReader._context.GetServiceEndpoint().Address.Uri), ex)
         Catch ex As MessageSecurityException
@@ -314,9 +314,9 @@ Partial Friend NotInheritable Class CamlBuilder
         Return toReturn
     End Function
 
-    Private Shared Function FetchTableDetailed(ByVal tableName As String, ByVal listName As String, ByVal sharePointConnection As SharePointConnection2, ByVal parameters As SharePointParameterCollection, ByVal readerBehavior As CommandBehavior) As DataTable
-        Using dataReader As New CamlBuilder(listName, sharePointConnection, parameters, False, readerBehavior)
-            ' Same as FetchTable, but the command runs with paging enabled.
+    Private Shared Function FetchTableDetailed(ByVal tableName As String, ByVal statement As String, ByVal sharePointConnection As SharePointConnection2, ByVal parameters As SharePointParameterCollection, ByVal readerBehavior As CommandBehavior) As DataTable
+        Using dataReader As New CamlBuilder(statement, sharePointConnection, parameters, False, readerBehavior)
+            ' Same as FetchTable, but the command runs with metadata.
             Return FillTable(tableName, dataReader, True)
         End Using
     End Function
@@ -340,8 +340,8 @@ Partial Friend NotInheritable Class CamlBuilder
                         Dim state As New AliasScope.AliasState()
                         state.Scope = scope
                         state.TableName = Nothing
-                        Dim siteName As String = Nothing
-                        ResolveTableName(node, state.TableName, siteName, Nothing)
+                        Dim viewName As String = Nothing
+                        ResolveTableName(node, state.TableName, viewName, Nothing)
                         ' The name matched here is kept in its canonical casing. All other names
                         ' are lowercased, so the duplicate check ignores case.
                         If String.Compare(state.TableName, StringLookup.GetString(-1842992495), True) = 0 Then
@@ -352,7 +352,7 @@ Partial Friend NotInheritable Class CamlBuilder
                         ' A table is added only when IsSameTable matches no existing entry, so
                         ' each list is fetched once.
                         If tables.Where(AddressOf state.IsSameTable).Count() = 0 Then
-                            tables.Add(New DocumentInfo(state.TableName, siteName, scope.CurrentAlias))
+                            tables.Add(New DocumentInfo(state.TableName, viewName, scope.CurrentAlias))
                         End If
                     End If
                 Case Else
