@@ -60,7 +60,7 @@ Partial Friend NotInheritable Class CamlBuilder
         End If
     End Sub
     ' Returns document contents.
-    Private Function DownloadContent(ByVal listName As String, _
+    Private Function DownloadContent(ByVal url As String, _
             ByVal requiresCheckout As Boolean) As Byte()
         Dim response As HttpWebResponse = Nothing
         Dim content() As Byte
@@ -69,9 +69,9 @@ Partial Friend NotInheritable Class CamlBuilder
             If requiresCheckout Then
                 ' With checkout required, the file is requested with checkoutmode=2 appended to
                 ' the URL. Otherwise the plain URL is fetched.
-                copyRequest = _context.CreateHttpRequest(listName & "?checkoutmode=2")
+                copyRequest = _context.CreateHttpRequest(url & "?checkoutmode=2")
             Else
-                copyRequest = _context.CreateHttpRequest(listName)
+                copyRequest = _context.CreateHttpRequest(url)
             End If
 
             copyRequest.Method = "GET"
@@ -122,14 +122,14 @@ Partial Friend NotInheritable Class CamlBuilder
         Return content
     End Function
     ' Upload document contents.
-    Private Sub UploadStream(ByVal listName As String, ByVal contentStream As Stream)
+    Private Sub UploadStream(ByVal url As String, ByVal contentStream As Stream)
         Dim response As HttpWebResponse = Nothing
         Dim copyRequest As HttpWebRequest = Nothing
         Try
             ' The OPTIONS request is sent only when the PUT body will not be buffered. A 404 from
             ' it is accepted, and any other failure is rethrown and mapped by the outer handler.
             If Not _context.GetSettings().AllowWriteStreamBuffering() Then
-                copyRequest = _context.CreateHttpRequest(listName)
+                copyRequest = _context.CreateHttpRequest(url)
                 copyRequest.Method = "OPTIONS"
                 Try
                     response = CType(copyRequest.GetResponse(), HttpWebResponse)
@@ -149,7 +149,7 @@ Partial Friend NotInheritable Class CamlBuilder
             End If
 
             'switch to PUT method
-            copyRequest = _context.CreateHttpRequest(listName)
+            copyRequest = _context.CreateHttpRequest(url)
             copyRequest.Method = "PUT"
 
             ' With buffering off, the body streams straight to the server, which is why
@@ -205,28 +205,28 @@ Partial Friend NotInheritable Class CamlBuilder
 
     End Sub
     ' Uploads document content.
-    Private Sub UploadBytes(ByVal listName As String, ByVal fileContents() As Byte)
+    Private Sub UploadBytes(ByVal url As String, ByVal fileContents() As Byte)
         ' The stream's length equals fileContents.Length and becomes the PUT ContentLength, and a
         ' Nothing array throws here.
         Dim contentStream As MemoryStream = New MemoryStream(fileContents)
 
         Try
-            UploadStream(listName, CType(contentStream, Stream))
+            UploadStream(url, CType(contentStream, Stream))
         Finally
             contentStream.Dispose()
         End Try
     End Sub
     ''' <summary>
-    ''' Sends an HTTP DELETE for listName with documentUrl in a Destination header. A 410 Gone
+    ''' Sends an HTTP DELETE for sourceUrl with destinationUrl in a Destination header. A 410 Gone
     ''' becomes ERR_NOTEXISTS.
     ''' </summary>
-    Private Sub PostWithHeader(ByVal listName As String, ByVal documentUrl As String)
+    Private Sub PostWithHeader(ByVal sourceUrl As String, ByVal destinationUrl As String)
         Dim copyRequest As HttpWebRequest = Nothing
         Dim response As HttpWebResponse = Nothing
         Try
-            copyRequest = _context.CreateHttpRequest(listName)
+            copyRequest = _context.CreateHttpRequest(sourceUrl)
             copyRequest.Method = "DELETE"
-            copyRequest.Headers.Add("Destination", documentUrl)
+            copyRequest.Headers.Add("Destination", destinationUrl)
 
             response = CType(copyRequest.GetResponse(), HttpWebResponse)
 
@@ -359,14 +359,14 @@ Partial Friend NotInheritable Class CamlBuilder
         _columnCount = _versionTable.Columns.Count
     End Sub
     ' Deletes or Restores a version of the given document.
-    Private Sub ChangeVersion(ByVal listName As String, ByVal versionId As String, ByVal isDeleteVersion As Boolean)
+    Private Sub ChangeVersion(ByVal documentUrl As String, ByVal versionLabel As String, ByVal isDeleteVersion As Boolean)
         ' The delete or restore result replaces _versionTable in full, so rows loaded earlier are
         ' discarded.
         Dim versions As XmlNode
         If isDeleteVersion Then
-            versions = _context.GetVersionsClient().DeleteVersion(listName, versionId)
+            versions = _context.GetVersionsClient().DeleteVersion(documentUrl, versionLabel)
         Else
-            versions = _context.GetVersionsClient().RestoreVersion(listName, versionId)
+            versions = _context.GetVersionsClient().RestoreVersion(documentUrl, versionLabel)
         End If
         _versionTable = New DataTable(SharePointConstants.TABLE_VERSIONS)
         _versionTable.Columns.Add(SharePointConstants.FIELD_VERSIONLABEL, GetType(String))
