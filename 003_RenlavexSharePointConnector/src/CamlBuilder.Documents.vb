@@ -211,7 +211,7 @@ Partial Friend NotInheritable Class CamlBuilder
         Dim contentStream As MemoryStream = New MemoryStream(fileContents)
 
         Try
-            UploadStream(url, CType(contentStream, Stream))
+            UploadStream(url, contentStream)
         Finally
             contentStream.Dispose()
         End Try

@@ -246,7 +246,7 @@ Partial Friend NotInheritable Class CamlBuilder
      Return ReadAttributeValue(columnIndex, data_attribute.Value)
     End If
     ' A missing attribute gives DBNull, because ReadValue never passes Nothing to a converter.
-    Return ReadAttributeValue(columnIndex, CType(Nothing, String))
+    Return ReadAttributeValue(columnIndex, Nothing)
   End Select
  End Function
 
