@@ -37,8 +37,8 @@ Partial Friend NotInheritable Class CamlBuilder
         nsmgr.AddNamespace(SharePointConstants.PREFIX_Z, SharePointConstants.NAMESPACE_Z)
         nsmgr.AddNamespace(SharePointConstants.PREFIX_RS, SharePointConstants.NAMESPACE_RS)
 
-        Dim batchErrorCode As XmlNode = batchResults.SelectSingleNode("/rs:Result/rs:Errors/rs:Error/@Code", nsmgr)
-        Dim batchErrorInfo As XmlNode = batchResults.SelectSingleNode("/rs:Result/rs:Errors/rs:Error/@ErrorText", nsmgr)
+        Dim batchErrorCode As XmlNode = batchResults.SelectSingleNode(SharePointConstants.XPATH_RESULT_ERRORS_CODE, nsmgr)
+        Dim batchErrorInfo As XmlNode = batchResults.SelectSingleNode(SharePointConstants.XPATH_RESULT_ERRORS_TEXT, nsmgr)
         Dim isCheckoutError As Boolean = False
 
         ' A missing error code or "0x00000000" counts as success. The one code listed below only
