@@ -344,7 +344,7 @@ Partial Friend NotInheritable Class CamlBuilder
                     End If
                 Next
             Case SqlTokenKind.EXPRESSION_FUNCTION, SqlTokenKind.EXPRESSION_CLIENT_FUNCTION
-                ' Function nodes are accepted only when acn is zero. Otherwise this throws with
+                ' Function nodes are accepted only when ChildCount is zero. Otherwise this throws with
                 ' the node kind.
                 If fieldExpression.ChildCount() > 0 Then Throw SharepointConnectorException.InvalidCondition(fieldExpression.Type, clause)
                 For Each row As DataRow In _versionTable.Rows

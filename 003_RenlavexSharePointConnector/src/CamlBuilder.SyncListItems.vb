@@ -97,8 +97,8 @@ Partial Friend NotInheritable Class CamlBuilder
                     Next
                 End If
 
-                ' When no id has been found yet, the server is queried. The two branches read the
-                ' id through different row mappers depending on whether a folder was given.
+                ' When no id has been found yet, the server is queried. The two branches differ only
+                ' in whether the query also names viewName.
                 If idsList Is Nothing Then
                     If viewName IsNot Nothing Then
                         Using table As DataTable = FetchTableDetailed(StringLookup.GetString(-1842994666), String.Format(StringLookup.GetString(-1842994687), tableName, viewName, keyCondition.ToString()), _context, _parameters, CommandBehavior.Default)
