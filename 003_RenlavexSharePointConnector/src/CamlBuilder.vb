@@ -35,7 +35,7 @@ Partial Friend NotInheritable Class CamlBuilder
     End Sub
 
     'Paso 0: extraer FROM
-    Private Sub WalkClauses(ByVal statement As CommandRequest, ByRef fromTableName As String, ByRef fromAlias As String)
+    Private Sub WalkClauses(ByVal statement As CommandRequest, ByRef fromTableName As String, ByRef viewName As String)
         Dim current As CommandRequest = statement
         If current IsNot Nothing Then
             ' A qualified field such as table.column contains a name that must not be taken as a
@@ -44,18 +44,18 @@ Partial Friend NotInheritable Class CamlBuilder
                 Return
             End If
             If (statement.Type = SqlTokenKind.EXPRESSION_TABLE Or statement.Type = SqlTokenKind.DELIMITER_TABLE) Then
-                ResolveTableName(statement, fromTableName, fromAlias, Nothing)
+                ResolveTableName(statement, fromTableName, viewName, Nothing)
             ElseIf statement.Type = SqlTokenKind.[AS] Then
-                WalkClauses(statement.Left, fromTableName, fromAlias)
+                WalkClauses(statement.Left, fromTableName, viewName)
             Else
-                WalkClauses(statement.Left, fromTableName, fromAlias)
-                WalkClauses(statement.Right, fromTableName, fromAlias)
+                WalkClauses(statement.Left, fromTableName, viewName)
+                WalkClauses(statement.Right, fromTableName, viewName)
             End If
         End If
     End Sub
 
     'Paso 1: obtener tablas
-    Private Sub CollectSelectClauses(ByVal statement As CommandRequest, ByRef from As String, ByRef fromAlias As String, ByVal selectColumns As Dictionary(Of String, AttachmentEntry), ByRef where As StringBuilder, ByRef orderby As String, ByRef limit As Integer)
+    Private Sub CollectSelectClauses(ByVal statement As CommandRequest, ByRef from As String, ByRef viewName As String, ByVal selectColumns As Dictionary(Of String, AttachmentEntry), ByRef where As StringBuilder, ByRef orderby As String, ByRef limit As Integer)
         If statement IsNot Nothing Then
             ' Clauses form a chain: each clause keeps its own content in Left and the next clause
             ' in Right. A Nothing node ends the chain, and an unknown clause type throws.
@@ -63,19 +63,19 @@ Partial Friend NotInheritable Class CamlBuilder
                 Case SqlTokenKind.SELECT
                     'Backup select columns
                     CollectAssignment(statement.Left, selectColumns)
-                    CollectSelectClauses(statement.Right, from, fromAlias, selectColumns, where, orderby, limit)
+                    CollectSelectClauses(statement.Right, from, viewName, selectColumns, where, orderby, limit)
                 Case SqlTokenKind.FROM
                     'Backup from table
-                    ResolveTableName(statement.Left, from, fromAlias, StringLookup.GetString(-1842997734))
-                    CollectSelectClauses(statement.Right, from, fromAlias, selectColumns, where, orderby, limit)
+                    ResolveTableName(statement.Left, from, viewName, StringLookup.GetString(-1842997734))
+                    CollectSelectClauses(statement.Right, from, viewName, selectColumns, where, orderby, limit)
                 Case SqlTokenKind.WHERE
                     'Backup filtering expression
                     AppendCondition(statement.Left, where, Nothing, selectColumns, False)
-                    CollectSelectClauses(statement.Right, from, fromAlias, selectColumns, where, orderby, limit)
+                    CollectSelectClauses(statement.Right, from, viewName, selectColumns, where, orderby, limit)
                 Case SqlTokenKind.ORDER_BY
                     'Backup ordering columns
                     BuildOrderByText(statement.Left, orderby, selectColumns)
-                    CollectSelectClauses(statement.Right, from, fromAlias, selectColumns, where, orderby, limit)
+                    CollectSelectClauses(statement.Right, from, viewName, selectColumns, where, orderby, limit)
                 ' LIMIT ends the chain because nothing after it is read. Integer.Parse throws
                 ' OverflowException outside the Int32 range, e.g. "LIMIT 3000000000".
                 Case SqlTokenKind.LIMIT
@@ -201,33 +201,33 @@ Partial Friend NotInheritable Class CamlBuilder
         End If
     End Sub
 
-    Private Sub CollectDataChanges(ByVal statement As CommandRequest, ByRef from As String, ByRef fromAlias As String, ByVal values As List(Of Dictionary(Of String, FieldEntry)), ByRef where As CommandRequest)
+    Private Sub CollectDataChanges(ByVal statement As CommandRequest, ByRef from As String, ByRef viewName As String, ByVal values As List(Of Dictionary(Of String, FieldEntry)), ByRef where As CommandRequest)
         If statement IsNot Nothing Then
             Select Case statement.Type
                 Case SqlTokenKind.INSERT
-                    ResolveTableName(statement.Left, from, fromAlias, StringLookup.GetString(-1842998227))
-                    CollectDataChanges(statement.Right, from, fromAlias, values, where)
+                    ResolveTableName(statement.Left, from, viewName, StringLookup.GetString(-1842998227))
+                    CollectDataChanges(statement.Right, from, viewName, values, where)
                 Case SqlTokenKind.UPDATE
-                    ResolveTableName(statement.Left, from, fromAlias, StringLookup.GetString(-1842998241))
-                    CollectDataChanges(statement.Right, from, fromAlias, values, where)
+                    ResolveTableName(statement.Left, from, viewName, StringLookup.GetString(-1842998241))
+                    CollectDataChanges(statement.Right, from, viewName, values, where)
                 ' DELETE keeps its FROM/WHERE chain on Left, not Right as INSERT and UPDATE do.
                 Case SqlTokenKind.DELETE
-                    CollectDataChanges(statement.Left, from, fromAlias, values, where)
+                    CollectDataChanges(statement.Left, from, viewName, values, where)
                 Case SqlTokenKind.FROM
-                    ResolveTableName(statement.Left, from, fromAlias, StringLookup.GetString(-1842997734))
-                    CollectDataChanges(statement.Right, from, fromAlias, values, where)
+                    ResolveTableName(statement.Left, from, viewName, StringLookup.GetString(-1842997734))
+                    CollectDataChanges(statement.Right, from, viewName, values, where)
                 Case SqlTokenKind.WHERE
                     ' The WHERE condition is kept as an untranslated node; a later WHERE in the
                     ' chain would replace an earlier one.
                     where = statement.Left
-                    CollectDataChanges(statement.Right, from, fromAlias, values, where)
+                    CollectDataChanges(statement.Right, from, viewName, values, where)
                 Case SqlTokenKind.SET
                     ' Each SET adds exactly one dictionary, so an UPDATE produces a single row of
                     ' values.
                     Dim buffer As New Dictionary(Of String, FieldEntry)
                     CollectAssignment(statement.Left, buffer)
                     values.Add(buffer)
-                    CollectDataChanges(statement.Right, from, fromAlias, values, where)
+                    CollectDataChanges(statement.Right, from, viewName, values, where)
                 Case SqlTokenKind.VALUES
                     ' VALUES ends the chain; its Left holds the column list and its Right the
                     ' value tuples.
@@ -304,7 +304,7 @@ Partial Friend NotInheritable Class CamlBuilder
         Next
     End Sub
 
-    Private Sub CollectWhereClause(ByVal statement As CommandRequest, ByRef from As String, ByRef fromAlias As String, ByVal selectColumns As Dictionary(Of String, AttachmentEntry), ByVal values As Dictionary(Of String, FieldEntry))
+    Private Sub CollectWhereClause(ByVal statement As CommandRequest, ByRef from As String, ByRef viewName As String, ByVal selectColumns As Dictionary(Of String, AttachmentEntry), ByVal values As Dictionary(Of String, FieldEntry))
         Dim current As CommandRequest = statement
         If (current Is Nothing) Then
             Exit Sub
@@ -312,14 +312,14 @@ Partial Friend NotInheritable Class CamlBuilder
         Select Case current.Type
             Case SqlTokenKind.SELECT
                 CollectAssignment(statement.Left, selectColumns)
-                CollectWhereClause(statement.Right, from, fromAlias, selectColumns, values)
+                CollectWhereClause(statement.Right, from, viewName, selectColumns, values)
             Case SqlTokenKind.FROM
-                ResolveTableName(statement.Left, from, fromAlias, StringLookup.GetString(-1842997734))
-                CollectWhereClause(statement.Right, from, fromAlias, selectColumns, values)
+                ResolveTableName(statement.Left, from, viewName, StringLookup.GetString(-1842997734))
+                CollectWhereClause(statement.Right, from, viewName, selectColumns, values)
             Case SqlTokenKind.WHERE
                 ' The WHERE here is read as equalities into values, not as a filter expression.
                 CollectCondition(statement.Left, values, False)
-                CollectWhereClause(statement.Right, from, fromAlias, selectColumns, values)
+                CollectWhereClause(statement.Right, from, viewName, selectColumns, values)
             Case Else
                 Throw SharepointConnectorException.InvalidToken(statement.Type)
         End Select
