@@ -162,12 +162,10 @@ Partial Friend NotInheritable Class CamlBuilder
     End Sub
 
     Private Sub CollectValues(ByVal parseNode As CommandRequest, ByRef commandName As String, ByVal values As List(Of Object))
-        Dim parseNodeValue As CommandRequest
-        parseNodeValue = parseNode
         ' The loop runs at most once because of Exit Do. It works as an If that skips a Nothing
         ' node.
-        Do While parseNodeValue IsNot Nothing
-            Select Case parseNodeValue.Type
+        Do While parseNode IsNot Nothing
+            Select Case parseNode.Type
                 Case SqlTokenKind.DELIMITER_COMMA, SqlTokenKind.CALL
                     ' The left child is collected before the right, so values keep their written
                     ' order.
@@ -198,11 +196,9 @@ Partial Friend NotInheritable Class CamlBuilder
     End Sub
 
     Private Sub CollectValueRows(ByVal parseNode As CommandRequest, ByVal fieldList As List(Of CommandRequest))
-        Dim parseNodeValue As CommandRequest
-        parseNodeValue = parseNode
         ' This also runs at most once. A Nothing node adds no entry.
-        Do While parseNodeValue IsNot Nothing
-            If parseNodeValue.Type = SqlTokenKind.EXPRESSION_DELIMITED_LIST Then
+        Do While parseNode IsNot Nothing
+            If parseNode.Type = SqlTokenKind.EXPRESSION_DELIMITED_LIST Then
                 ' Only the left child of a delimited list holds its items.
                 CollectValueRows(parseNode.Left, fieldList)
             Else

@@ -36,8 +36,7 @@ Partial Friend NotInheritable Class CamlBuilder
 
     'Paso 0: extraer FROM
     Private Sub WalkClauses(ByVal statement As CommandRequest, ByRef fromTableName As String, ByRef viewName As String)
-        Dim current As CommandRequest = statement
-        If current IsNot Nothing Then
+        If statement IsNot Nothing Then
             ' A qualified field such as table.column contains a name that must not be taken as a
             ' table, so its whole subtree is skipped.
             If statement.Type = SqlTokenKind.EXPRESSION_FIELD_DELIMITER Then
@@ -305,11 +304,10 @@ Partial Friend NotInheritable Class CamlBuilder
     End Sub
 
     Private Sub CollectWhereClause(ByVal statement As CommandRequest, ByRef from As String, ByRef viewName As String, ByVal selectColumns As Dictionary(Of String, AttachmentEntry), ByVal values As Dictionary(Of String, FieldEntry))
-        Dim current As CommandRequest = statement
-        If (current Is Nothing) Then
+        If (statement Is Nothing) Then
             Exit Sub
         End If
-        Select Case current.Type
+        Select Case statement.Type
             Case SqlTokenKind.SELECT
                 CollectAssignment(statement.Left, selectColumns)
                 CollectWhereClause(statement.Right, from, viewName, selectColumns, values)
