@@ -91,7 +91,7 @@ Partial Friend NotInheritable Class CamlBuilder
     End Sub
 
     Private Sub CollectAssignment(ByVal statement As CommandRequest, ByVal selectColumns As Dictionary(Of String, AttachmentEntry))
-        Dim name As String
+        Dim typeName As String
         Dim column As String
         Dim key As String
         If statement IsNot Nothing Then
@@ -114,7 +114,7 @@ Partial Friend NotInheritable Class CamlBuilder
                     ' The alias is read from the whole node, while realColumn drops the AS wrapper
                     ' so that type checks and field lookup see the bare field or function.
                     Dim [alias] As String = GetAliasName(statement, StringLookup.GetString(-1842997757))
-                    name = Nothing
+                    typeName = Nothing
                     If realColumn.Type = SqlTokenKind.EXPRESSION_FUNCTION Then
                         'Bug 2969 An aggregate function in select clause is not recognized when an alias is specified
                         ' Función agregada como columna
@@ -126,7 +126,7 @@ Partial Friend NotInheritable Class CamlBuilder
                                 If ((realColumn.ChildCount = 1 AndAlso realColumn.Left.Type = SqlTokenKind.EXPRESSION_FIELD) OrElse (realColumn.ChildCount = 3 AndAlso realColumn.Left.Type = SqlTokenKind.EXPRESSION_FIELD_DELIMITER)) Then
                                     Dim originColumnType As String = Nothing
                                     column = ResolveFieldName(realColumn.Left, Nothing, StringLookup.GetString(-1842997757), Nothing, originColumnType)
-                                    name = "COUNT"
+                                    typeName = "COUNT"
                                     ' COUNT is accepted on only one column type, which
                                     ' ResolveFieldName reports through its last ByRef argument.
                                     If originColumnType <> StringLookup.GetString(-1842997532) Then
@@ -142,7 +142,7 @@ Partial Friend NotInheritable Class CamlBuilder
                                     ' The aggregate name carries the source column type after a
                                     ' separator, so later code knows what type the MIN or MAX
                                     ' result has.
-                                    name = realColumn.Value.ToUpper & StringLookup.GetString(-1842997452) & originColumnType
+                                    typeName = realColumn.Value.ToUpper & StringLookup.GetString(-1842997452) & originColumnType
                                     Select Case originColumnType
                                         Case StringLookup.GetString(-1842996029), StringLookup.GetString(-1842997460), StringLookup.GetString(-1842995843), StringLookup.GetString(-1842997469)
                                         Case Else
@@ -161,7 +161,7 @@ Partial Friend NotInheritable Class CamlBuilder
                         End If
                     Else
                         'Normal field
-                        column = ResolveFieldName(realColumn, Nothing, StringLookup.GetString(-1842997757), Nothing, name)
+                        column = ResolveFieldName(realColumn, Nothing, StringLookup.GetString(-1842997757), Nothing, typeName)
                         key = column
                     End If
 
@@ -171,7 +171,7 @@ Partial Friend NotInheritable Class CamlBuilder
                     ' Keys must be unique across the select list, e.g. "SELECT a, b AS a" throws
                     ' here instead of silently replacing the first entry.
                     If Not selectColumns.ContainsKey(key) Then
-                        selectColumns.Add(key, New AttachmentEntry(column, [alias], name))
+                        selectColumns.Add(key, New AttachmentEntry(column, [alias], typeName))
                     Else
                         Throw SharepointConnectorException.InvalidStatement(String.Format(StringLookup.GetString(-1842997277), key))
                     End If
