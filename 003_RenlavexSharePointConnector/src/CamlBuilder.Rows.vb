@@ -11,7 +11,7 @@ Partial Friend NotInheritable Class CamlBuilder
 
 #End Region
 
- Private Sub LoadVersions(ByVal listname As String, ByVal version As Integer, ByVal fieldsToResolve As String())
+ Private Sub LoadVersions(ByVal listname As String, ByVal itemId As Integer, ByVal fieldsToResolve As String())
 
   Dim listSchema As DataTable = LoadListTable(_context, listname, Nothing, True, Nothing, Nothing, Nothing, Nothing)
 
@@ -47,7 +47,7 @@ Partial Friend NotInheritable Class CamlBuilder
 
    _versionTable.Columns.Add(field, ConvertToType(resolveFieldType))
 
-   Dim versionNodes As XmlNode = _context.GetListsClient().GetVersionCollection(internalListName, version.ToString(), resolveFieldName)
+   Dim versionNodes As XmlNode = _context.GetListsClient().GetVersionCollection(internalListName, itemId.ToString(), resolveFieldName)
 
    'Following code concerns with adding version and modified field values to a versioned Data Table.
    For Each node As XmlNode In versionNodes.ChildNodes
