@@ -26,11 +26,11 @@ Partial Friend NotInheritable Class CamlBuilder
     Private _isPrepared As Boolean = False
 #End Region
 
-    Private Sub New(ByVal statement As String, ByVal connection As SharePointConnection2, ByVal parameters As SharePointParameterCollection, ByVal connector As Boolean, ByVal queryBehavior As CommandBehavior)
+    Private Sub New(ByVal statement As String, ByVal connection As SharePointConnection2, ByVal parameters As SharePointParameterCollection, ByVal returnScalar As Boolean, ByVal queryBehavior As CommandBehavior)
         Me.CommandText = statement
         Me._context = connection
         Me._parameters = parameters
-        Me.UseRawQuery = connector
+        Me.UseRawQuery = returnScalar
         Me.Behavior = queryBehavior
     End Sub
 
