@@ -399,7 +399,7 @@ Partial Friend NotInheritable Class CamlBuilder
 
 #Region "Performing edits on the SharePoint server."
     ' Update the fields of a given list.
-    Private Sub SetFieldFlags(ByVal listName As String, ByVal isCreate As Boolean, ByVal listFields() As String)
+    Private Sub SetFieldFlags(ByVal listName As String, ByVal showInEditForm As Boolean, ByVal listFields() As String)
         Dim listId As Guid
         Dim fieldNodes As Dictionary(Of String, XmlNode) = LoadFieldMap(listName, listId)
         Dim fieldName As String
@@ -440,12 +440,12 @@ Partial Friend NotInheritable Class CamlBuilder
             End If
 
             'check that we need to update list 
-            If fieldNode.Attributes(SharePointConstants.SCHEMA_ATTR_SHOWINEDITFORM).Value.ToUpper() = CStr(IIf(isCreate, True.ToString(), False.ToString())).ToUpper() Then
+            If fieldNode.Attributes(SharePointConstants.SCHEMA_ATTR_SHOWINEDITFORM).Value.ToUpper() = CStr(IIf(showInEditForm, True.ToString(), False.ToString())).ToUpper() Then
                 Continue For
             End If
 
             'update list with new visibility value for the field
-            fieldNode.Attributes(SharePointConstants.SCHEMA_ATTR_SHOWINEDITFORM).Value = CStr(IIf(isCreate, True.ToString(), False.ToString()))
+            fieldNode.Attributes(SharePointConstants.SCHEMA_ATTR_SHOWINEDITFORM).Value = CStr(IIf(showInEditForm, True.ToString(), False.ToString()))
             ' Each Method wraps the full field XML with the new ShowInEditForm value, and
             ' UpdateList applies it in the order of the IDs.
             idSb.AppendLine("<Method ID='" & commandIndex & "'>")
