@@ -161,9 +161,9 @@ Partial Friend NotInheritable Class CamlBuilder
  End Function
 
  '''<summary>
- ''' Returns the title for the field
+ ''' Returns the type name of the field
  '''</summary>
- Public Function ColumnTitle(ByVal index As Integer) As String
+ Public Function ColumnTypeName(ByVal index As Integer) As String
   Select Case CurrentOperation
    Case AttachmentAction.SelectQuery, AttachmentAction.Attachments, AttachmentAction.Versions, AttachmentAction.Lists, AttachmentAction.Webs, AttachmentAction.Expression, AttachmentAction.Folders
     Return String.Empty
