@@ -23,7 +23,7 @@ Friend NotInheritable Class SharePointConnection2
     Private _authenticationProvider As IClaimsBasedAuthenticationProvider
     Private _pageIndex As Integer
     Private _pageSize As Integer
-    Private internalDispose As Boolean = False
+    Private _disposed As Boolean = False
     Public Sub New(ByVal conn As ConnectionSettings, ByVal siteUrl As String)
         _config = conn
         _url = siteUrl
@@ -42,7 +42,7 @@ Friend NotInheritable Class SharePointConnection2
         InitService(_config.SubSite)
     End Sub
 
-    Private Sub InitService(ByVal m_siteUrl As String)
+    Private Sub InitService(ByVal subSite As String)
         Dim connection As ConnectionSettings = _config
         Dim serviceBinding As New BasicHttpBinding()
 
@@ -91,8 +91,8 @@ Friend NotInheritable Class SharePointConnection2
         End If
 
         _siteUrl = siteUrl
-        If Not String.IsNullOrEmpty(m_siteUrl) Then
-            siteUrl &= "/" & System.Uri.EscapeUriString(m_siteUrl)
+        If Not String.IsNullOrEmpty(subSite) Then
+            siteUrl &= "/" & System.Uri.EscapeUriString(subSite)
         End If
 
         Dim listsUrl As New System.ServiceModel.EndpointAddress(siteUrl & "/_vti_bin/Lists.asmx")
@@ -189,7 +189,7 @@ Friend NotInheritable Class SharePointConnection2
         connection = Nothing
     End Sub
 
-    Public Sub Reconnect(ByVal siteUrl As String)
+    Public Sub Reconnect(ByVal subSite As String)
         _lists.Close()
         _views.Close()
         _versions.Close()
@@ -198,7 +198,7 @@ Friend NotInheritable Class SharePointConnection2
         _views = Nothing
         _versions = Nothing
         _webs = Nothing
-        InitService(siteUrl)
+        InitService(subSite)
     End Sub
 
     Public Function GetResolvedUrl() As String
@@ -313,9 +313,9 @@ Friend NotInheritable Class SharePointConnection2
         Return hwrq
     End Function
 
-    Private Sub Dispose(ByVal internalDispose As Boolean)
-        If Not Me.internalDispose Then
-            If internalDispose Then
+    Private Sub Dispose(ByVal disposing As Boolean)
+        If Not _disposed Then
+            If disposing Then
                 If _lists IsNot Nothing Then
                     _lists.Close()
                     _lists = Nothing
@@ -337,7 +337,7 @@ Friend NotInheritable Class SharePointConnection2
 
             End If
         End If
-        Me.internalDispose = True
+        _disposed = True
     End Sub
 
     Public Sub Dispose() Implements System.IDisposable.Dispose
