@@ -97,7 +97,7 @@ Partial Friend NotInheritable Class CamlBuilder
                     UseDatabase(cmd)
                 Case SqlTokenKind.LAST_INSERT_ID
                     Me.CurrentOperation = AttachmentAction.Function
-                    Me.BuildIdTable(Me._context.GetPageIndex())
+                    Me.BuildIdTable(Me._context.GetLastInsertId())
                 Case Else
                     Throw SharepointConnectorException.ExecutionError(cmd.Type)
             End Select

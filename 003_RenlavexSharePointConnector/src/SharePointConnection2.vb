@@ -21,7 +21,7 @@ Friend NotInheritable Class SharePointConnection2
     Private _secondaryCredentials As NetworkCredential
     Private _config As ConnectionSettings
     Private _authenticationProvider As IClaimsBasedAuthenticationProvider
-    Private _pageIndex As Integer
+    Private _lastInsertId As Integer
     Private _pageSize As Integer
     Private _disposed As Boolean = False
     Public Sub New(ByVal conn As ConnectionSettings, ByVal siteUrl As String)
@@ -265,12 +265,12 @@ Friend NotInheritable Class SharePointConnection2
         Return _authenticationProvider
     End Function
 
-    Public Function GetPageIndex() As Integer
-        Return _pageIndex
+    Public Function GetLastInsertId() As Integer
+        Return _lastInsertId
     End Function
 
-    Public Sub SetPageIndex(ByVal value As Integer)
-        _pageIndex = value
+    Public Sub SetLastInsertId(ByVal value As Integer)
+        _lastInsertId = value
     End Sub
 
     Public Function GetPageSize() As Integer

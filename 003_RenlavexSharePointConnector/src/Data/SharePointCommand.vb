@@ -343,7 +343,7 @@ Namespace Data
             ' last-insert id in place.
             If Me.iLastInsertedId > 0 Then
                 'Update the connection to the result of the last insert id
-                Me.oConnection.GetSession().SetPageIndex(Me.iLastInsertedId)
+                Me.oConnection.GetSession().SetLastInsertId(Me.iLastInsertedId)
             End If
 
             Return reader
