@@ -284,7 +284,7 @@ Partial Friend NotInheritable Class CamlBuilder
         If (Behavior And CommandBehavior.SchemaOnly) <> 0 Then
             _columnCount = Columns.Count
             _rowCount = 0
-            _context.SetPageSize(0)
+            _context.SetLastRequestMilliseconds(0)
             Return
         End If
 
@@ -367,7 +367,7 @@ Partial Friend NotInheritable Class CamlBuilder
         End If
 
         ' Set Execution information for control
-        _context.SetPageSize(Convert.ToInt32(Now.Subtract(start_dt).TotalMilliseconds))
+        _context.SetLastRequestMilliseconds(Convert.ToInt32(Now.Subtract(start_dt).TotalMilliseconds))
 
         If listItemsNode Is Nothing Then Throw SharepointConnectorException.ExecutionError(My.Resources.WEBSERVICE_ERROR_NORESULT)
 

@@ -127,9 +127,9 @@ Partial Friend NotInheritable Class CamlBuilder
                     ' Elapsed time is measured from startTime, so each statistics row holds a
                     ' running total rather than that step's own cost. Page size is recorded only
                     ' for fetch rows; the rows after it record 0.
-                    statistics.Rows.Add(New Object() {plan.Steps(stepIndex).TableName.ToLower(), query.ToLower(), If(schemaOnly, StringLookup.GetString(-1842991859), StringLookup.GetString(-1842997757)), lookupText, stepTable.Rows.Count, stepTable.Columns.Count, Now.Subtract(startTime).TotalMilliseconds, _context.GetPageSize()})
+                    statistics.Rows.Add(New Object() {plan.Steps(stepIndex).TableName.ToLower(), query.ToLower(), If(schemaOnly, StringLookup.GetString(-1842991859), StringLookup.GetString(-1842997757)), lookupText, stepTable.Rows.Count, stepTable.Columns.Count, Now.Subtract(startTime).TotalMilliseconds, _context.GetLastRequestMilliseconds()})
                 Else
-                    statistics.Rows.Add(New Object() {plan.Steps(stepIndex).TableName.ToLower(), query.ToLower(), If(schemaOnly, StringLookup.GetString(-1842991859), StringLookup.GetString(-1842997757)), DBNull.Value, stepTable.Rows.Count, stepTable.Columns.Count, Now.Subtract(startTime).TotalMilliseconds, _context.GetPageSize()})
+                    statistics.Rows.Add(New Object() {plan.Steps(stepIndex).TableName.ToLower(), query.ToLower(), If(schemaOnly, StringLookup.GetString(-1842991859), StringLookup.GetString(-1842997757)), DBNull.Value, stepTable.Rows.Count, stepTable.Columns.Count, Now.Subtract(startTime).TotalMilliseconds, _context.GetLastRequestMilliseconds()})
                 End If
             End If
 

@@ -22,7 +22,7 @@ Friend NotInheritable Class SharePointConnection2
     Private _config As ConnectionSettings
     Private _authenticationProvider As IClaimsBasedAuthenticationProvider
     Private _lastInsertId As Integer
-    Private _pageSize As Integer
+    Private _lastRequestMilliseconds As Integer
     Private _disposed As Boolean = False
     Public Sub New(ByVal conn As ConnectionSettings, ByVal siteUrl As String)
         _config = conn
@@ -273,12 +273,12 @@ Friend NotInheritable Class SharePointConnection2
         _lastInsertId = value
     End Sub
 
-    Public Function GetPageSize() As Integer
-        Return _pageSize
+    Public Function GetLastRequestMilliseconds() As Integer
+        Return _lastRequestMilliseconds
     End Function
 
-    Public Sub SetPageSize(ByVal value As Integer)
-        _pageSize = value
+    Public Sub SetLastRequestMilliseconds(ByVal value As Integer)
+        _lastRequestMilliseconds = value
     End Sub
 
     Public Function GetBaseUrl() As String
