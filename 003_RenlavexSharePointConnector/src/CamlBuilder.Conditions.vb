@@ -180,7 +180,7 @@ Partial Friend NotInheritable Class CamlBuilder
                 Case SqlTokenKind.EXPRESSION_NUMERIC, SqlTokenKind.EXPRESSION_BOOLEAN
                     values.Add(parseNode.Value)
                 Case SqlTokenKind.EXPRESSION_VARCHAR
-                    values.Add(Helper.NormalizeSpaces(parseNode.Value))
+                    values.Add(Helper.EscapeApostrophes(parseNode.Value))
                 Case SqlTokenKind.EXPRESSION_NULL
                     values.Add(DBNull.Value)
                 Case SqlTokenKind.EXPRESSION_PARAMETER

@@ -326,7 +326,7 @@ Partial Friend NotInheritable Class CamlBuilder
     End If
    End If
    If normalize AndAlso TypeOf value Is String Then
-    actualValue = Helper.NormalizeSpaces(DirectCast(value, String))
+    actualValue = Helper.EscapeApostrophes(DirectCast(value, String))
    Else
     actualValue = value
    End If

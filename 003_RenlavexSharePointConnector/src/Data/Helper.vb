@@ -23,7 +23,7 @@ Namespace Data
 
         End Function
 
-        Friend Shared Function NormalizeSpaces(ByVal value As String) As String
+        Friend Shared Function EscapeApostrophes(ByVal value As String) As String
 
             If String.IsNullOrEmpty(value) Then
 
