@@ -59,9 +59,7 @@ Public NotInheritable Class CustomInstaller
         providerFac.SetAttribute("invariant", "Renlavex.SharePointConnector")
         providerFac.SetAttribute("name", "SharePoint Database Connector (SharePoint)")
 
-        Dim thisAsm As Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-        Dim asyQualified As String = String.Format("{0}",
-            thisAsm.FullName)
+        Dim asyQualified As String = System.Reflection.Assembly.GetExecutingAssembly().FullName
         providerFac.SetAttribute("type", "Renlavex.SharePointConnector.Data.SharePointFactory, " & asyQualified)
 
         providerFac.SetAttribute("description", asyQualified)

@@ -27,12 +27,9 @@ Friend NotInheritable Class GuidTypeConverter
     If TypeOf value Is Guid Then
       Return value
     ElseIf TypeOf value Is String Then
-      Dim g As Guid
-
       ' New Guid throws on malformed text. Only a null or empty string maps to DBNull.
       If Not String.IsNullOrEmpty(CType(value, String)) Then
-        g = New Guid(CType(value, String))
-        Return g
+        Return New Guid(CType(value, String))
       Else
         Return DBNull.Value
       End If

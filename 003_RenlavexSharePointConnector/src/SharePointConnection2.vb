@@ -293,8 +293,7 @@ Friend NotInheritable Class SharePointConnection2
     End Function
 
     Public Function CreateHttpRequest(url As String) As HttpWebRequest
-        Dim hwrq As HttpWebRequest = Nothing
-        hwrq = DirectCast(WebRequest.Create(url), HttpWebRequest)
+        Dim hwrq As HttpWebRequest = DirectCast(WebRequest.Create(url), HttpWebRequest)
         hwrq.Credentials = GetCredential()
         hwrq.UserAgent = "SharepointConnector/3.0"
         hwrq.Timeout = _config.ConnectionTimeout * 1000

@@ -97,9 +97,7 @@ Namespace Data
 
                 Using command As New SharePointCommand(query, connection)
 
-                    Dim result = command.ExecuteScalar
-
-                    Return result
+                    Return command.ExecuteScalar
 
                 End Using
             End Using
@@ -113,9 +111,7 @@ Namespace Data
 
                 Using command As New SharePointCommand(query, connection)
 
-                    Dim count = command.ExecuteNonQuery
-
-                    Return count
+                    Return command.ExecuteNonQuery
 
                 End Using
             End Using
