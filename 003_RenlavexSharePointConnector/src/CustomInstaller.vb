@@ -78,7 +78,7 @@ Public NotInheritable Class CustomInstaller
                 Next
             End If
         Next
-        providerNodes(0).AppendChild(CType(providerFac, XmlNode))
+        providerNodes(0).AppendChild(providerFac)
 
         ' Overwrites machine.config in place, reformatted with indentation.
         Dim stmWriter As New XmlTextWriter(path, Nothing)
