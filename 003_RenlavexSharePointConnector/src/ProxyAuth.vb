@@ -148,11 +148,11 @@ Friend NotInheritable Class SoapFaultInspector
 
 
                 ' detail has no prefix, so only a detail element in no namespace matches.
-                Dim cptcha As Xml.XmlNode = outerXML.SelectSingleNode("/SOAP-ENV:Envelope/SOAP-ENV:Body/SOAP-ENV:Fault/detail", xmlnsManager)
+                Dim detailNode As Xml.XmlNode = outerXML.SelectSingleNode("/SOAP-ENV:Envelope/SOAP-ENV:Body/SOAP-ENV:Fault/detail", xmlnsManager)
 
-                If cptcha IsNot Nothing Then
+                If detailNode IsNot Nothing Then
                     ' InnerText joins all text inside detail, including any nested elements.
-                    reply = Message.CreateMessage(reply.Version, New System.ServiceModel.FaultCode("Client"), cptcha.InnerText, String.Empty)
+                    reply = Message.CreateMessage(reply.Version, New System.ServiceModel.FaultCode("Client"), detailNode.InnerText, String.Empty)
                 Else
                     reply = Message.CreateMessage(reply.Version, New System.ServiceModel.FaultCode("Client"), "Unknown Sharepoint Error", String.Empty)
 

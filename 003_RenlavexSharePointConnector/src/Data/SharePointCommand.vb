@@ -263,7 +263,7 @@ Namespace Data
                 End If
             End If
 
-            Dim proxy As CamlBuilder
+            Dim builder As CamlBuilder
 
             Dim sqlStatement As String
             ' TableDirect text must resolve to a known table through CommandRequest.GetTable, or
@@ -307,7 +307,7 @@ Namespace Data
 
             ' The licence is checked after the statement is built but before ExecuteCommand, so a
             ' failed check throws before anything is sent to the service.
-            proxy = CamlBuilder.From(sqlStatement, Me.oConnection.GetSession(), Me.oParameters, returnScalar, behavior)
+            builder = CamlBuilder.From(sqlStatement, Me.oConnection.GetSession(), Me.oParameters, returnScalar, behavior)
 
             'Verify the licence
             LicenseChecker.ValidateAssembly(Me.oConnection.GetSession().GetBaseUrl())
@@ -315,7 +315,7 @@ Namespace Data
             ' Only these three failures are rewrapped as connection errors; any other exception
             ' from the service propagates unchanged.
             Try
-                proxy.ExecuteCommand(True)
+                builder.ExecuteCommand(True)
 
             Catch ex As ServiceModel.EndpointNotFoundException
                 Throw SharepointConnectorException.CouldNotConnect(String.Format(My.Resources.CouldNotConnect, Me.oConnection.GetSession().GetServiceEndpoint().Address.Uri), ex)
@@ -327,7 +327,7 @@ Namespace Data
                 Throw SharepointConnectorException.CouldNotConnect(String.Format(My.Resources.TimeoutExceptionConnectionFailed, Me.oConnection.GetSession().GetServiceEndpoint().Address.Uri), ex)
             End Try
 
-            Dim reader As SharePointDataReader = New SharePointDataReader(Me, proxy, behavior)
+            Dim reader As SharePointDataReader = New SharePointDataReader(Me, builder, behavior)
 
             'Copy these over to the command so that users can access them
             Me.iLastRecordsAffected = reader.RecordsAffected

@@ -562,8 +562,8 @@ Namespace Data
         ''' command and the reader are disposed even if a read throws.
         ''' </summary>
         Private Sub FillSchema(ByVal table As System.Data.DataTable)
-            Using resultTable As New SharePointCommand("select * from SCOLConfig.SchemaInfo", Me)
-                Using resultReader As SharePointDataReader = resultTable.ExecuteReader
+            Using command As New SharePointCommand("select * from SCOLConfig.SchemaInfo", Me)
+                Using resultReader As SharePointDataReader = command.ExecuteReader
                     While resultReader.Read
                         Dim newRow As System.Data.DataRow = table.NewRow
                         newRow.Item(ConnectionSchemaColumn_CollectionName) = Nothing
