@@ -58,7 +58,7 @@ Friend NotInheritable Class BooleanTypeConverter
         Return (value = "1" OrElse value.ToLower() = "yes")
     End Function
 
-    Public Overrides Function ConvertToSharePoint(ByVal sourceRow As DataRow, ByVal value As Object, ByVal spTargetField As String, ByVal isFilterField As Boolean) As SharePointCAMLField
+    Public Overrides Function ConvertToSharePoint(ByVal sourceRow As DataRow, ByVal value As Object, ByVal spTargetField As String, ByVal strictMode As Boolean) As SharePointCAMLField
         ' Writes "1" or "0", the same form that is read back. DirectCast needs a Boolean here, so
         ' DBNull or an Int32 must first go through ConvertFromSystemType.
         Return New SharePointCAMLField(CStr(IIf(DirectCast(value, Boolean), "1", "0")), True)

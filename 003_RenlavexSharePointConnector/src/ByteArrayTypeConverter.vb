@@ -46,7 +46,7 @@ Friend NotInheritable Class ByteArrayTypeConverter
         Throw New NotSupportedException
     End Function
 
-    Public Overrides Function ConvertToSharePoint(row As System.Data.DataRow, input As Object, propertyName As String, usePropertyNamesAsFieldNames As Boolean _
+    Public Overrides Function ConvertToSharePoint(row As System.Data.DataRow, input As Object, fieldName As String, strictMode As Boolean _
         ) As SharePointCAMLField
         Throw New NotSupportedException
     End Function

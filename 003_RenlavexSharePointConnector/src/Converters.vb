@@ -55,18 +55,18 @@ Friend Class TextConverter
     ''' <summary>
     ''' Update the string field in SharePoint with the string value from SQL server.
     ''' </summary>
-    ''' <param name="ds"></param>
+    ''' <param name="row"></param>
     ''' <param name="val"></param>
     ''' <param name="columnName"></param>
-    ''' <param name="isInsert"></param>
+    ''' <param name="strictMode"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Overrides Function ConvertToSharePoint(ByVal ds As System.Data.DataRow, ByVal val As Object, ByVal columnName As String, ByVal isInsert As Boolean) As SharePointCAMLField
-        ' The length limit is enforced only on insert and only when the schema row gives a column
-        ' size. With a size of 10, a 12-character value is rejected on insert, while updates are
-        ' not checked.
-        If isInsert AndAlso Not (IsDBNull(ds(FieldNameSchemaColumnSize))) AndAlso (DirectCast(val, String).Length > CInt(ds(FieldNameSchemaColumnSize))) Then
-            Throw SharepointConnectorException.Exception(String.Format("The value for the string field [{0}] is invalid. The column [{1}] in an sql based table will only permit a maximum length of [{2}].", CStr(ds(FieldNameSchemaColumnName)), columnName, CInt(ds(FieldNameSchemaColumnSize))))
+    Public Overrides Function ConvertToSharePoint(ByVal row As System.Data.DataRow, ByVal val As Object, ByVal columnName As String, ByVal strictMode As Boolean) As SharePointCAMLField
+        ' The length limit is enforced only in strict mode and only when the schema row gives a
+        ' column size. With a size of 10, a 12-character value is rejected in strict mode and
+        ' passes otherwise.
+        If strictMode AndAlso Not (IsDBNull(row(FieldNameSchemaColumnSize))) AndAlso (DirectCast(val, String).Length > CInt(row(FieldNameSchemaColumnSize))) Then
+            Throw SharepointConnectorException.Exception(String.Format("The value for the string field [{0}] is invalid. The column [{1}] in an sql based table will only permit a maximum length of [{2}].", CStr(row(FieldNameSchemaColumnName)), columnName, CInt(row(FieldNameSchemaColumnSize))))
         End If
         Return New SharePointCAMLField(DirectCast(val, String), True)
     End Function

@@ -94,7 +94,7 @@ Friend NotInheritable Class DateTimeTypeConverter
         Return ConvertFromSystemType(value)
     End Function
 
-    Public Overrides Function ConvertToSharePoint(ByVal sourceRow As DataRow, ByVal value As Object, ByVal spTargetField As String, ByVal isFilterField As Boolean) As SharePointCAMLField
+    Public Overrides Function ConvertToSharePoint(ByVal sourceRow As DataRow, ByVal value As Object, ByVal spTargetField As String, ByVal strictMode As Boolean) As SharePointCAMLField
         ' Now and Today produce the same token and differ only in the SharePointCAMLField overload
         ' used.
         If TypeOf value Is DateFunction Then

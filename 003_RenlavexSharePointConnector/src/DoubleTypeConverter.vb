@@ -89,13 +89,13 @@ Friend NotInheritable Class DoubleTypeConverter
     ''' <param name="row">The data row to take the min, max, precision and percentage settings for validation from.</param>
     ''' <param name="value">The value to convert. Must be a Double.</param>
     ''' <param name="columnName">The name of the column the data is coming from (for error reporting).</param>
-    ''' <param name="doConvertProperty">True to validate the value before converting it.</param>
+    ''' <param name="validateValue">True to validate the value before converting it.</param>
     ''' <returns>A SharePointCAMLField containing the formatted double.</returns>
-    Public Overrides Function ConvertToSharePoint(row As DataRow, value As Object, columnName As String, doConvertProperty As Boolean) As SharePointCAMLField
+    Public Overrides Function ConvertToSharePoint(row As DataRow, value As Object, columnName As String, validateValue As Boolean) As SharePointCAMLField
         Dim numval As Double
         Dim max As Double
         Dim min As Double
-        If doConvertProperty Then
+        If validateValue Then
             ' The value must be a boxed Double; a boxed Integer would fail this cast.
             numval = DirectCast(value, Double) 'we have a property value here which is already convertable
             'min max validation

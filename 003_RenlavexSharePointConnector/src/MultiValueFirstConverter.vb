@@ -37,7 +37,7 @@ Friend NotInheritable Class MultiValueFirstConverter
         Return DBNull.Value
     End Function
 
-    Public Overrides Function ConvertToSharePoint(ByVal sourceRow As DataRow, ByVal value As Object, ByVal spTargetField As String, ByVal isFilterField As Boolean) As SharePointCAMLField
+    Public Overrides Function ConvertToSharePoint(ByVal sourceRow As DataRow, ByVal value As Object, ByVal spTargetField As String, ByVal strictMode As Boolean) As SharePointCAMLField
         Throw New NotSupportedException()
     End Function
 

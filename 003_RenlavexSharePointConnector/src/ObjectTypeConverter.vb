@@ -44,7 +44,7 @@ Friend NotInheritable Class ObjectTypeConverter
         Return DBNull.Value
     End Function
 
-    Public Overrides Function ConvertToSharePoint(ByVal sourceRow As DataRow, ByVal value As Object, ByVal spTargetField As String, ByVal isFilterField As Boolean) As SharePointCAMLField
+    Public Overrides Function ConvertToSharePoint(ByVal sourceRow As DataRow, ByVal value As Object, ByVal spTargetField As String, ByVal strictMode As Boolean) As SharePointCAMLField
         Throw New NotSupportedException()
     End Function
 

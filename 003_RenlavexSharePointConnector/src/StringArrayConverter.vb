@@ -75,7 +75,7 @@ Friend NotInheritable Class StringArrayConverter
         Return DBNull.Value
     End Function
 
-    Public Overrides Function ConvertToSharePoint(ByVal sourceRow As DataRow, ByVal value As Object, ByVal spTargetField As String, ByVal isFilterField As Boolean) As SharePointCAMLField
+    Public Overrides Function ConvertToSharePoint(ByVal sourceRow As DataRow, ByVal value As Object, ByVal spTargetField As String, ByVal strictMode As Boolean) As SharePointCAMLField
         If Not IsDBNull(value) Then
 
             ' DirectCast requires a String(), which is what ConvertFromSystemType produces.

@@ -30,7 +30,7 @@ Friend Class StringTypeConverter
 
     End Function
 
-    Public Overrides Function ConvertToSharePoint(row As System.Data.DataRow, input As Object, propertyName As String, usePropertyNamesAsFieldNames As Boolean _
+    Public Overrides Function ConvertToSharePoint(row As System.Data.DataRow, input As Object, fieldName As String, strictMode As Boolean _
        ) As SharePointCAMLField
         Throw New NotSupportedException()
     End Function

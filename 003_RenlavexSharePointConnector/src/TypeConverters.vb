@@ -103,7 +103,7 @@ Friend NotInheritable Class UrlFieldConverter
         Return False
     End Function
 
-    Public Overrides Function ConvertFromSystemType(ByVal typeToConvert As Object) As Object
+    Public Overrides Function ConvertFromSystemType(ByVal value As Object) As Object
         Throw New NotSupportedException()
     End Function
 

@@ -21,13 +21,13 @@ Friend Class UserIdConverter
     ''' This is a lookup field. In the CAML Query we need to specify that we are looking for the user id here.
     ''' e.g. Author.ID
     ''' </summary>
-    ''' <param name="fieldName"></param>
+    ''' <param name="expression"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Overrides Function CanConvertFromDbFunction(ByVal fieldName As String) As Boolean
+    Public Overrides Function CanConvertFromDbFunction(ByVal expression As String) As Boolean
         ' The name is upper-cased before matching, so FunctionNameUserId can only match if it is
         ' itself upper case. A Nothing name raises an exception here.
-        Select Case fieldName.ToUpper
+        Select Case expression.ToUpper
             Case FunctionNameUserId
                 Return True
             Case Else
@@ -39,17 +39,17 @@ Friend Class UserIdConverter
     ''' This is a lookup field. In the CAML Query we need to specify that we are looking for the user id here.
     ''' e.g. Author.ID
     ''' </summary>
-    ''' <param name="fieldName"></param>
+    ''' <param name="expression"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Overrides Function ConvertFromDbFunction(ByVal fieldName As String) As Object
+    Public Overrides Function ConvertFromDbFunction(ByVal expression As String) As Object
         ' Same upper-case match as CanConvertFromDbFunction; any other name falls back to the
         ' integer converter.
-        Select Case fieldName.ToUpper
+        Select Case expression.ToUpper
             Case FunctionNameUserId
                 Return UserIdentity.UserID
             Case Else
-                Return MyBase.ConvertFromDbFunction(fieldName)
+                Return MyBase.ConvertFromDbFunction(expression)
         End Select
     End Function
 
@@ -107,23 +107,23 @@ Friend Class UserIdConverter
     ''' This is a lookup field. When data is being inserted or updated in the back end table it will contain the key value in the reference table.
     ''' e.g. If "Use" refers to a table of { {1, John Smith}, {2, Jane Doe}, {3, The Boss} } we will be updating AUTHOR with a value of "1".
     ''' </summary>
-    ''' <param name="ds"></param>
+    ''' <param name="row"></param>
     ''' <param name="val"></param>
     ''' <param name="columnName"></param>
-    ''' <param name="isInsert"></param>
+    ''' <param name="strictMode"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Overrides Function ConvertToSharePoint(ByVal ds As System.Data.DataRow, ByVal val As Object, ByVal columnName As String, ByVal isInsert As Boolean) As SharePointCAMLField
+    Public Overrides Function ConvertToSharePoint(ByVal row As System.Data.DataRow, ByVal val As Object, ByVal columnName As String, ByVal strictMode As Boolean) As SharePointCAMLField
         'The val is definatly the UserId
         If TypeOf (val) Is UserIdentity Then
             ' The user-ID marker maps to a reference to the lookup ID field, not to a value.
             Return New SharePointCAMLField(CamlFieldUserId, FieldNameMetaDataLookupID, False, False)
         ElseIf TypeOf (val) Is Integer Then
             'It can be the user Id, or an index for a lookup field
-            If isInsert AndAlso DirectCast(val, Integer) < 0 Then
-                ' Negative values are rejected only on insert; on update they fall through and are
-                ' sent as an empty value.
-                Throw SharepointConnectorException.Exception(String.Format("The value [{1}] for the lookup field [{0}] is invalid. Please specify a value from the reference table.", CStr(ds(FieldNameSchemaColumnName)), columnName))
+            If strictMode AndAlso DirectCast(val, Integer) < 0 Then
+                ' Negative values are rejected only in strict mode; otherwise they fall through and
+                ' are sent as an empty value.
+                Throw SharepointConnectorException.Exception(String.Format("The value [{1}] for the lookup field [{0}] is invalid. Please specify a value from the reference table.", CStr(row(FieldNameSchemaColumnName)), columnName))
             End If
             ' The last-editor column is sent with FieldNameUser and both flags set, unlike other
             ' lookup columns.
@@ -131,7 +131,7 @@ Friend Class UserIdConverter
                 Return New SharePointCAMLField(CStr(val), FieldNameUser, True, True)
             Else
                 ' Positive values are sent as the reference key (5 gives "5"); zero, and negative
-                ' values on update, clear the lookup with an empty value.
+                ' values outside strict mode, clear the lookup with an empty value.
                 If DirectCast(val, Integer) > 0 Then
                     Return New SharePointCAMLField(CStr(val), True)
                 Else
@@ -144,7 +144,7 @@ Friend Class UserIdConverter
             If columnName = FieldNameMetaDataLastEditor Then
                 Return New SharePointCAMLField(CStr(val), True)
             Else
-                Throw SharepointConnectorException.Exception(String.Format("The value [{1}] for the lookup field [{0}] is invalid. Please specify a value from the reference table.", CStr(ds(FieldNameSchemaColumnName)), columnName))
+                Throw SharepointConnectorException.Exception(String.Format("The value [{1}] for the lookup field [{0}] is invalid. Please specify a value from the reference table.", CStr(row(FieldNameSchemaColumnName)), columnName))
             End If
         End If
     End Function

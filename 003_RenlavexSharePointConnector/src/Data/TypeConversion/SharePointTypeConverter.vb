@@ -49,7 +49,7 @@ Namespace Data.TypeConversion
             Return ConvertFromSharePoint(value)
         End Function
 
-        Public MustOverride Function ConvertToSharePoint(ByVal schemaRow As DataRow, ByVal value As Object, ByVal clause As String, ByVal strictMode As Boolean) As SharePointCAMLField
+        Public MustOverride Function ConvertToSharePoint(ByVal schemaRow As DataRow, ByVal value As Object, ByVal fieldName As String, ByVal strictMode As Boolean) As SharePointCAMLField
 
         Public MustOverride Function GetConversionType() As Type
 
