@@ -89,7 +89,7 @@ Friend Class UserIdConverter
         If Not String.IsNullOrEmpty(val) Then
             Dim result As Integer
 
-            ''CAP-2300. This is a different value here which needs to be handled in a certain way.
+            ''This is a different value here which needs to be handled in a certain way.
             ''This is the format of the display value : <userid>;#<username>
             Dim userAndId As String() = Regex.Split(val, SharePointKeySeparator)
 
