@@ -19,15 +19,15 @@ Partial Friend NotInheritable Class CommandRequest
                 Case SqlTokenKind.FROM
                     PlanSteps(clause.Left, Nothing, plan, rowLimit)
                 Case SqlTokenKind.WHERE
-                    plan.PrimaryExpression = clause
+                    plan.WhereClause = clause
                 Case SqlTokenKind.GROUP_BY
-                    plan.SecondaryExpression = clause.Left
+                    plan.GroupByClause = clause.Left
                 Case SqlTokenKind.HAVING
-                    plan.TertiaryExpression = clause
+                    plan.HavingClause = clause
                 Case SqlTokenKind.ORDER_BY
-                    plan.QuaternaryExpression = clause
+                    plan.OrderByClause = clause
                 Case SqlTokenKind.LIMIT
-                    plan.QuinaryExpression = clause
+                    plan.LimitClause = clause
             End Select
             clause = clause.Right
         End While
