@@ -92,11 +92,11 @@ Partial Friend NotInheritable Class CamlBuilder
 
     ' The fields of a plan, by where the engine computes or drops them.
     Private Shared Function IsProjectedField(ByVal field As ItemIdentity) As Boolean
-        Return field.Kind = SqlTokenKind.EXPRESSION_CLIENT_FUNCTION AndAlso Not field.IsActive
+        Return field.Kind = SqlTokenKind.EXPRESSION_CLIENT_FUNCTION AndAlso Not field.UsesAggregate
     End Function
 
     Private Shared Function IsGroupedField(ByVal field As ItemIdentity) As Boolean
-        Return field.Kind = SqlTokenKind.EXPRESSION_FUNCTION OrElse (field.Kind = SqlTokenKind.EXPRESSION_CLIENT_FUNCTION AndAlso field.IsActive)
+        Return field.Kind = SqlTokenKind.EXPRESSION_FUNCTION OrElse (field.Kind = SqlTokenKind.EXPRESSION_CLIENT_FUNCTION AndAlso field.UsesAggregate)
     End Function
 
     Private Shared Function IsRemovedField(ByVal field As ItemIdentity) As Boolean
@@ -108,7 +108,7 @@ Partial Friend NotInheritable Class CamlBuilder
     End Function
 
     Private Shared Function IsRenamedField(ByVal field As ItemIdentity) As Boolean
-        Return field.IsOutput AndAlso Not String.IsNullOrEmpty(field.Owner) AndAlso field.Owner <> field.ResolveName()
+        Return field.IsOutput AndAlso Not String.IsNullOrEmpty(field.OutputName) AndAlso field.OutputName <> field.ResolveName()
     End Function
 
     ' Texts of the EXPLAIN rows.
@@ -121,15 +121,15 @@ Partial Friend NotInheritable Class CamlBuilder
     End Function
 
     Private Shared Function SelectProjectedName(ByVal field As ItemIdentity) As String
-        Return field.Scope.ToLower()
+        Return field.SourceText.ToLower()
     End Function
 
     Private Shared Function SelectGroupedName(ByVal field As ItemIdentity) As String
-        Return field.Scope.ToLower()
+        Return field.SourceText.ToLower()
     End Function
 
     Private Shared Function SelectGroupingName(ByVal field As ItemIdentity) As String
-        Return field.Scope.ToLower()
+        Return field.SourceText.ToLower()
     End Function
 
     Private Shared Function SelectColumnName(ByVal column As DataColumn) As String

@@ -201,15 +201,15 @@ Partial Friend NotInheritable Class CamlBuilder
 
         Dim ordinal As Integer = 0
         ' Ordinals follow the order of the output fields, starting at 0. Each column is found by
-        ' its resolved name before being renamed to Owner, so later lookups still find the columns
-        ' not yet renamed.
+        ' its resolved name before being renamed to OutputName, so later lookups still find the
+        ' columns not yet renamed.
         For Each outputField As ItemIdentity In fields.Where(AddressOf IsOutputField)
             If result.Columns(outputField.ResolveName()).Ordinal <> ordinal Then
                 result.Columns(outputField.ResolveName()).SetOrdinal(ordinal)
             End If
             ordinal += 1
-            If Not String.IsNullOrEmpty(outputField.Owner) Then
-                result.Columns(outputField.ResolveName()).ColumnName = outputField.Owner
+            If Not String.IsNullOrEmpty(outputField.OutputName) Then
+                result.Columns(outputField.ResolveName()).ColumnName = outputField.OutputName
             End If
         Next
 

@@ -92,16 +92,16 @@ Partial Friend NotInheritable Class CommandRequest
                 For Each entity As EntityRef In entities.Where(Function(e) e.Visible)
                     Dim field As ItemIdentity = PlanColumn(entity, fields)
                     field.IsOutput = True
-                    field.Owner = field.Name
+                    field.OutputName = field.Name
                 Next
             Case Else
                 Dim field As ItemIdentity = PlanField(If(item.Kind = SqlTokenKind.AS, item.Left, item), entities, fields)
                 If field Is Nothing Then Return
                 field.IsOutput = True
                 If item.Kind = SqlTokenKind.AS Then
-                    field.Owner = item.Right.Text
+                    field.OutputName = item.Right.Text
                 ElseIf field.Kind = SqlTokenKind.EXPRESSION_FIELD Then
-                    field.Owner = field.Name
+                    field.OutputName = field.Name
                 End If
         End Select
     End Sub
@@ -133,7 +133,7 @@ Partial Friend NotInheritable Class CommandRequest
                 Dim name As String = node.Text
                 Dim entity As EntityRef = entities.FirstOrDefault(Function(e) ItemIdentity.SameText(name, e.InternalName) OrElse ItemIdentity.SameText(name, e.DisplayName))
                 If entity IsNot Nothing Then Return PlanColumn(entity, fields)
-                Return fields.FirstOrDefault(Function(f) ItemIdentity.SameText(name, f.Owner))
+                Return fields.FirstOrDefault(Function(f) ItemIdentity.SameText(name, f.OutputName))
             Case SqlTokenKind.EXPRESSION_FIELD_DELIMITER
                 Dim table As String = node.Left.Text
                 Dim name As String = node.Right.Text
@@ -142,16 +142,16 @@ Partial Friend NotInheritable Class CommandRequest
                 Return Nothing
             Case SqlTokenKind.EXPRESSION_FUNCTION, SqlTokenKind.EXPRESSION_CLIENT_FUNCTION
                 Dim text As String = node.ToString()
-                Dim existing As ItemIdentity = fields.FirstOrDefault(Function(f) f.Kind <> SqlTokenKind.EXPRESSION_FIELD AndAlso f.Scope = text)
+                Dim existing As ItemIdentity = fields.FirstOrDefault(Function(f) f.Kind <> SqlTokenKind.EXPRESSION_FIELD AndAlso f.SourceText = text)
                 If existing IsNot Nothing Then Return existing
                 ' Arguments first, so an aggregate's column exists before a function over it.
                 PlanFields(node.Left, entities, fields)
                 Dim field As New ItemIdentity()
                 field.Kind = node.Kind
                 field.Source = node
-                field.Scope = text
+                field.SourceText = text
                 field.Column = text
-                field.IsActive = node.Kind = SqlTokenKind.EXPRESSION_CLIENT_FUNCTION AndAlso PlanHasAggregate(node.Left)
+                field.UsesAggregate = node.Kind = SqlTokenKind.EXPRESSION_CLIENT_FUNCTION AndAlso PlanHasAggregate(node.Left)
                 fields.Add(field)
                 Return field
             Case Else

@@ -154,7 +154,7 @@ Friend Module DataFunctions
             Case SqlTokenKind.EXPRESSION_CLIENT_FUNCTION
                 lExpression.Add(BuildCommand(colSourceNode, colParameters, lFields, rColumns))
             ' A function node is not evaluated here. It is looked up as a catalogue field whose
-            ' Scope equals the node's text and then read as a column, like a plain field.
+            ' SourceText equals the node's text and then read as a column, like a plain field.
             Case SqlTokenKind.EXPRESSION_FUNCTION
                 Dim colName As New IntBox
                 colName.Value = FindColumnIndex(colSourceNode, lFields, rColumns, Nothing)
@@ -298,7 +298,7 @@ Friend Module DataFunctions
         ElseIf (colSourceNode.OperationType = SqlTokenKind.EXPRESSION_FIELD_DELIMITER) Then
             colField = (From c As ItemIdentity In lFields Where c.MatchesIdentity(colSourceNode.LeftChild.Text, colSourceNode.RightChild.Text)).FirstOrDefault
         ElseIf (colSourceNode.OperationType = SqlTokenKind.EXPRESSION_CLIENT_FUNCTION OrElse colSourceNode.OperationType = SqlTokenKind.EXPRESSION_FUNCTION) Then
-            colField = (From c As ItemIdentity In lFields Where c.Scope = colSourceNode.ToString).FirstOrDefault
+            colField = (From c As ItemIdentity In lFields Where c.SourceText = colSourceNode.ToString).FirstOrDefault
         End If
 
         ' This function never returns -1. A field missing from the catalogue, or present there but
@@ -372,7 +372,7 @@ Friend Module DataFunctions
         ElseIf (colSourceNode.OperationType = SqlTokenKind.EXPRESSION_FIELD_DELIMITER) Then
             colField = (From c As ItemIdentity In lFields Where c.MatchesIdentity(colSourceNode.LeftChild.Text, colSourceNode.RightChild.Text)).FirstOrDefault
         ElseIf (colSourceNode.OperationType = SqlTokenKind.EXPRESSION_CLIENT_FUNCTION OrElse colSourceNode.OperationType = SqlTokenKind.EXPRESSION_FUNCTION) Then
-            colField = (From c As ItemIdentity In lFields Where c.Scope = colSourceNode.ToString).FirstOrDefault
+            colField = (From c As ItemIdentity In lFields Where c.SourceText = colSourceNode.ToString).FirstOrDefault
         End If
 
         If colField Is Nothing Then
@@ -405,7 +405,7 @@ Friend Module DataFunctions
         ElseIf (colSourceNode.OperationType = SqlTokenKind.EXPRESSION_FIELD_DELIMITER) Then
             colField = (From c As ItemIdentity In lFields Where c.MatchesIdentity(colSourceNode.LeftChild.Text, colSourceNode.RightChild.Text)).FirstOrDefault
         ElseIf (colSourceNode.OperationType = SqlTokenKind.EXPRESSION_CLIENT_FUNCTION OrElse colSourceNode.OperationType = SqlTokenKind.EXPRESSION_FUNCTION) Then
-            colField = (From c As ItemIdentity In lFields Where c.Scope = colSourceNode.ToString).FirstOrDefault
+            colField = (From c As ItemIdentity In lFields Where c.SourceText = colSourceNode.ToString).FirstOrDefault
         End If
 
         If colField Is Nothing Then

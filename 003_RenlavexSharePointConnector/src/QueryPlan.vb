@@ -66,7 +66,7 @@ End Class
 ''' <summary>
 ''' One field of a planned query: a list column a step fetches (Kind EXPRESSION_FIELD), or a
 ''' function the engine computes from other fields. Its values sit in the column named
-''' ResolveName until the output columns are renamed to Owner.
+''' ResolveName until the output columns are renamed to OutputName.
 ''' </summary>
 Friend NotInheritable Class ItemIdentity
 
@@ -80,14 +80,14 @@ Friend NotInheritable Class ItemIdentity
     ''' <summary>
     ''' The text of a function, which names its column and finds it again.
     ''' </summary>
-    Public Scope As String
+    Public SourceText As String
     Public Source As CommandRequest
     ''' <summary>
     ''' A client function over an aggregate: it is computed with the groups, so only HAVING can
     ''' read it.
     ''' </summary>
-    Public IsActive As Boolean
-    Public Owner As String
+    Public UsesAggregate As Boolean
+    Public OutputName As String
     Public IsOutput As Boolean
     Public Column As String
 
@@ -101,7 +101,7 @@ Friend NotInheritable Class ItemIdentity
     ''' </summary>
     Public Function MatchesName(ByVal fieldName As String) As Boolean
         If Kind = SqlTokenKind.EXPRESSION_FIELD AndAlso (SameText(fieldName, Name) OrElse SameText(fieldName, DisplayName)) Then Return True
-        Return SameText(fieldName, Owner)
+        Return SameText(fieldName, OutputName)
     End Function
 
     Public Function MatchesIdentity(ByVal tableName As String, ByVal fieldName As String) As Boolean
@@ -109,7 +109,7 @@ Friend NotInheritable Class ItemIdentity
     End Function
 
     Public Function HashWithSeedValue(ByVal seed As Integer) As Integer
-        Return String.Join("|", CInt(Kind), Table, Name, Scope, Column, Owner).ToLowerInvariant().GetHashCode() Xor (seed * 397)
+        Return String.Join("|", CInt(Kind), Table, Name, SourceText, Column, OutputName).ToLowerInvariant().GetHashCode() Xor (seed * 397)
     End Function
 
     Friend Shared Function SameText(ByVal a As String, ByVal b As String) As Boolean

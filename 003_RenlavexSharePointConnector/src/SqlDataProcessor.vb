@@ -752,7 +752,7 @@ Friend NotInheritable Class SqlDataProcessor
 
       ElseIf condition.DmlType = SqlTokenKind.EXPRESSION_CLIENT_FUNCTION OrElse condition.DmlType = SqlTokenKind.EXPRESSION_FUNCTION Then
 
-        modelCheck = (From col As ItemIdentity In Me.GetFieldBindings() Where col.Scope = condition.ToString).FirstOrDefault
+        modelCheck = (From col As ItemIdentity In Me.GetFieldBindings() Where col.SourceText = condition.ToString).FirstOrDefault
 
       End If
 
@@ -772,11 +772,11 @@ Friend NotInheritable Class SqlDataProcessor
 
       End If
 
-      ' An active client function is accepted only under HAVING. Any client function is rejected
-      ' inside a join condition.
+      ' A client function over an aggregate is accepted only under HAVING. Any client function
+      ' is rejected inside a join condition.
       If modelCheck.Kind = SqlTokenKind.EXPRESSION_CLIENT_FUNCTION Then
 
-        If lastMethod <> SqlTokenKind.HAVING AndAlso modelCheck.IsActive Then
+        If lastMethod <> SqlTokenKind.HAVING AndAlso modelCheck.UsesAggregate Then
 
           Throw New QueryException(String.Format(StringLookup.GetString(-1842980875), condition.ToString, lastMethod))
 

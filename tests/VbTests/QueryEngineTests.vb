@@ -30,7 +30,7 @@ Public Class QueryEngineTests
     End Function
 
     Private Shared Function Column(ByVal table As DataTable, ByVal fields As List(Of ItemIdentity), ByVal name As String) As Object()
-        Dim field As ItemIdentity = fields.First(Function(f) f.MatchesName(name) OrElse f.Scope = name)
+        Dim field As ItemIdentity = fields.First(Function(f) f.MatchesName(name) OrElse f.SourceText = name)
         Return table.Rows.Cast(Of DataRow)().Select(Function(row) row(field.ResolveName())).ToArray()
     End Function
 
