@@ -224,7 +224,7 @@ Partial Friend NotInheritable Class CamlBuilder
             ''' The same list under the same alias is read once.
             ''' </summary>
             Public Function IsSameTable(ByVal table As DocumentInfo) As Boolean
-                Return table.Title = TableName AndAlso table.Path = Scope.CurrentAlias
+                Return table.Title = TableName AndAlso table.AliasName = Scope.CurrentAlias
             End Function
         End Class
     End Class

@@ -32,14 +32,14 @@ Partial Friend NotInheritable Class CamlBuilder
 
         Dim entities As New List(Of EntityRef)()
         For Each table As DocumentInfo In tables
-            Dim fieldTable As DataTable = LoadListTable(_context, table.Title, table.Description, True, Nothing, table.Owner, Nothing, Nothing)
+            Dim fieldTable As DataTable = LoadListTable(_context, table.Title, table.ViewName, True, Nothing, table.ContentTypeName, Nothing, Nothing)
             For Each row As DataRow In fieldTable.Rows
-                If table.Path Is Nothing Then
-                    ' Each row of the field table becomes one EntityRef. The path-qualified
-                    ' overload is used only when the table has a path.
+                If table.AliasName Is Nothing Then
+                    ' Each row of the field table becomes one EntityRef. The alias-qualified
+                    ' overload is used only when the table has an alias.
                     entities.Add(New EntityRef(table.Title, DirectCast(row(StringLookup.GetString(-1842991837)), String), DirectCast(row(StringLookup.GetString(-1842992217)), String), DirectCast(row(StringLookup.GetString(-1842991377)), Boolean)))
                 Else
-                    entities.Add(New EntityRef(table.Path, table.Title, DirectCast(row(StringLookup.GetString(-1842991837)), String), DirectCast(row(StringLookup.GetString(-1842992217)), String), DirectCast(row(StringLookup.GetString(-1842991377)), Boolean)))
+                    entities.Add(New EntityRef(table.AliasName, table.Title, DirectCast(row(StringLookup.GetString(-1842991837)), String), DirectCast(row(StringLookup.GetString(-1842992217)), String), DirectCast(row(StringLookup.GetString(-1842991377)), Boolean)))
                 End If
             Next
         Next

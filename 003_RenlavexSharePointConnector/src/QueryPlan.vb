@@ -119,26 +119,26 @@ End Class
 
 ''' <summary>
 ''' A list a statement reads: its name, the view (or content type) named after it, and its alias.
-''' Owner receives the content type name the list lookup matched.
+''' ContentTypeName receives the content type name the list lookup matched.
 ''' </summary>
 Friend NotInheritable Class DocumentInfo
     Public Title As String
-    Public Description As String
-    Public Path As String
-    Public Owner As String
+    Public ViewName As String
+    Public AliasName As String
+    Public ContentTypeName As String
 
-    Public Sub New(ByVal title As String, ByVal description As String, ByVal path As String)
+    Public Sub New(ByVal title As String, ByVal viewName As String, ByVal aliasName As String)
         Me.Title = title
-        Me.Description = description
-        Me.Path = path
+        Me.ViewName = viewName
+        Me.AliasName = aliasName
     End Sub
 End Class
 
 ''' <summary>
-''' A field of a list a statement reads; Path is the list's alias when it has one.
+''' A field of a list a statement reads; AliasName is the list's alias when it has one.
 ''' </summary>
 Friend NotInheritable Class EntityRef
-    Public Path As String
+    Public AliasName As String
     Public Table As String
     Public DisplayName As String
     Public InternalName As String
@@ -148,8 +148,8 @@ Friend NotInheritable Class EntityRef
         Me.New(Nothing, table, displayName, internalName, visible)
     End Sub
 
-    Public Sub New(ByVal path As String, ByVal table As String, ByVal displayName As String, ByVal internalName As String, ByVal visible As Boolean)
-        Me.Path = path
+    Public Sub New(ByVal aliasName As String, ByVal table As String, ByVal displayName As String, ByVal internalName As String, ByVal visible As Boolean)
+        Me.AliasName = aliasName
         Me.Table = table
         Me.DisplayName = displayName
         Me.InternalName = internalName
@@ -160,7 +160,7 @@ Friend NotInheritable Class EntityRef
     ''' The name the plan's steps know the list by.
     ''' </summary>
     Public Function Qualifier() As String
-        Return If(Path, Table)
+        Return If(AliasName, Table)
     End Function
 End Class
 
