@@ -139,7 +139,7 @@ Partial Friend NotInheritable Class CamlBuilder
         table.ExtendedProperties.Add(StringLookup.ve(-1842993723), listGuid.ToString(StringLookup.ve(-1842990908)))
         ' The table is stored under the key computed from the input values. The content-type name
         ' and list id resolved during this call are stored with it.
-        ListCache.Resolve(cacheKey, table, contentTypeName, listId, listGuid)
+        ListCache.Store(cacheKey, table, contentTypeName, listId, listGuid)
         Return table
     End Function
 

@@ -518,6 +518,6 @@ Partial Friend NotInheritable Class CamlBuilder
   End If
   ' The result is cached even when the id attribute is absent. In that case listId keeps the value
   ' the caller passed in.
-  ListCache.Resolve(key, Nothing, Nothing, listId, Guid.Empty)
+  ListCache.Store(key, Nothing, Nothing, listId, Guid.Empty)
  End Sub
 End Class

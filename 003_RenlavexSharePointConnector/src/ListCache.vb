@@ -30,7 +30,7 @@ Friend NotInheritable Class ListCache
     ''' <summary>
     ''' Stores an entry under the key, replacing any earlier one.
     ''' </summary>
-    Public Shared Sub Resolve(ByVal key As Integer, ByVal table As DataTable, ByVal contentTypeName As String, ByVal listId As String, ByVal listGuid As Guid)
+    Public Shared Sub Store(ByVal key As Integer, ByVal table As DataTable, ByVal contentTypeName As String, ByVal listId As String, ByVal listGuid As Guid)
         Dim entry As New ListCache()
         entry._table = table
         entry._contentTypeName = contentTypeName
