@@ -30,12 +30,4 @@ Friend NotInheritable Class CompiledPredicateCache(Of TKey, TValue)
         _items(key) = value
     End Sub
 
-    Public Function Recover(ByVal key As TKey) As TValue
-        Return GetItem(key)
-    End Function
-
-    Public Sub Add(ByVal key As TKey, ByVal value As TValue)
-        SetItem(key, value)
-    End Sub
-
 End Class

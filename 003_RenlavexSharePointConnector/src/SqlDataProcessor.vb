@@ -98,7 +98,7 @@ Friend NotInheritable Class SqlDataProcessor
       ' again.
       SyncLock _dynamicMethodsCache
 
-        methodToApply = _dynamicMethodsCache.Recover(hashKey)
+        methodToApply = _dynamicMethodsCache.GetItem(hashKey)
 
         If methodToApply Is Nothing Then
 
@@ -110,7 +110,7 @@ Friend NotInheritable Class SqlDataProcessor
           ' delegate type and one cache. Filters pass Nothing for it.
           Dim lambda As Expression(Of Func(Of DataRow, DataRow, Boolean)) = Expression.Lambda(Of Func(Of DataRow, DataRow, Boolean))(body, rowParameter, Expression.Parameter(GetType(DataRow), StringLookup.GetString(-1842982732)))
           methodToApply = lambda.Compile
-          _dynamicMethodsCache.Add(hashKey, methodToApply)
+          _dynamicMethodsCache.SetItem(hashKey, methodToApply)
 
         End If
 
@@ -176,7 +176,7 @@ Friend NotInheritable Class SqlDataProcessor
 
       SyncLock _dynamicMethodsCache
 
-        methodToApply = _dynamicMethodsCache.Recover(hashKey)
+        methodToApply = _dynamicMethodsCache.GetItem(hashKey)
 
         If methodToApply Is Nothing Then
 
@@ -187,7 +187,7 @@ Friend NotInheritable Class SqlDataProcessor
           Dim body As Expression = Me.GenerateJoin(condition, rowParameter, otherRowParameter, input.Columns, other.Columns, SqlTokenKind.UNSPECIFIED)
           Dim lambda As Expression(Of Func(Of DataRow, DataRow, Boolean)) = Expression.Lambda(Of Func(Of DataRow, DataRow, Boolean))(body, rowParameter, otherRowParameter)
           methodToApply = lambda.Compile
-          _dynamicMethodsCache.Add(hashKey, methodToApply)
+          _dynamicMethodsCache.SetItem(hashKey, methodToApply)
 
         End If
 
