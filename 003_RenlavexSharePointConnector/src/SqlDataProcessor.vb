@@ -105,7 +105,7 @@ Friend NotInheritable Class SqlDataProcessor
           Dim rowParameter As ParameterExpression = Expression.Parameter(GetType(DataRow), StringLookup.GetString(-1842982714))
           ' With no second row parameter, every field resolves against the filtered table's
           ' columns.
-          Dim body As Expression = Me.GenerateJoin(condition, rowParameter, Nothing, input.Columns, Nothing, SqlTokenKind.UNSPECIFIED)
+          Dim body As Expression = Me.GenerateCondition(condition, rowParameter, Nothing, input.Columns, Nothing, SqlTokenKind.UNSPECIFIED)
           ' The lambda still declares a second DataRow parameter so filters and joins share one
           ' delegate type and one cache. Filters pass Nothing for it.
           Dim lambda As Expression(Of Func(Of DataRow, DataRow, Boolean)) = Expression.Lambda(Of Func(Of DataRow, DataRow, Boolean))(body, rowParameter, Expression.Parameter(GetType(DataRow), StringLookup.GetString(-1842982732)))
@@ -184,7 +184,7 @@ Friend NotInheritable Class SqlDataProcessor
           ' found in neither table.
           Dim rowParameter As ParameterExpression = Expression.Parameter(GetType(DataRow), input.TableName)
           Dim otherRowParameter As ParameterExpression = Expression.Parameter(GetType(DataRow), other.TableName)
-          Dim body As Expression = Me.GenerateJoin(condition, rowParameter, otherRowParameter, input.Columns, other.Columns, SqlTokenKind.UNSPECIFIED)
+          Dim body As Expression = Me.GenerateCondition(condition, rowParameter, otherRowParameter, input.Columns, other.Columns, SqlTokenKind.UNSPECIFIED)
           Dim lambda As Expression(Of Func(Of DataRow, DataRow, Boolean)) = Expression.Lambda(Of Func(Of DataRow, DataRow, Boolean))(body, rowParameter, otherRowParameter)
           methodToApply = lambda.Compile
           _dynamicMethodsCache.SetItem(hashKey, methodToApply)
@@ -578,7 +578,7 @@ Friend NotInheritable Class SqlDataProcessor
   ''' <summary>
   ''' Generates the expression that evaluates a condition on one row or on a pair of joined rows.
   ''' </summary>
-  Private Function GenerateJoin(ByVal condition As CommandRequest, ByVal rowParameter As ParameterExpression, ByVal otherRowParameter As ParameterExpression, ByVal columns As DataColumnCollection, ByVal otherColumns As DataColumnCollection, ByVal lastMethod As SqlTokenKind) As Expression
+  Private Function GenerateCondition(ByVal condition As CommandRequest, ByVal rowParameter As ParameterExpression, ByVal otherRowParameter As ParameterExpression, ByVal columns As DataColumnCollection, ByVal otherColumns As DataColumnCollection, ByVal lastMethod As SqlTokenKind) As Expression
 
     ' Recursive translation of the condition tree. Join, WHERE and HAVING nodes set lastMethod,
     ' which later decides whether client functions are allowed and is quoted in errors. ON passes
@@ -587,37 +587,37 @@ Friend NotInheritable Class SqlDataProcessor
 
       Case SqlTokenKind.INNER_JOIN
 
-        Return Me.GenerateJoin(condition.Right, rowParameter, otherRowParameter, columns, otherColumns, condition.DmlType)
+        Return Me.GenerateCondition(condition.Right, rowParameter, otherRowParameter, columns, otherColumns, condition.DmlType)
 
       Case SqlTokenKind.LEFT_JOIN
 
-        Return Me.GenerateJoin(condition.Right, rowParameter, otherRowParameter, columns, otherColumns, condition.DmlType)
+        Return Me.GenerateCondition(condition.Right, rowParameter, otherRowParameter, columns, otherColumns, condition.DmlType)
 
       Case SqlTokenKind.WHERE
 
-        Return Me.GenerateJoin(condition.Left, rowParameter, otherRowParameter, columns, otherColumns, condition.DmlType)
+        Return Me.GenerateCondition(condition.Left, rowParameter, otherRowParameter, columns, otherColumns, condition.DmlType)
 
       Case SqlTokenKind.HAVING
 
-        Return Me.GenerateJoin(condition.Left, rowParameter, otherRowParameter, columns, otherColumns, condition.DmlType)
+        Return Me.GenerateCondition(condition.Left, rowParameter, otherRowParameter, columns, otherColumns, condition.DmlType)
 
       Case SqlTokenKind.[ON]
 
-        Return Me.GenerateJoin(condition.Left, rowParameter, otherRowParameter, columns, otherColumns, lastMethod)
+        Return Me.GenerateCondition(condition.Left, rowParameter, otherRowParameter, columns, otherColumns, lastMethod)
 
       Case SqlTokenKind.[AND]
 
         ' AndAlso and OrElse keep short-circuit evaluation, so the right-hand side is skipped once
         ' the left decides.
-        Return Expression.AndAlso(Me.GenerateJoin(condition.Left, rowParameter, otherRowParameter, columns, otherColumns, lastMethod), Me.GenerateJoin(condition.Right, rowParameter, otherRowParameter, columns, otherColumns, lastMethod))
+        Return Expression.AndAlso(Me.GenerateCondition(condition.Left, rowParameter, otherRowParameter, columns, otherColumns, lastMethod), Me.GenerateCondition(condition.Right, rowParameter, otherRowParameter, columns, otherColumns, lastMethod))
 
       Case SqlTokenKind.[OR]
 
-        Return Expression.OrElse(Me.GenerateJoin(condition.Left, rowParameter, otherRowParameter, columns, otherColumns, lastMethod), Me.GenerateJoin(condition.Right, rowParameter, otherRowParameter, columns, otherColumns, lastMethod))
+        Return Expression.OrElse(Me.GenerateCondition(condition.Left, rowParameter, otherRowParameter, columns, otherColumns, lastMethod), Me.GenerateCondition(condition.Right, rowParameter, otherRowParameter, columns, otherColumns, lastMethod))
 
       Case SqlTokenKind.[NOT]
 
-        Return Expression.Not(Me.GenerateJoin(condition.Left, rowParameter, otherRowParameter, columns, otherColumns, lastMethod))
+        Return Expression.Not(Me.GenerateCondition(condition.Left, rowParameter, otherRowParameter, columns, otherColumns, lastMethod))
 
       Case SqlTokenKind.EXPRESSION_BOOLEAN
 
