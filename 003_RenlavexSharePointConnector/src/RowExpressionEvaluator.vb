@@ -9,19 +9,19 @@ Friend NotInheritable Class RowExpressionEvaluator
     ''' every row this instance evaluates.
     ''' </summary>
     Private _timestamp As DateTime = DateTime.Now
-    Private grouingResults As Dictionary(Of Integer, ValueHolder)
+    Private computedColumns As Dictionary(Of Integer, ValueHolder)
     Private columns As DataColumnCollection
     Private _parameters As Renlavex.SharePointConnector.Data.SharePointParameterCollection
 
     ''' <summary>
-    ''' Each key of grouingResults is the index in the row array that receives the result of its
+    ''' Each key of computedColumns is the index in the row array that receives the result of its
     ''' expression.
     ''' </summary>
-    Public Sub New(ByVal grouingResults As Dictionary(Of Integer, ValueHolder), _
+    Public Sub New(ByVal computedColumns As Dictionary(Of Integer, ValueHolder), _
                    ByVal columns As DataColumnCollection, _
                    ByVal parameters As Renlavex.SharePointConnector.Data.SharePointParameterCollection)
         MyBase.New()
-        Me.grouingResults = grouingResults
+        Me.computedColumns = computedColumns
         Me.columns = columns
         Me._parameters = parameters
     End Sub
@@ -33,7 +33,7 @@ Friend NotInheritable Class RowExpressionEvaluator
         ' InvalidOperationException.
         Dim parameters = values.First()
 
-        For Each pair In Me.grouingResults
+        For Each pair In Me.computedColumns
             Select Case pair.Value.Text
                 Case "COUNT"
                     Me.ValidateArguments(pair.Value, 1, 1)
@@ -193,7 +193,7 @@ Friend NotInheritable Class RowExpressionEvaluator
         Dim value As Object() = row.ItemArray
         ' Slots are filled in the dictionary's enumeration order. An expression that reads another
         ' computed slot sees the new value only when that slot was filled earlier.
-        For Each pair In Me.grouingResults
+        For Each pair In Me.computedColumns
             value(pair.Key) = Me.Visit(value, pair.Value)
         Next
         Return value

@@ -27,7 +27,7 @@ Friend NotInheritable Class SqlDataProcessor
     For i As Integer = 0 To columns.Count - 1
       ' The position is passed as the seed, so the combined value depends on each binding's index
       ' as well as the binding. An empty list leaves it 0.
-      _parametersHash = _parametersHash Xor columns(i).HashWithSeedValue(i)
+      _bindingsHash = _bindingsHash Xor columns(i).HashWithSeedValue(i)
     Next
   End Sub
 
@@ -37,7 +37,7 @@ Friend NotInheritable Class SqlDataProcessor
 
   Private _fieldBindings As List(Of ItemIdentity)
   Private _parameters As SharePointParameterCollection
-  Private _parametersHash As Integer
+  Private _bindingsHash As Integer
 
   Public Function GetFieldBindings() As List(Of ItemIdentity)
 
@@ -90,7 +90,7 @@ Friend NotInheritable Class SqlDataProcessor
       ' The compiled predicate reads columns by ordinals derived from the field bindings. The key
       ' therefore mixes the bindings hash with the condition fingerprint, and the same condition
       ' under different bindings gets its own delegate.
-      Dim hashKey As Integer = _parametersHash Xor condition.GetFingerPrint(True).GetHashCode
+      Dim hashKey As Integer = _bindingsHash Xor condition.GetFingerPrint(True).GetHashCode
       Dim methodToApply As Func(Of DataRow, DataRow, Boolean)
 
       ' The cache is shared by all instances, so lookup, compile and insert run under one lock. A
@@ -171,7 +171,7 @@ Friend NotInheritable Class SqlDataProcessor
 
       Next
 
-      Dim hashKey As Integer = _parametersHash Xor condition.GetFingerPrint(True).GetHashCode
+      Dim hashKey As Integer = _bindingsHash Xor condition.GetFingerPrint(True).GetHashCode
       Dim methodToApply As Func(Of DataRow, DataRow, Boolean)
 
       SyncLock _dynamicMethodsCache
@@ -384,16 +384,16 @@ Friend NotInheritable Class SqlDataProcessor
 
     LicenseChecker.CheckProduct(ConnectionMode.ExecuteGroupBy)
 
-    Dim additionalParms As New Dictionary(Of Integer, ValueHolder)
+    Dim computedColumns As New Dictionary(Of Integer, ValueHolder)
 
     ' Computed columns are added to the caller's table itself, before the empty check, so they are
     ' present even when no rows come back. Each one is keyed by the ordinal it gets when added.
     For Each col As ItemIdentity In cols
 
-      Dim et As ValueHolder = DataFunctions.BuildCommand(col.Source, Me.GetParameters(), Me.GetFieldBindings(), input.Columns)
+      Dim compiled As ValueHolder = DataFunctions.BuildCommand(col.Source, Me.GetParameters(), Me.GetFieldBindings(), input.Columns)
 
-      input.Columns.Add(col.ResolveName, RowExpressionEvaluator.GetResultType(et))
-      additionalParms.Add(input.Columns.Count - 1, et)
+      input.Columns.Add(col.ResolveName, RowExpressionEvaluator.GetResultType(compiled))
+      computedColumns.Add(input.Columns.Count - 1, compiled)
 
     Next
 
@@ -433,19 +433,19 @@ Friend NotInheritable Class SqlDataProcessor
 
       Next
 
-      Dim tb As New RowExpressionEvaluator(additionalParms, result.Columns, Me.GetParameters())
+      Dim evaluator As New RowExpressionEvaluator(computedColumns, result.Columns, Me.GetParameters())
       Dim groupedData As IEnumerable(Of IGrouping(Of Object, Object()))
 
       If groupingBy > -1 Then
 
         ' The key is the boxed cell value, so GroupBy compares keys with Object.Equals. "a" and
         ' "A" form different groups, and so do Int32 1 and Double 1.0.
-        groupedData = (From dr As DataRow In input Select dr.ItemArray).GroupBy(Function(g) g(groupingBy), AddressOf tb.AggregateGroup)
+        groupedData = (From dr As DataRow In input Select dr.ItemArray).GroupBy(Function(g) g(groupingBy), AddressOf evaluator.AggregateGroup)
 
       Else
 
         ' There is some function on params so we group it anyway but with a fixed factor in the group by
-        groupedData = (From dr As DataRow In input Select dr.ItemArray).GroupBy(Function(g) True, AddressOf tb.AggregateGroup)
+        groupedData = (From dr As DataRow In input Select dr.ItemArray).GroupBy(Function(g) True, AddressOf evaluator.AggregateGroup)
 
       End If
 
@@ -514,14 +514,14 @@ Friend NotInheritable Class SqlDataProcessor
 
     LicenseChecker.CheckProduct(ConnectionMode.ExecuteSelect)
 
-    Dim additionalParms As New Dictionary(Of Integer, ValueHolder)
+    Dim computedColumns As New Dictionary(Of Integer, ValueHolder)
 
     For Each col As ItemIdentity In cols
 
-      Dim et As ValueHolder = DataFunctions.BuildCommand(col.Source, Me.GetParameters(), Me.GetFieldBindings(), input.Columns)
+      Dim compiled As ValueHolder = DataFunctions.BuildCommand(col.Source, Me.GetParameters(), Me.GetFieldBindings(), input.Columns)
 
-      input.Columns.Add(col.ResolveName, RowExpressionEvaluator.GetResultType(et))
-      additionalParms.Add(input.Columns.Count - 1, et)
+      input.Columns.Add(col.ResolveName, RowExpressionEvaluator.GetResultType(compiled))
+      computedColumns.Add(input.Columns.Count - 1, compiled)
 
     Next
 
@@ -536,10 +536,10 @@ Friend NotInheritable Class SqlDataProcessor
 
       Next
 
-      Dim tb As New RowExpressionEvaluator(additionalParms, result.Columns, Me.GetParameters())
+      Dim evaluator As New RowExpressionEvaluator(computedColumns, result.Columns, Me.GetParameters())
 
       ' The evaluator produces each row's values lazily, as the loop reaches that row.
-      For Each values As Object() In (From row As DataRow In input Select tb.EvaluateRow(row))
+      For Each values As Object() In (From row As DataRow In input Select evaluator.EvaluateRow(row))
 
         If Not populatedTypes Then
 
@@ -730,7 +730,7 @@ Friend NotInheritable Class SqlDataProcessor
 
     ' The row accessor is looked up by name among DataRow methods taking a single Integer. It is
     ' called with a fixed column ordinal.
-    Dim toDto As Reflection.MethodInfo = GetType(DataRow).GetMethod(StringLookup.GetString(-1842981015), parameters)
+    Dim rowAccessor As Reflection.MethodInfo = GetType(DataRow).GetMethod(StringLookup.GetString(-1842981015), parameters)
     ' A missing operand, as in a unary null test, becomes a DBNull constant.
     If condition Is Nothing Then
 
@@ -738,25 +738,25 @@ Friend NotInheritable Class SqlDataProcessor
 
     ElseIf condition.DmlType = SqlTokenKind.EXPRESSION_FIELD OrElse condition.DmlType = SqlTokenKind.EXPRESSION_FIELD_DELIMITER OrElse condition.DmlType = SqlTokenKind.EXPRESSION_FUNCTION OrElse condition.DmlType = SqlTokenKind.EXPRESSION_CLIENT_FUNCTION Then
 
-      Dim modelCheck As ItemIdentity = Nothing
+      Dim binding As ItemIdentity = Nothing
 
       If condition.DmlType = SqlTokenKind.EXPRESSION_FIELD Then
 
         ' The first matching binding wins, so a name shared by several bindings resolves to the
         ' earliest.
-        modelCheck = (From col As ItemIdentity In Me.GetFieldBindings() Where col.MatchesName(condition.ItemName)).FirstOrDefault
+        binding = (From col As ItemIdentity In Me.GetFieldBindings() Where col.MatchesName(condition.ItemName)).FirstOrDefault
 
       ElseIf condition.DmlType = SqlTokenKind.EXPRESSION_FIELD_DELIMITER Then
 
-        modelCheck = (From col As ItemIdentity In Me.GetFieldBindings() Where col.MatchesIdentity(condition.Left.ItemName, condition.Right.ItemName)).FirstOrDefault
+        binding = (From col As ItemIdentity In Me.GetFieldBindings() Where col.MatchesIdentity(condition.Left.ItemName, condition.Right.ItemName)).FirstOrDefault
 
       ElseIf condition.DmlType = SqlTokenKind.EXPRESSION_CLIENT_FUNCTION OrElse condition.DmlType = SqlTokenKind.EXPRESSION_FUNCTION Then
 
-        modelCheck = (From col As ItemIdentity In Me.GetFieldBindings() Where col.SourceText = condition.ToString).FirstOrDefault
+        binding = (From col As ItemIdentity In Me.GetFieldBindings() Where col.SourceText = condition.ToString).FirstOrDefault
 
       End If
 
-      If modelCheck Is Nothing Then
+      If binding Is Nothing Then
 
         ' An aggregate function without a matching binding gets its own message, naming the
         ' function in upper case.
@@ -774,9 +774,9 @@ Friend NotInheritable Class SqlDataProcessor
 
       ' A client function over an aggregate is accepted only under HAVING. Any client function
       ' is rejected inside a join condition.
-      If modelCheck.Kind = SqlTokenKind.EXPRESSION_CLIENT_FUNCTION Then
+      If binding.Kind = SqlTokenKind.EXPRESSION_CLIENT_FUNCTION Then
 
-        If lastMethod <> SqlTokenKind.HAVING AndAlso modelCheck.UsesAggregate Then
+        If lastMethod <> SqlTokenKind.HAVING AndAlso binding.UsesAggregate Then
 
           Throw New QueryException(String.Format(StringLookup.GetString(-1842980875), condition.ToString, lastMethod))
 
@@ -790,19 +790,19 @@ Friend NotInheritable Class SqlDataProcessor
 
       If otherRowParameter Is Nothing Then
 
-        Return Expression.[Call](rowParameter, toDto, Expression.Constant(columns.IndexOf(modelCheck.ResolveName)))
+        Return Expression.[Call](rowParameter, rowAccessor, Expression.Constant(columns.IndexOf(binding.ResolveName)))
 
-      ElseIf columns.IndexOf(modelCheck.ResolveName) > -1 Then
+      ElseIf columns.IndexOf(binding.ResolveName) > -1 Then
 
-        Return Expression.[Call](rowParameter, toDto, Expression.Constant(columns.IndexOf(modelCheck.ResolveName)))
+        Return Expression.[Call](rowParameter, rowAccessor, Expression.Constant(columns.IndexOf(binding.ResolveName)))
 
-      ElseIf otherColumns.IndexOf(modelCheck.ResolveName) > -1 Then
+      ElseIf otherColumns.IndexOf(binding.ResolveName) > -1 Then
 
-        Return Expression.[Call](otherRowParameter, toDto, Expression.Constant(otherColumns.IndexOf(modelCheck.ResolveName)))
+        Return Expression.[Call](otherRowParameter, rowAccessor, Expression.Constant(otherColumns.IndexOf(binding.ResolveName)))
 
       Else
 
-        Throw New QueryException(String.Format(StringLookup.GetString(-1842981861), modelCheck.ResolveName, rowParameter.Name, otherRowParameter.Name))
+        Throw New QueryException(String.Format(StringLookup.GetString(-1842981861), binding.ResolveName, rowParameter.Name, otherRowParameter.Name))
 
       End If
 
