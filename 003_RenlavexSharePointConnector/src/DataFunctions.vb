@@ -104,42 +104,42 @@ Friend Module DataFunctions
         Return DBNull.Value
     End Function
 
-    Function IsNumeric(ByVal a As Object) As Object
+    Function ToBooleanValue(ByVal a As Object) As Object
         Return SqlDataProcessor.IsTruthy(a)
     End Function
 
     ''' <summary>
     ''' Compile the node tree passed into a flat list of values for the expression engine.
     ''' </summary>
-    Public Function BuildCommand(ByVal colWhereClause As CommandRequest, _
+    Public Function BuildCommand(ByVal colFunction As CommandRequest, _
                                  ByVal colParameters As SharePointParameterCollection, _
                                  ByVal lFields As List(Of ItemIdentity), _
                                  ByVal rColumns As DataColumnCollection) As ValueHolder
 
-        Dim lDelegate As New List(Of Object)
+        Dim lArguments As New List(Of Object)
         ' Only the left child is compiled. Comma nodes are flattened left before right, so values
         ' keep their argument order: a field becomes an IntBox with its column index, a nested
         ' client function becomes a nested ValueHolder, and a constant or parameter is evaluated
         ' now rather than per row.
-        CompileWhereClauseNode(colWhereClause.LeftChild, lDelegate, colParameters, lFields, rColumns)
+        CompileArgumentNode(colFunction.LeftChild, lArguments, colParameters, lFields, rColumns)
 
-        Dim colWhere As New ValueHolder
+        Dim colExpression As New ValueHolder
 
         ' The text is upper-cased so it is stored in one case, whatever case the query used.
-        colWhere.Text = colWhereClause.Text.ToUpper
-        colWhere.Values = lDelegate
-        Return colWhere
+        colExpression.Text = colFunction.Text.ToUpper
+        colExpression.Values = lArguments
+        Return colExpression
 
     End Function
 
     ''' <summary>
     ''' Recursively compile the node passed.
     ''' </summary>
-    Private Sub CompileWhereClauseNode(ByVal colSourceNode As CommandRequest, _
-                                       ByVal lExpression As List(Of Object), _
-                                       ByVal colParameters As SharePointParameterCollection, _
-                                       ByVal lFields As List(Of ItemIdentity), _
-                                       ByVal rColumns As DataColumnCollection)
+    Private Sub CompileArgumentNode(ByVal colSourceNode As CommandRequest, _
+                                    ByVal lExpression As List(Of Object), _
+                                    ByVal colParameters As SharePointParameterCollection, _
+                                    ByVal lFields As List(Of ItemIdentity), _
+                                    ByVal rColumns As DataColumnCollection)
 
         If colSourceNode Is Nothing Then
             Exit Sub
@@ -147,8 +147,8 @@ Friend Module DataFunctions
 
         Select Case colSourceNode.OperationType
             Case SqlTokenKind.DELIMITER_COMMA
-                CompileWhereClauseNode(colSourceNode.LeftChild, lExpression, colParameters, lFields, rColumns)
-                CompileWhereClauseNode(colSourceNode.RightChild, lExpression, colParameters, lFields, rColumns)
+                CompileArgumentNode(colSourceNode.LeftChild, lExpression, colParameters, lFields, rColumns)
+                CompileArgumentNode(colSourceNode.RightChild, lExpression, colParameters, lFields, rColumns)
             Case SqlTokenKind.EXPRESSION_FIELD, SqlTokenKind.EXPRESSION_FIELD_DELIMITER
                 lExpression.Add(New IntBox With {.Value = FindColumnIndex(colSourceNode, lFields, rColumns, Nothing)})
             Case SqlTokenKind.EXPRESSION_CLIENT_FUNCTION

@@ -427,7 +427,7 @@ Friend NotInheritable Class RowExpressionEvaluator
                     Case TypeCode.DateTime
                         Return DataFunctions.SafeMaxBy(Of Object)(parameters, AddressOf DataFunctions.ToDateOrNull)
                     Case TypeCode.Boolean
-                        Return DataFunctions.SafeMaxBy(Of Object)(parameters, AddressOf DataFunctions.IsNumeric)
+                        Return DataFunctions.SafeMaxBy(Of Object)(parameters, AddressOf DataFunctions.ToBooleanValue)
                     Case TypeCode.DBNull
                         Return DBNull.Value
                     Case Else
@@ -453,7 +453,7 @@ Friend NotInheritable Class RowExpressionEvaluator
                     Case TypeCode.DateTime
                         Return DataFunctions.SafeMinBy(Of Object)(parameters, AddressOf DataFunctions.ToDateOrNull)
                     Case TypeCode.Boolean
-                        Return DataFunctions.SafeMinBy(Of Object)(parameters, AddressOf DataFunctions.IsNumeric)
+                        Return DataFunctions.SafeMinBy(Of Object)(parameters, AddressOf DataFunctions.ToBooleanValue)
                     Case TypeCode.DBNull
                         Return DBNull.Value
                     Case Else
