@@ -156,9 +156,7 @@ Friend Module DataFunctions
             ' A function node is not evaluated here. It is looked up as a catalogue field whose
             ' SourceText equals the node's text and then read as a column, like a plain field.
             Case SqlTokenKind.EXPRESSION_FUNCTION
-                Dim colName As New IntBox
-                colName.Value = FindColumnIndex(colSourceNode, lFields, rColumns, Nothing)
-                lExpression.Add(colName)
+                lExpression.Add(New IntBox With {.Value = FindColumnIndex(colSourceNode, lFields, rColumns, Nothing)})
             Case SqlTokenKind.EXPRESSION_VARCHAR, _
                  SqlTokenKind.EXPRESSION_NUMERIC, _
                  SqlTokenKind.EXPRESSION_BOOLEAN, _

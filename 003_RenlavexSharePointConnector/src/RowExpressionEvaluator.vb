@@ -404,9 +404,7 @@ Friend NotInheritable Class RowExpressionEvaluator
                 Return IsDBNull(Me.Digest(0, v, expression))
             Case "COALESCE"
                 Me.ValidateArguments(expression, 1, 50)
-                Dim args As Object() = Me.Digest(v, expression, Nothing)
-
-                Return DataFunctions.FirstNonNull(args)
+                Return DataFunctions.FirstNonNull(Me.Digest(v, expression, Nothing))
             Case "NVL"
                 Me.ValidateArguments(expression, 1, 50)
                 Dim valueType As Type = GetType(DBNull)

@@ -252,15 +252,13 @@ Friend NotInheritable Class SqlDataProcessor
 
     Else
 
-      Dim row As DataRow
       For Each dr As DataRow In source.Rows
 
-        row = dr
         Try
 
           ' A value the destination column cannot store raises ArgumentException. Rows added
           ' before it stay in the destination.
-          destination.Rows.Add(row.ItemArray)
+          destination.Rows.Add(dr.ItemArray)
 
         Catch ex As ArgumentException
 
