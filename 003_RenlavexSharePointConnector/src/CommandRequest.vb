@@ -245,9 +245,9 @@ Partial Friend NotInheritable Class CommandRequest
         ''' <summary>
         ''' w word, q name in [ ] or ` `, s string, n number, p parameter, o symbol, e end.
         ''' </summary>
-        Public K As Char
-        Public T As String
-        Public P As Integer
+        Public Kind As Char
+        Public Text As String
+        Public Position As Integer
     End Class
 
     ''' <summary>
@@ -306,7 +306,7 @@ Partial Friend NotInheritable Class CommandRequest
         End Sub
 
         Private Sub Add(ByVal kind As Char, ByVal text As String, ByVal position As Integer)
-            _tokens.Add(New Token With {.K = kind, .T = text, .P = position})
+            _tokens.Add(New Token With {.Kind = kind, .Text = text, .Position = position})
         End Sub
 
         Private Function Peek() As Token
@@ -315,13 +315,13 @@ Partial Friend NotInheritable Class CommandRequest
 
         Private Function Take() As Token
             Dim t As Token = _tokens(_pos)
-            If t.K <> "e"c Then _pos += 1
+            If t.Kind <> "e"c Then _pos += 1
             Return t
         End Function
 
         Private Function IsAt(ByVal word As String) As Boolean
             Dim t As Token = Peek()
-            Return (t.K = "w"c OrElse t.K = "o"c) AndAlso String.Equals(t.T, word, StringComparison.OrdinalIgnoreCase)
+            Return (t.Kind = "w"c OrElse t.Kind = "o"c) AndAlso String.Equals(t.Text, word, StringComparison.OrdinalIgnoreCase)
         End Function
 
         Private Function Accept(ByVal word As String) As Boolean
@@ -336,16 +336,16 @@ Partial Friend NotInheritable Class CommandRequest
 
         Private Function Fail(ByVal message As String, Optional ByVal t As Token = Nothing) As ErrorCodeException
             t = If(t, Peek())
-            Return New ErrorCodeException(SyntaxError, String.Format("{0} at position {1}, found {2}.", message, t.P + 1, If(t.K = "e"c, "the end of the command", "'" & t.T & "'")))
+            Return New ErrorCodeException(SyntaxError, String.Format("{0} at position {1}, found {2}.", message, t.Position + 1, If(t.Kind = "e"c, "the end of the command", "'" & t.Text & "'")))
         End Function
 
         Private Shared Function IsName(ByVal t As Token) As Boolean
-            Return t.K = "q"c OrElse (t.K = "w"c AndAlso Not IsReserved(t.T))
+            Return t.Kind = "q"c OrElse (t.Kind = "w"c AndAlso Not IsReserved(t.Text))
         End Function
 
         Private Sub ExpectEnd()
             Accept(";")
-            If Peek().K <> "e"c Then Throw Fail("End of command expected")
+            If Peek().Kind <> "e"c Then Throw Fail("End of command expected")
         End Sub
 
         Public Function Table() As CommandRequest
@@ -357,7 +357,7 @@ Partial Friend NotInheritable Class CommandRequest
         Public Function Statement() As CommandRequest
             Dim result As CommandRequest
             Dim first As Token = Take()
-            Select Case If(first.K = "w"c, first.T.ToUpperInvariant(), String.Empty)
+            Select Case If(first.Kind = "w"c, first.Text.ToUpperInvariant(), String.Empty)
                 Case "SELECT"
                     result = If(Accept("LAST_INSERT_ID"), LastInsertId(), SelectBody())
                 Case "LAST_INSERT_ID"
@@ -386,10 +386,10 @@ Partial Friend NotInheritable Class CommandRequest
                     result = New CommandRequest(SqlTokenKind.USE, Nothing, TableName())
                 Case "CALL"
                     Dim name As Token = Take()
-                    If name.K <> "w"c Then Throw Fail("Procedure name expected", name)
-                    result = New CommandRequest(SqlTokenKind.CALL, Nothing, FunctionCall(name.T, True))
+                    If name.Kind <> "w"c Then Throw Fail("Procedure name expected", name)
+                    result = New CommandRequest(SqlTokenKind.CALL, Nothing, FunctionCall(name.Text, True))
                 Case Else
-                    Throw New ErrorCodeException(UnknownStatement, String.Format("Unknown statement '{0}'.", first.T))
+                    Throw New ErrorCodeException(UnknownStatement, String.Format("Unknown statement '{0}'.", first.Text))
             End Select
             ExpectEnd()
             Return result
@@ -417,7 +417,7 @@ Partial Friend NotInheritable Class CommandRequest
                 Expect("TYPES")
                 kind = SqlTokenKind.SHOW_CONTENT_TYPES
             Else
-                Throw New ErrorCodeException(UnknownStatement, String.Format("Unknown statement 'SHOW {0}'.", Peek().T))
+                Throw New ErrorCodeException(UnknownStatement, String.Format("Unknown statement 'SHOW {0}'.", Peek().Text))
             End If
             If Not Accept("FROM") Then Accept("IN")
             Return New CommandRequest(kind, Nothing, TableRef())
@@ -487,7 +487,7 @@ Partial Friend NotInheritable Class CommandRequest
         Private Function WithAlias(ByVal node As CommandRequest, ByVal aliasKind As SqlTokenKind) As CommandRequest
             If Not Accept("AS") AndAlso Not IsName(Peek()) Then Return node
             If Not IsName(Peek()) Then Throw Fail("Alias expected")
-            Return New CommandRequest(SqlTokenKind.AS, Nothing, node, New CommandRequest(aliasKind, Take().T))
+            Return New CommandRequest(SqlTokenKind.AS, Nothing, node, New CommandRequest(aliasKind, Take().Text))
         End Function
 
         ''' <summary>
@@ -520,9 +520,9 @@ Partial Friend NotInheritable Class CommandRequest
 
         Private Function TableName() As CommandRequest
             Dim t As Token = Peek()
-            If Not IsName(t) AndAlso t.K <> "s"c Then Throw Fail("List name expected")
+            If Not IsName(t) AndAlso t.Kind <> "s"c Then Throw Fail("List name expected")
             _pos += 1
-            Return New CommandRequest(SqlTokenKind.EXPRESSION_TABLE, t.T)
+            Return New CommandRequest(SqlTokenKind.EXPRESSION_TABLE, t.Text)
         End Function
 
         Private Function TableRef() As CommandRequest
@@ -534,8 +534,8 @@ Partial Friend NotInheritable Class CommandRequest
 
         Private Function Number() As CommandRequest
             Dim t As Token = Take()
-            If t.K <> "n"c Then Throw Fail("Number expected", t)
-            Return New CommandRequest(SqlTokenKind.EXPRESSION_NUMERIC, t.T)
+            If t.Kind <> "n"c Then Throw Fail("Number expected", t)
+            Return New CommandRequest(SqlTokenKind.EXPRESSION_NUMERIC, t.Text)
         End Function
 
         Private Function Assignment() As CommandRequest
@@ -556,30 +556,30 @@ Partial Friend NotInheritable Class CommandRequest
         ''' </summary>
         Private Function Operand() As CommandRequest
             Dim t As Token = Take()
-            Select Case t.K
+            Select Case t.Kind
                 Case "s"c
-                    Return New CommandRequest(SqlTokenKind.EXPRESSION_VARCHAR, t.T)
+                    Return New CommandRequest(SqlTokenKind.EXPRESSION_VARCHAR, t.Text)
                 Case "n"c
-                    Return New CommandRequest(SqlTokenKind.EXPRESSION_NUMERIC, t.T)
+                    Return New CommandRequest(SqlTokenKind.EXPRESSION_NUMERIC, t.Text)
                 Case "p"c
-                    Return New CommandRequest(SqlTokenKind.EXPRESSION_PARAMETER, t.T)
+                    Return New CommandRequest(SqlTokenKind.EXPRESSION_PARAMETER, t.Text)
                 Case "o"c
-                    If t.T = "*" Then Return New CommandRequest(SqlTokenKind.EXPRESSION_ASTERISK)
+                    If t.Text = "*" Then Return New CommandRequest(SqlTokenKind.EXPRESSION_ASTERISK)
                 Case "w"c, "q"c
-                    If t.K = "w"c AndAlso IsAt("(") Then Return FunctionCall(t.T, False)
-                    Select Case If(t.K = "w"c, t.T.ToUpperInvariant(), String.Empty)
+                    If t.Kind = "w"c AndAlso IsAt("(") Then Return FunctionCall(t.Text, False)
+                    Select Case If(t.Kind = "w"c, t.Text.ToUpperInvariant(), String.Empty)
                         Case "NULL"
                             Return New CommandRequest(SqlTokenKind.EXPRESSION_NULL)
                         Case "DEFAULT"
                             Return New CommandRequest(SqlTokenKind.EXPRESSION_DEFAULT)
                         Case "TRUE", "FALSE"
-                            Return New CommandRequest(SqlTokenKind.EXPRESSION_BOOLEAN, t.T.ToUpperInvariant())
+                            Return New CommandRequest(SqlTokenKind.EXPRESSION_BOOLEAN, t.Text.ToUpperInvariant())
                     End Select
                     If IsName(t) Then
-                        If Not Accept(".") Then Return New CommandRequest(SqlTokenKind.EXPRESSION_FIELD, t.T)
+                        If Not Accept(".") Then Return New CommandRequest(SqlTokenKind.EXPRESSION_FIELD, t.Text)
                         Dim field As Token = Take()
                         If Not IsName(field) Then Throw Fail("Field name expected", field)
-                        Return New CommandRequest(SqlTokenKind.EXPRESSION_FIELD_DELIMITER, Nothing, New CommandRequest(SqlTokenKind.EXPRESSION_TABLE, t.T), New CommandRequest(SqlTokenKind.EXPRESSION_FIELD, field.T))
+                        Return New CommandRequest(SqlTokenKind.EXPRESSION_FIELD_DELIMITER, Nothing, New CommandRequest(SqlTokenKind.EXPRESSION_TABLE, t.Text), New CommandRequest(SqlTokenKind.EXPRESSION_FIELD, field.Text))
                     End If
             End Select
             Throw Fail("Value or field expected", t)
@@ -627,8 +627,8 @@ Partial Friend NotInheritable Class CommandRequest
                 Return inner
             End If
             Dim operand1 As CommandRequest = Operand()
-            Dim index As Integer = Array.IndexOf(Comparisons, Peek().T)
-            If Peek().K = "o"c AndAlso index >= 0 Then
+            Dim index As Integer = Array.IndexOf(Comparisons, Peek().Text)
+            If Peek().Kind = "o"c AndAlso index >= 0 Then
                 _pos += 1
                 Return New CommandRequest(ComparisonKinds(index), Nothing, operand1, Operand())
             End If
