@@ -187,7 +187,7 @@ Partial Friend NotInheritable Class CamlBuilder
         End If
 
         If plan.Steps.OrderByClause IsNot Nothing Then
-            result = processor.Execute(result, plan.Steps.OrderByClause)
+            result = processor.OrderRows(result, plan.Steps.OrderByClause)
             If withStatistics Then
                 statistics.Rows.Add(New Object() {StringLookup.GetString(-1842991643), plan.Steps.OrderByClause.ToString().ToLower().Trim(), StringLookup.GetString(-1842998151), DBNull.Value, result.Rows.Count, result.Columns.Count, Now.Subtract(startTime).TotalMilliseconds, 0})
             End If

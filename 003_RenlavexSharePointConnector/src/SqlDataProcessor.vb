@@ -272,7 +272,7 @@ Friend NotInheritable Class SqlDataProcessor
 
   End Sub
 
-  Public Function Execute(ByVal input As DataTable, ByVal condition As CommandRequest) As DataTable
+  Public Function OrderRows(ByVal input As DataTable, ByVal condition As CommandRequest) As DataTable
 
     Return Order(input, condition, Me.GetFieldBindings())
 
