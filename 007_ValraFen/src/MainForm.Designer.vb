@@ -26,19 +26,19 @@ Partial Class MainForm
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(MainForm))
-        Me.SettingsGroup = New System.Windows.Forms.GroupBox()
+        Me.LicenseInformationGroup = New System.Windows.Forms.GroupBox()
         Me.LicenseTypeLabel = New System.Windows.Forms.Label()
-        Me.ProductLabel = New System.Windows.Forms.Label()
+        Me.IssuedToCaption = New System.Windows.Forms.Label()
         Me.ExpiresLabel = New System.Windows.Forms.Label()
         Me.ComputerNameLabel = New System.Windows.Forms.Label()
         Me.CompanyLabel = New System.Windows.Forms.Label()
         Me.IssuedToLabel = New System.Windows.Forms.Label()
         Me.ApplicationNameLabel = New System.Windows.Forms.Label()
-        Me.DetailsLabel = New System.Windows.Forms.Label()
-        Me.ActivationLabel = New System.Windows.Forms.Label()
-        Me.ModeLabel = New System.Windows.Forms.Label()
-        Me.ValidityLabel = New System.Windows.Forms.Label()
-        Me.HintLabel = New System.Windows.Forms.Label()
+        Me.ProductCaption = New System.Windows.Forms.Label()
+        Me.CompanyCaption = New System.Windows.Forms.Label()
+        Me.LicenseTypeCaption = New System.Windows.Forms.Label()
+        Me.ExpiresCaption = New System.Windows.Forms.Label()
+        Me.ComputerNameCaption = New System.Windows.Forms.Label()
         Me.CloseButton = New System.Windows.Forms.Button()
         Me.ImportButton = New System.Windows.Forms.Button()
         Me.StatusLabel = New System.Windows.Forms.Label()
@@ -48,32 +48,32 @@ Partial Class MainForm
         Me.HelpToolTip = New System.Windows.Forms.ToolTip(Me.components)
         Me.LicenseKeyList = New System.Windows.Forms.ComboBox()
         Me.SectionLabel = New System.Windows.Forms.Label()
-        Me.SettingsGroup.SuspendLayout()
+        Me.LicenseInformationGroup.SuspendLayout()
         CType(Me.LogoPictureBox, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
-        'SettingsGroup
+        'LicenseInformationGroup
         '
-        Me.SettingsGroup.Controls.Add(Me.LicenseTypeLabel)
-        Me.SettingsGroup.Controls.Add(Me.ProductLabel)
-        Me.SettingsGroup.Controls.Add(Me.ExpiresLabel)
-        Me.SettingsGroup.Controls.Add(Me.ComputerNameLabel)
-        Me.SettingsGroup.Controls.Add(Me.CompanyLabel)
-        Me.SettingsGroup.Controls.Add(Me.IssuedToLabel)
-        Me.SettingsGroup.Controls.Add(Me.ApplicationNameLabel)
-        Me.SettingsGroup.Controls.Add(Me.DetailsLabel)
-        Me.SettingsGroup.Controls.Add(Me.ActivationLabel)
-        Me.SettingsGroup.Controls.Add(Me.ModeLabel)
-        Me.SettingsGroup.Controls.Add(Me.ValidityLabel)
-        Me.SettingsGroup.Controls.Add(Me.HintLabel)
-        Me.SettingsGroup.Location = New System.Drawing.Point(15, 59)
-        Me.SettingsGroup.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
-        Me.SettingsGroup.Name = "GroupBox"
-        Me.SettingsGroup.Padding = New System.Windows.Forms.Padding(3, 4, 3, 4)
-        Me.SettingsGroup.Size = New System.Drawing.Size(375, 140)
-        Me.SettingsGroup.TabIndex = 0
-        Me.SettingsGroup.TabStop = False
-        Me.SettingsGroup.Text = "License Information"
+        Me.LicenseInformationGroup.Controls.Add(Me.LicenseTypeLabel)
+        Me.LicenseInformationGroup.Controls.Add(Me.IssuedToCaption)
+        Me.LicenseInformationGroup.Controls.Add(Me.ExpiresLabel)
+        Me.LicenseInformationGroup.Controls.Add(Me.ComputerNameLabel)
+        Me.LicenseInformationGroup.Controls.Add(Me.CompanyLabel)
+        Me.LicenseInformationGroup.Controls.Add(Me.IssuedToLabel)
+        Me.LicenseInformationGroup.Controls.Add(Me.ApplicationNameLabel)
+        Me.LicenseInformationGroup.Controls.Add(Me.ProductCaption)
+        Me.LicenseInformationGroup.Controls.Add(Me.CompanyCaption)
+        Me.LicenseInformationGroup.Controls.Add(Me.LicenseTypeCaption)
+        Me.LicenseInformationGroup.Controls.Add(Me.ExpiresCaption)
+        Me.LicenseInformationGroup.Controls.Add(Me.ComputerNameCaption)
+        Me.LicenseInformationGroup.Location = New System.Drawing.Point(15, 59)
+        Me.LicenseInformationGroup.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
+        Me.LicenseInformationGroup.Name = "GroupBox"
+        Me.LicenseInformationGroup.Padding = New System.Windows.Forms.Padding(3, 4, 3, 4)
+        Me.LicenseInformationGroup.Size = New System.Drawing.Size(375, 140)
+        Me.LicenseInformationGroup.TabIndex = 0
+        Me.LicenseInformationGroup.TabStop = False
+        Me.LicenseInformationGroup.Text = "License Information"
         '
         'LicenseTypeLabel
         '
@@ -84,15 +84,15 @@ Partial Class MainForm
         Me.LicenseTypeLabel.TabIndex = 11
         Me.LicenseTypeLabel.Text = "-"
         '
-        'ProductLabel
+        'IssuedToCaption
         '
-        Me.ProductLabel.AutoSize = True
-        Me.ProductLabel.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ProductLabel.Location = New System.Drawing.Point(22, 42)
-        Me.ProductLabel.Name = "Label3"
-        Me.ProductLabel.Size = New System.Drawing.Size(78, 16)
-        Me.ProductLabel.TabIndex = 10
-        Me.ProductLabel.Text = "Issued To: "
+        Me.IssuedToCaption.AutoSize = True
+        Me.IssuedToCaption.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.IssuedToCaption.Location = New System.Drawing.Point(22, 42)
+        Me.IssuedToCaption.Name = "Label3"
+        Me.IssuedToCaption.Size = New System.Drawing.Size(78, 16)
+        Me.IssuedToCaption.TabIndex = 10
+        Me.IssuedToCaption.Text = "Issued To: "
         '
         'ExpiresLabel
         '
@@ -139,55 +139,55 @@ Partial Class MainForm
         Me.ApplicationNameLabel.TabIndex = 5
         Me.ApplicationNameLabel.Text = "-"
         '
-        'DetailsLabel
+        'ProductCaption
         '
-        Me.DetailsLabel.AutoSize = True
-        Me.DetailsLabel.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.DetailsLabel.Location = New System.Drawing.Point(39, 74)
-        Me.DetailsLabel.Name = "Status"
-        Me.DetailsLabel.Size = New System.Drawing.Size(61, 16)
-        Me.DetailsLabel.TabIndex = 4
-        Me.DetailsLabel.Text = "Product: "
+        Me.ProductCaption.AutoSize = True
+        Me.ProductCaption.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ProductCaption.Location = New System.Drawing.Point(39, 74)
+        Me.ProductCaption.Name = "Status"
+        Me.ProductCaption.Size = New System.Drawing.Size(61, 16)
+        Me.ProductCaption.TabIndex = 4
+        Me.ProductCaption.Text = "Product: "
         '
-        'ActivationLabel
+        'CompanyCaption
         '
-        Me.ActivationLabel.AutoSize = True
-        Me.ActivationLabel.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ActivationLabel.Location = New System.Drawing.Point(30, 26)
-        Me.ActivationLabel.Name = "Label4"
-        Me.ActivationLabel.Size = New System.Drawing.Size(70, 16)
-        Me.ActivationLabel.TabIndex = 3
-        Me.ActivationLabel.Text = "Company: "
+        Me.CompanyCaption.AutoSize = True
+        Me.CompanyCaption.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.CompanyCaption.Location = New System.Drawing.Point(30, 26)
+        Me.CompanyCaption.Name = "Label4"
+        Me.CompanyCaption.Size = New System.Drawing.Size(70, 16)
+        Me.CompanyCaption.TabIndex = 3
+        Me.CompanyCaption.Text = "Company: "
         '
-        'ModeLabel
+        'LicenseTypeCaption
         '
-        Me.ModeLabel.AutoSize = True
-        Me.ModeLabel.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ModeLabel.Location = New System.Drawing.Point(52, 106)
-        Me.ModeLabel.Name = "ApplicationName"
-        Me.ModeLabel.Size = New System.Drawing.Size(48, 16)
-        Me.ModeLabel.TabIndex = 2
-        Me.ModeLabel.Text = "Type: "
+        Me.LicenseTypeCaption.AutoSize = True
+        Me.LicenseTypeCaption.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LicenseTypeCaption.Location = New System.Drawing.Point(52, 106)
+        Me.LicenseTypeCaption.Name = "ApplicationName"
+        Me.LicenseTypeCaption.Size = New System.Drawing.Size(48, 16)
+        Me.LicenseTypeCaption.TabIndex = 2
+        Me.LicenseTypeCaption.Text = "Type: "
         '
-        'ValidityLabel
+        'ExpiresCaption
         '
-        Me.ValidityLabel.AutoSize = True
-        Me.ValidityLabel.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ValidityLabel.Location = New System.Drawing.Point(42, 90)
-        Me.ValidityLabel.Name = "Label6"
-        Me.ValidityLabel.Size = New System.Drawing.Size(58, 16)
-        Me.ValidityLabel.TabIndex = 1
-        Me.ValidityLabel.Text = "Expires: "
+        Me.ExpiresCaption.AutoSize = True
+        Me.ExpiresCaption.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ExpiresCaption.Location = New System.Drawing.Point(42, 90)
+        Me.ExpiresCaption.Name = "Label6"
+        Me.ExpiresCaption.Size = New System.Drawing.Size(58, 16)
+        Me.ExpiresCaption.TabIndex = 1
+        Me.ExpiresCaption.Text = "Expires: "
         '
-        'HintLabel
+        'ComputerNameCaption
         '
-        Me.HintLabel.AutoSize = True
-        Me.HintLabel.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.HintLabel.Location = New System.Drawing.Point(63, 58)
-        Me.HintLabel.Name = "LicenseKeyList"
-        Me.HintLabel.Size = New System.Drawing.Size(37, 16)
-        Me.HintLabel.TabIndex = 0
-        Me.HintLabel.Text = "PC: "
+        Me.ComputerNameCaption.AutoSize = True
+        Me.ComputerNameCaption.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ComputerNameCaption.Location = New System.Drawing.Point(63, 58)
+        Me.ComputerNameCaption.Name = "LicenseKeyList"
+        Me.ComputerNameCaption.Size = New System.Drawing.Size(37, 16)
+        Me.ComputerNameCaption.TabIndex = 0
+        Me.ComputerNameCaption.Text = "PC: "
         '
         'CloseButton
         '
@@ -289,7 +289,7 @@ Partial Class MainForm
         Me.Controls.Add(Me.StatusLabel)
         Me.Controls.Add(Me.ImportButton)
         Me.Controls.Add(Me.CloseButton)
-        Me.Controls.Add(Me.SettingsGroup)
+        Me.Controls.Add(Me.LicenseInformationGroup)
         Me.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
@@ -297,20 +297,20 @@ Partial Class MainForm
         Me.Name = "MainForm"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "ValraFen"
-        Me.SettingsGroup.ResumeLayout(False)
-        Me.SettingsGroup.PerformLayout()
+        Me.LicenseInformationGroup.ResumeLayout(False)
+        Me.LicenseInformationGroup.PerformLayout()
         CType(Me.LogoPictureBox, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents SettingsGroup As System.Windows.Forms.GroupBox
+    Friend WithEvents LicenseInformationGroup As System.Windows.Forms.GroupBox
     Friend WithEvents CloseButton As System.Windows.Forms.Button
     Friend WithEvents ImportButton As System.Windows.Forms.Button
-    Friend WithEvents HintLabel As System.Windows.Forms.Label
-    Friend WithEvents ModeLabel As System.Windows.Forms.Label
-    Friend WithEvents ValidityLabel As System.Windows.Forms.Label
-    Friend WithEvents DetailsLabel As System.Windows.Forms.Label
+    Friend WithEvents ComputerNameCaption As System.Windows.Forms.Label
+    Friend WithEvents LicenseTypeCaption As System.Windows.Forms.Label
+    Friend WithEvents ExpiresCaption As System.Windows.Forms.Label
+    Friend WithEvents ProductCaption As System.Windows.Forms.Label
     Friend WithEvents ExpiresLabel As System.Windows.Forms.Label
     Friend WithEvents ComputerNameLabel As System.Windows.Forms.Label
     Friend WithEvents CompanyLabel As System.Windows.Forms.Label
@@ -320,11 +320,11 @@ Partial Class MainForm
     Friend WithEvents RegisterButton As System.Windows.Forms.Button
     Friend WithEvents ActivateButton As System.Windows.Forms.Button
     Friend WithEvents LicenseTypeLabel As System.Windows.Forms.Label
-    Friend WithEvents ProductLabel As System.Windows.Forms.Label
+    Friend WithEvents IssuedToCaption As System.Windows.Forms.Label
     Friend WithEvents HelpToolTip As System.Windows.Forms.ToolTip
     Friend WithEvents LicenseKeyList As System.Windows.Forms.ComboBox
     Friend WithEvents SectionLabel As System.Windows.Forms.Label
     Friend WithEvents ApplicationNameLabel As System.Windows.Forms.Label
-    Friend WithEvents ActivationLabel As System.Windows.Forms.Label
+    Friend WithEvents CompanyCaption As System.Windows.Forms.Label
 
 End Class

@@ -90,7 +90,7 @@ Public Class ValraFenTests
         Dim form As MainForm = ShowList()
         Assert.Equal("Disabled/Expired", form.StatusLabel.Text)
         ' Each value sits on its caption's row.
-        Assert.Equal({form.ActivationLabel.Top, form.ProductLabel.Top, form.HintLabel.Top, form.ValidityLabel.Top}, {form.CompanyLabel.Top, form.IssuedToLabel.Top, form.ComputerNameLabel.Top, form.ExpiresLabel.Top})
+        Assert.Equal({form.CompanyCaption.Top, form.IssuedToCaption.Top, form.ComputerNameCaption.Top, form.ExpiresCaption.Top}, {form.CompanyLabel.Top, form.IssuedToLabel.Top, form.ComputerNameLabel.Top, form.ExpiresLabel.Top})
         form.LicenseKeyList.SelectedIndex = 1
         Assert.False(form.RegisterButton.Enabled)
     End Sub
