@@ -51,7 +51,6 @@ Public Class MainForm
     End Sub
 
     Friend Sub RefreshLicenseList()
-        Dim license As NetworkInfo
         Dim licenseKeys As Generic.List(Of NetworkInfo)
 
         ' Only one "Current" key is listed: the one with the latest ActivationDate, at index 0.
@@ -64,9 +63,7 @@ Public Class MainForm
 
         ' add the current license.
         For Each licenseKey As NetworkInfo In (From licKey As NetworkInfo In licenseKeys Where (licKey.Status = "Current") Order By licKey.ActivationDate Descending)
-            license = licenseKey
-
-            LicenseKeyList.Items.Add(license)
+            LicenseKeyList.Items.Add(licenseKey)
             Exit For
         Next
 

@@ -28,8 +28,7 @@ Partial Friend NotInheritable Class NetworkInfo
         Dim dateText As String
         ' Date.MinValue means the adapter has no date, so the date part of the text stays blank.
         If GetTimestamp() <> Date.MinValue Then
-            Dim timestamp As Date = GetTimestamp()
-            dateText = timestamp.ToString("yyyy-MM-dd")
+            dateText = GetTimestamp().ToString("yyyy-MM-dd")
         Else
             dateText = ""
         End If
