@@ -6,7 +6,7 @@ Public Class RegisterForm
         Me.Close()
     End Sub
 
-    Private Sub RegisterForm_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkClickedEventArgs) Handles Description.LinkClicked
+    Private Sub Description_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkClickedEventArgs) Handles Description.LinkClicked
         System.Diagnostics.Process.Start(e.LinkText)
     End Sub
 
@@ -170,8 +170,8 @@ Public Class RegisterForm
 
             ' If no RegionInfo can be built from the current culture, the load handler ends with
             ' the list filled but nothing selected.
-            Dim ciCurrent As New System.Globalization.RegionInfo(System.Globalization.CultureInfo.CurrentCulture.Name)
-            Dim cur As String = ciCurrent.EnglishName
+            Dim currentRegion As New System.Globalization.RegionInfo(System.Globalization.CultureInfo.CurrentCulture.Name)
+            Dim cur As String = currentRegion.EnglishName
 
             If UserCountry.Items.Contains(cur) Then
                 UserCountry.SelectedItem = cur
