@@ -26,7 +26,7 @@ Partial Friend NotInheritable Class NetworkInfo
         Dim format As String = "Application: {0}, Valid until: {1}"
         Dim displayName As String = GetDisplayName()
         Dim dateText As String
-        ' Date.MinValue means the adapter has no date, so the date part of the text stays blank.
+        ' Date.MinValue means the key has no date, so the date part of the text stays blank.
         If GetTimestamp() <> Date.MinValue Then
             dateText = GetTimestamp().ToString("yyyy-MM-dd")
         Else
