@@ -119,15 +119,15 @@ Public Class MainForm
         If Not String.IsNullOrEmpty(licenseKey.ComputerName()) Then
             ComputerNameLabel.Text = licenseKey.ComputerName()
 
-            Dim macAddress As String = NetworkInfo.MACAddress(licenseKey.ComputerName())
+            Dim adapterName As String = NetworkInfo.MACAddress(licenseKey.ComputerName())
 
-            If macAddress IsNot Nothing Then
-                ' Caps the MAC text at 25 characters plus "...": a 30-character value shows as 28.
-                If macAddress.Length > 25 Then
-                    macAddress = macAddress.Substring(0, 25) & "..."
+            If adapterName IsNot Nothing Then
+                ' Caps the adapter name at 25 characters plus "...": a 30-character value shows as 28.
+                If adapterName.Length > 25 Then
+                    adapterName = adapterName.Substring(0, 25) & "..."
                     End If
 
-                ComputerNameLabel.Text = ComputerNameLabel.Text & " (" & macAddress & ")"
+                ComputerNameLabel.Text = ComputerNameLabel.Text & " (" & adapterName & ")"
                 End If
         ElseIf Not String.IsNullOrEmpty(licenseKey.BiosNumber()) Then
             ComputerNameLabel.Text = licenseKey.BiosNumber()
