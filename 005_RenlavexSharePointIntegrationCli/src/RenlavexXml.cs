@@ -344,25 +344,25 @@ namespace Renlavex.SharePointIntegration.Client
 				new DataColumn("Sortable", typeof(Boolean))
 			};
 				schemaTable.Columns.AddRange(columns);
-				foreach (var node in nodes)
+				foreach (XmlNode node in nodes)
 				{
 					schemaTable.Rows.Add(
-						new Guid(((XmlNode)node).SelectSingleNode("ID").InnerText),
-						((XmlNode)node).SelectSingleNode("DecodedName").InnerText,
-						((XmlNode)node).SelectSingleNode("DisplayName").InnerText,
-						((XmlNode)node).SelectSingleNode("Type").InnerText,
-						Boolean.Parse(((XmlNode)node).SelectSingleNode("Required").InnerText),
-						Boolean.Parse(((XmlNode)node).SelectSingleNode("ReadOnly").InnerText),
-						Boolean.Parse(((XmlNode)node).SelectSingleNode("PrimaryKey").InnerText),
-						Boolean.Parse(((XmlNode)node).SelectSingleNode("Percentage").InnerText),
-						Boolean.Parse(((XmlNode)node).SelectSingleNode("RichText").InnerText),
-						Boolean.Parse(((XmlNode)node).SelectSingleNode("VisibleInView").InnerText),
-						Boolean.Parse(((XmlNode)node).SelectSingleNode("AppendOnly").InnerText),
-						Boolean.Parse(((XmlNode)node).SelectSingleNode("FillInChoice").InnerText),
-						Boolean.Parse(((XmlNode)node).SelectSingleNode("HTMLEncode").InnerText),
-						Boolean.Parse(((XmlNode)node).SelectSingleNode("Mult").InnerText),
-						Boolean.Parse(((XmlNode)node).SelectSingleNode("Filterable").InnerText),
-						Boolean.Parse(((XmlNode)node).SelectSingleNode("Sortable").InnerText));
+						new Guid(node.SelectSingleNode("ID").InnerText),
+						node.SelectSingleNode("DecodedName").InnerText,
+						node.SelectSingleNode("DisplayName").InnerText,
+						node.SelectSingleNode("Type").InnerText,
+						Boolean.Parse(node.SelectSingleNode("Required").InnerText),
+						Boolean.Parse(node.SelectSingleNode("ReadOnly").InnerText),
+						Boolean.Parse(node.SelectSingleNode("PrimaryKey").InnerText),
+						Boolean.Parse(node.SelectSingleNode("Percentage").InnerText),
+						Boolean.Parse(node.SelectSingleNode("RichText").InnerText),
+						Boolean.Parse(node.SelectSingleNode("VisibleInView").InnerText),
+						Boolean.Parse(node.SelectSingleNode("AppendOnly").InnerText),
+						Boolean.Parse(node.SelectSingleNode("FillInChoice").InnerText),
+						Boolean.Parse(node.SelectSingleNode("HTMLEncode").InnerText),
+						Boolean.Parse(node.SelectSingleNode("Mult").InnerText),
+						Boolean.Parse(node.SelectSingleNode("Filterable").InnerText),
+						Boolean.Parse(node.SelectSingleNode("Sortable").InnerText));
 				}
 				result.Content.Tables.Add(schemaTable);
 			}
@@ -370,15 +370,15 @@ namespace Renlavex.SharePointIntegration.Client
 			// Setup data table
 			DataTable dataTable = new DataTable("Rows");
 			// * Currently expects that all not actual attributes are fetched
-			foreach (var node in nodes)
+			foreach (XmlNode node in nodes)
 			{
-				if (((XmlNode)node).SelectSingleNode("DataType") == null) throw new Exception("Invalid or incomplete schema. Missing DataType attribute.");
-				if (((XmlNode)node).Attributes["Name"] == null) throw new Exception("Invalid or incomplete schema. Missing Name attribute.");
-				var type = ((XmlNode)node).SelectSingleNode("DataType").InnerText;
+				if (node.SelectSingleNode("DataType") == null) throw new Exception("Invalid or incomplete schema. Missing DataType attribute.");
+				if (node.Attributes["Name"] == null) throw new Exception("Invalid or incomplete schema. Missing Name attribute.");
+				var type = node.SelectSingleNode("DataType").InnerText;
 				// DataType holds a short type name such as Int32 or String[], and only System
 				// types resolve; an unknown name throws.
 				var nodeType = Type.GetType("System." + type, true);
-				var nodeName = XmlConvert.DecodeName(((XmlNode)node).Attributes["Name"].Value);
+				var nodeName = XmlConvert.DecodeName(node.Attributes["Name"].Value);
 				dataTable.Columns.Add(nodeName, nodeType);
 			}
 
@@ -427,13 +427,13 @@ namespace Renlavex.SharePointIntegration.Client
 					}
 					if (dataTable.Columns[node.XmlDecodeName()].DataType == typeof(int[]))
 					{
-						var valueNodes = ((XmlNode)node).SelectNodes("Values/Value");
+						var valueNodes = node.SelectNodes("Values/Value");
 						if (valueNodes != null)
 							dataRow[node.XmlDecodeName()] = valueNodes.OfType<XmlNode>().Select(m => int.Parse(m.InnerText)).ToArray();
 					}
 					if (dataTable.Columns[node.XmlDecodeName()].DataType == typeof(String[]))
 					{
-						var valueNodes = ((XmlNode)node).SelectNodes("Values/Value");
+						var valueNodes = node.SelectNodes("Values/Value");
 						if (valueNodes != null) dataRow[node.XmlDecodeName()] = valueNodes.OfType<XmlNode>().Select(m => m.InnerText).ToArray();
 					}
 					if (dataTable.Columns[node.XmlDecodeName()].DataType == typeof(Byte[]))
