@@ -299,7 +299,7 @@ namespace Renlavex.SharePointIntegration.Client
 			var nodeBaseType = xmlDoc.SelectSingleNode("List/BaseType");
 
 			// Description is only built when an ID node exists; missing dates fall back to
-			// MinValue and missing ItemCount and BaseType to -1.
+			// MinValue, a missing ItemCount to -1 and a missing BaseType to Unspecified.
 			ListData result = new ListData
 				{
 					Description = nodeId != null ? new ListDescription
@@ -311,7 +311,7 @@ namespace Renlavex.SharePointIntegration.Client
 						Modified = nodeModified != null ? DateTime.ParseExact(nodeModified.InnerText, "yyyy-MM-ddTHH:mm:ssZ", null) : DateTime.MinValue,
 						LastDeleted = nodeLastDeleted != null ? DateTime.ParseExact(nodeLastDeleted.InnerText, "yyyy-MM-ddTHH:mm:ssZ", null) : DateTime.MinValue,
 						ItemCount = nodeItemCount != null ? Int32.Parse(nodeItemCount.InnerText) : -1,
-						BaseType = nodeBaseType != null ? (ListType)Int32.Parse(nodeBaseType.InnerText) : (ListType)(-1)
+						BaseType = nodeBaseType != null ? (ListType)Int32.Parse(nodeBaseType.InnerText) : ListType.Unspecified
 					} : null,
 					Content = new DataSet("Content")
 				};
