@@ -61,17 +61,17 @@ namespace Renlavex.SharePointIntegration.Client
 			DocumentLibraryNodeCollection docNodes = new DocumentLibraryNodeCollection();
 			// All folders are added before all documents, each group sorted by BaseName, so a
 			// parent folder precedes its documents.
-			foreach (var row in from n1 in listData.Rows.AsEnumerable()
-								where (string)n1["ContentType"] == "Folder"
-								orderby n1["BaseName"]
-								select n1)
+			foreach (var row in from item in listData.Rows.AsEnumerable()
+								where (string)item["ContentType"] == "Folder"
+								orderby item["BaseName"]
+								select item)
 			{
 				docNodes.Add(DocumentLibraryData.CreateDocumentLibraryNode(row));
 			}
-			foreach (var row in from n1 in listData.Rows.AsEnumerable()
-								where (string)n1["ContentType"] != "Folder"
-								orderby n1["BaseName"]
-								select n1)
+			foreach (var row in from item in listData.Rows.AsEnumerable()
+								where (string)item["ContentType"] != "Folder"
+								orderby item["BaseName"]
+								select item)
 			{
 				docNodes.Add(DocumentLibraryData.CreateDocumentLibraryNode(row));
 			}
