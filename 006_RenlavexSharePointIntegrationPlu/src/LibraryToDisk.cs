@@ -49,9 +49,7 @@ namespace Renlavex.SharePointIntegration.Plugins
             using (SharePointConnection conn = new SharePointConnection(task.Command.ConnectionString))
             {
                 conn.Open();
-                // The "as" cast gives null if Documents is not a List<DocumentLibraryNode>, and
-                // the loop would then throw.
-                foreach (DocumentLibraryNode node in data.Documents as List<DocumentLibraryNode>)
+                foreach (DocumentLibraryNode node in data.Documents)
                 {
                     // Nodes whose URL resolves outside the target folder, for example through
                     // "..", are skipped so nothing is written outside it.
