@@ -1,4 +1,3 @@
-using System.Collections;
 using System.Collections.Generic;
 using System.Linq;
 using System.Data;
@@ -20,10 +19,10 @@ namespace Renlavex.JSONAPI.Business
         /// Each reads the first property of a JSON object token; an object with no properties makes
         /// First() throw.
         /// </summary>
-        private static Func<JToken, string> KeyExtractor = field => ((IEnumerable)field).Cast<KeyValuePair<string, JToken>>().First().Key;
-        private static Func<JToken, string> ValueExtractor = field => ((IEnumerable)field).Cast<KeyValuePair<string, JToken>>().First().Value.ToString();
-        private static Func<JToken, string> NestedKeyExtractor = field => ((IEnumerable)field).Cast<KeyValuePair<string, JToken>>().First().Key;
-        private static Func<JToken, string> NestedValueExtractor = field => ((IEnumerable)field).Cast<KeyValuePair<string, JToken>>().First().Value.ToString();
+        private static Func<JToken, string> KeyExtractor = field => field.Cast<KeyValuePair<string, JToken>>().First().Key;
+        private static Func<JToken, string> ValueExtractor = field => field.Cast<KeyValuePair<string, JToken>>().First().Value.ToString();
+        private static Func<JToken, string> NestedKeyExtractor = field => field.Cast<KeyValuePair<string, JToken>>().First().Key;
+        private static Func<JToken, string> NestedValueExtractor = field => field.Cast<KeyValuePair<string, JToken>>().First().Value.ToString();
 
         /// <summary>
         /// Runs one command through the connector: a query gives its rows as
