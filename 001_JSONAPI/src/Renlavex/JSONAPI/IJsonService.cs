@@ -11,11 +11,11 @@ namespace Renlavex.JSONAPI
         /// named "command".
         /// </summary>
         [OperationContract]
-        [System.ServiceModel.Web.WebInvoke(Method = "GET", BodyStyle = WebMessageBodyStyle.WrappedRequest, ResponseFormat = WebMessageFormat.Json)]
+        [WebInvoke(Method = "GET", BodyStyle = WebMessageBodyStyle.WrappedRequest, ResponseFormat = WebMessageFormat.Json)]
         string Items(string command);
 
         [OperationContract]
-        [System.ServiceModel.Web.WebInvoke(Method = "GET", ResponseFormat = WebMessageFormat.Json)]
+        [WebInvoke(Method = "GET", ResponseFormat = WebMessageFormat.Json)]
         string GetUser();
     }
 }
