@@ -64,8 +64,7 @@ namespace Renlavex.JSONAPI
                 using (var user = S4UClient.UpnLogon(upn))
                 using (user.Impersonate())
                 {
-                    var t = WindowsIdentity.GetCurrent().Name;
-                    return t;
+                    return WindowsIdentity.GetCurrent().Name;
                 }
             }
             catch
@@ -86,8 +85,7 @@ namespace Renlavex.JSONAPI
                     impContext = OperationContext.Current.ServiceSecurityContext.WindowsIdentity.Impersonate();
                 }
 
-                var result = WindowsIdentity.GetCurrent().Name;
-                return result;
+                return WindowsIdentity.GetCurrent().Name;
             }
             catch (Exception)
             {
