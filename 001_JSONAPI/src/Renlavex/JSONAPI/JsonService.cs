@@ -25,10 +25,10 @@ namespace Renlavex.JSONAPI
             // else is parsed as a single command object.
             var isArray = Regex.IsMatch(command.Trim(), @"^\[.*?\]$", RegexOptions.Singleline);
             string response = string.Empty;
-            var principal = (ClaimsIdentity)Thread.CurrentPrincipal.Identity;
+            var identity = (ClaimsIdentity)Thread.CurrentPrincipal.Identity;
             // Throws if the caller's claims carry no UPN, so the request fails before any command
             // runs.
-            var upn = principal.Claims.First(c => c.ClaimType == "http://schemas.xmlsoap.org/ws/2005/05/identity/claims/upn").Value;
+            var upn = identity.Claims.First(c => c.ClaimType == "http://schemas.xmlsoap.org/ws/2005/05/identity/claims/upn").Value;
             using (var user = S4UClient.UpnLogon(upn))
             // Every command in the request runs under the caller's Windows account and reverts
             // when this block ends; the logon identity is released with it.
@@ -59,8 +59,8 @@ namespace Renlavex.JSONAPI
             // below.
             try
             {
-                var principal = (ClaimsIdentity)Thread.CurrentPrincipal.Identity;
-                var upn = principal.Claims.First(c => c.ClaimType == "http://schemas.xmlsoap.org/ws/2005/05/identity/claims/upn").Value;
+                var identity = (ClaimsIdentity)Thread.CurrentPrincipal.Identity;
+                var upn = identity.Claims.First(c => c.ClaimType == "http://schemas.xmlsoap.org/ws/2005/05/identity/claims/upn").Value;
                 using (var user = S4UClient.UpnLogon(upn))
                 using (user.Impersonate())
                 {
