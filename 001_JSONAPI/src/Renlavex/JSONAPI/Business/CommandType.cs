@@ -13,20 +13,20 @@ namespace Renlavex.JSONAPI.Business
         /// </summary>
         public static Models.CommandType? QueryType(this string sharePointQuery)
         {
-            var model = sharePointQuery.Trim().Split(new[] { ' ' }, StringSplitOptions.RemoveEmptyEntries);
+            var words = sharePointQuery.Trim().Split(new[] { ' ' }, StringSplitOptions.RemoveEmptyEntries);
             // An empty or all-space query returns null instead of a type.
-            if (model.Length <= 0)
+            if (words.Length <= 0)
                 return null;
 
-            var command = model[0].ToUpper();
+            var command = words[0].ToUpper();
             // These strings must match CommandType member names exactly, or Enum.Parse throws.
-            var data = new List<string>() { "SHOW", "SELECT", "INSERT", "UPDATE", "DELETE", "CALL", "USE" };
+            var typeNames = new List<string>() { "SHOW", "SELECT", "INSERT", "UPDATE", "DELETE", "CALL", "USE" };
 
-            if(data.Exists(x => x.Equals(command)))
+            if(typeNames.Exists(x => x.Equals(command)))
             {
-                var t = Enum.GetValues(typeof(Models.CommandType)).Cast<Models.CommandType>().AsQueryable();
-                var commandToCompare = (Models.CommandType)Enum.Parse(typeof(Models.CommandType), data.Single(x => x.Equals(command)));
-                return t.Single(x => x.Equals(commandToCompare));
+                var types = Enum.GetValues(typeof(Models.CommandType)).Cast<Models.CommandType>().AsQueryable();
+                var commandToCompare = (Models.CommandType)Enum.Parse(typeof(Models.CommandType), typeNames.Single(x => x.Equals(command)));
+                return types.Single(x => x.Equals(commandToCompare));
             }
 
             return null;
