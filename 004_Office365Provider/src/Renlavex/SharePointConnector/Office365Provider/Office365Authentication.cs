@@ -203,8 +203,8 @@ namespace Renlavex.SharePointConnector.Office365Provider
                 proxy.ClientCredentials.UserName.UserName = Username;
                 proxy.ClientCredentials.UserName.Password = Password;
                 Message requestMessage = Message.CreateMessage(MessageVersion.Default, @"http://schemas.xmlsoap.org/ws/2005/02/trust/RST/Issue", new RequestSecurityTokenBodyWriter(rstSerializer, rst));
-                var t = proxy.BeginIssue(requestMessage, null, null);
-                Message responseMessage = proxy.EndIssue(t);
+                var asyncResult = proxy.BeginIssue(requestMessage, null, null);
+                Message responseMessage = proxy.EndIssue(asyncResult);
 
                 proxy.Close();
                 using (XmlDictionaryReader reader = responseMessage.GetReaderAtBodyContents())
